@@ -1,0 +1,265 @@
+Option Strict Off
+Option Explicit On 
+Imports System.Drawing.Imaging
+
+Partial Public Class MainForm6
+
+    Public Sub New()
+        MyBase.New()
+        InitializeComponent()
+    End Sub
+
+    'Declare Global Variables
+    Dim myImageAttributes As ImageAttributes
+    Dim blank, no_blank, black_blank, black_no_blank As Bitmap
+    Dim text_clear_pressed, text_calculate_pressed As Bitmap
+    Dim state_clear_pressed, state_calculate_pressed As Bitmap
+    Dim gramsToMols As Bitmap
+    Dim target_rect As Rectangle
+    Dim g, g0 As Graphics
+    Dim convert_To_Mols As Boolean
+    Dim load_check As Boolean
+    Dim pressState As Integer
+
+    ''' <summary>
+    ''' Must run before any RenderMolecule call. The first three bitmaps are taken from
+    ''' StartupModule.ButtonImages, and the rest are loaded from embedded PNG resources by name.
+    ''' </summary>
+    Public Function LoadImages() As Object
+        'purpose: Load images into bitmap variables for load performance 
+        myImageAttributes = New ImageAttributes
+        ' White pixels become transparent in every overlay drawn with these attributes, so each
+        ' button image only covers its own shape.
+        myImageAttributes.SetColorKey(Color.White, Color.White)
+        blank = StartupModule.ButtonImages.ba
+        no_blank = StartupModule.ButtonImages.bb
+        black_blank = StartupModule.ButtonImages.bc
+        text_clear_pressed = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name & ".z5_Solution_Clear_Press.PNG"))
+        state_calculate_pressed = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name & ".z5_Solution_Calc_Press.PNG"))
+        black_no_blank = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name & ".z6_MolMassBack.PNG"))
+        state_clear_pressed = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name & ".z6_MolMassRetrievePress.PNG"))
+        text_calculate_pressed = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name & ".z6_MolMassMol.PNG"))
+        gramsToMols = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name & ".z6_MolMassGrams.PNG"))
+    End Function
+
+    Public Function RenderMolecule(ByVal display_text_clear As Boolean, ByVal display_state_calculate As Boolean, ByVal display_state_clear As Boolean, ByVal display_text_switch As Boolean) As Image
+        'Purpose: Construct the main image from bitmap parts  
+        'Create graphics
+        g = Graphics.FromImage(no_blank)
+        g0 = Graphics.FromImage(blank)
+        ' The background is drawn without the color key and covers the whole frame. Each render
+        ' therefore starts clean, and a pressed button from the last frame does not persist.
+        g.DrawImage(black_blank, 0, 0)  'write black part of background
+        target_rect.X = 0
+        target_rect.Y = 0
+        target_rect.Width = black_no_blank.Width
+        target_rect.Height = black_no_blank.Height
+        g.DrawImage(black_no_blank, target_rect, 0, 0, target_rect.Width, target_rect.Height, GraphicsUnit.Pixel, Me.myImageAttributes)
+        'Display text clear push button
+        If display_text_clear Then
+            target_rect.X = 4
+            target_rect.Y = 162
+            target_rect.Width = text_clear_pressed.Width
+            target_rect.Height = text_clear_pressed.Height
+            g.DrawImage(text_clear_pressed, target_rect, 0, 0, target_rect.Width, target_rect.Height, GraphicsUnit.Pixel, Me.myImageAttributes)
+        End If
+        'Display State Calculate push button
+        If display_state_calculate Then
+            target_rect.X = 122
+            target_rect.Y = 162
+            target_rect.Width = state_calculate_pressed.Width
+            target_rect.Height = state_calculate_pressed.Height
+            g.DrawImage(state_calculate_pressed, target_rect, 0, 0, target_rect.Width, target_rect.Height, GraphicsUnit.Pixel, Me.myImageAttributes)
+        End If
+        'Display state clear push button
+        If display_state_clear Then
+            target_rect.X = 121
+            target_rect.Y = 66
+            target_rect.Width = state_clear_pressed.Width
+            target_rect.Height = state_clear_pressed.Height
+            g.DrawImage(state_clear_pressed, target_rect, 0, 0, target_rect.Width, target_rect.Height, GraphicsUnit.Pixel, Me.myImageAttributes)
+        End If
+        'Display text switch
+        If display_text_switch Then
+            ' A True value, meaning "mol" is selected, draws the z6_MolMassGrams image here. False
+            ' draws z6_MolMassMol at X 192.
+            target_rect.X = 196
+            target_rect.Y = 136
+            target_rect.Width = gramsToMols.Width
+            target_rect.Height = gramsToMols.Height
+            g.DrawImage(gramsToMols, target_rect, 0, 0, target_rect.Width, target_rect.Height, GraphicsUnit.Pixel, Me.myImageAttributes)
+        Else
+
+            target_rect.X = 192
+            target_rect.Y = 136
+            target_rect.Width = text_calculate_pressed.Width
+            target_rect.Height = text_calculate_pressed.Height
+            g.DrawImage(text_calculate_pressed, target_rect, 0, 0, target_rect.Width, target_rect.Height, GraphicsUnit.Pixel, Me.myImageAttributes)
+
+        End If
+        ' The finished frame is copied into blank. The same Bitmap is returned on every call, so
+        ' the picture box always holds that one instance.
+        g0.DrawImage(no_blank, 0, 0)
+        Return blank
+    End Function
+
+    ''' <summary>
+    ''' Only disposes the bitmaps that LoadImages created from resources. The three taken from
+    ''' StartupModule.ButtonImages are not disposed here. RenderMolecule cannot be used after this.
+    ''' </summary>
+    Public Function ReleaseImages() As Object
+        'Purpose: Released images from memory
+        Me.myImageAttributes = Nothing
+        Me.black_no_blank.Dispose()
+        Me.state_clear_pressed.Dispose()
+        Me.state_calculate_pressed.Dispose()
+        Me.text_clear_pressed.Dispose()
+        Me.text_calculate_pressed.Dispose()
+        Me.gramsToMols.Dispose()
+        target_rect = Nothing
+        Me.g0 = Nothing
+        Me.g = Nothing
+        GC.Collect()
+    End Function
+
+#Region " Form Load Code "
+    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        'PURPOSE: Perform initialization tasks such as loading, clearing and hiding controls
+        ToolImages.Images.Add(RegistrationModule.LoadIcon("icon2"))
+        MainToolBar.Buttons.Item(0).ImageIndex = 0
+        MoleculeComboBox.Items.Add("mol")
+        MoleculeComboBox.Items.Add(" g")
+        LoadImages()
+        MainPictureBox.Image = RenderMolecule(False, False, False, convert_To_Mols)
+        If SoftKeyboard.Enabled = False Then
+            SoftKeyboard.Enabled = True
+        End If
+        ' The dropdown handler ignores changes until this flag is set. Setting it before
+        ' SelectedIndex = 0 makes that assignment set convert_To_Mols to True and redraw.
+        load_check = True
+        MoleculeComboBox.SelectedIndex = 0
+        RegistrationModule.ValidateRegistration()
+    End Sub
+#End Region
+
+#Region " Dropdown Change Code "
+    Private Sub cboMol_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MoleculeComboBox.SelectedIndexChanged
+        'PURPOSE - Switch the conversion between mols and grams
+        If load_check = True Then
+            ' These strings must match the items added in Form1_Load exactly, including the
+            ' leading space in " g".
+            If MoleculeComboBox.SelectedItem = "mol" Then
+                convert_To_Mols = True
+                MainPictureBox.Image = RenderMolecule(False, False, False, convert_To_Mols)
+            ElseIf MoleculeComboBox.SelectedItem = " g" Then
+                convert_To_Mols = False
+                MainPictureBox.Image = RenderMolecule(False, False, False, convert_To_Mols)
+            End If
+        End If
+    End Sub
+#End Region
+
+#Region " ToolBar Click Event "
+    Private Sub ToolBar1_ButtonClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles MainToolBar.ButtonClick
+        If e.Button Is ExitToolBarButton Then Me.Close()
+    End Sub
+#End Region
+
+#Region " Form Closing Code "
+    Private Sub frmReactionDescription_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
+        ' Runs last for this form, since the bitmaps it disposes are needed by every redraw.
+        Me.ReleaseImages()
+        StartupModule._mainForm.Visible = True
+    End Sub
+#End Region
+
+#Region " Push Button Code "
+    Private Sub picMain_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MainPictureBox.MouseDown
+        ' The hit areas do not overlap, so at most one press state is set. The drawn buttons sit
+        ' at (4,162), (122,162) and (121,66).
+        If e.X >= 3 And e.X <= 116 And e.Y >= 162 And e.Y <= 182 Then 'text clear
+            pressState = 1
+            MainPictureBox.Image = RenderMolecule(True, False, False, convert_To_Mols)
+            ' Lets the pressed image paint before the finger is lifted.
+            Application.DoEvents()
+        End If
+        If e.X >= 121 And e.X <= 234 And e.Y >= 162 And e.Y <= 182 Then 'state switch
+            pressState = 2
+            MainPictureBox.Image = RenderMolecule(False, True, False, convert_To_Mols)
+            Application.DoEvents()
+        End If
+        If e.X >= 121 And e.X <= 234 And e.Y >= 65 And e.Y <= 85 Then 'state clear
+            pressState = 3
+            MainPictureBox.Image = RenderMolecule(False, False, True, convert_To_Mols)
+            Application.DoEvents()
+        End If
+    End Sub
+
+    Private Sub ssMain_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MainPictureBox.MouseUp
+        ' The action fires on release wherever the pointer is, and pressState is reset so only one
+        ' branch runs.
+        If pressState = 1 Then
+            Application.DoEvents()
+            MainPictureBox.Image = RenderMolecule(False, False, False, convert_To_Mols)
+            AmountTextBox.Text = ""
+            ResultTextBox.Text = ""
+            pressState = 0
+        End If
+        If pressState = 2 Then
+            Application.DoEvents()
+            MainPictureBox.Image = RenderMolecule(False, False, False, convert_To_Mols)
+            convertMols()
+            pressState = 0
+        End If
+        If pressState = 3 Then
+            Application.DoEvents()
+            MainPictureBox.Image = RenderMolecule(False, False, False, convert_To_Mols)
+            ' Overwrites any typed molar mass with RegistrationModule.AngleValue.
+            MolarMassTextBox.Text = RegistrationModule.AngleValue.ToString
+            pressState = 0
+        End If
+    End Sub
+#End Region
+
+    Private Sub convertMols()
+        'Purpose: Convert between grams and mols
+        If MolarMassTextBox.Text = "" Or Not IsNumeric(MolarMassTextBox.Text) Then
+            MsgBox("You didn't enter a valid Molar Mass", MsgBoxStyle.Exclamation, "Error!")
+            Exit Sub
+        End If
+        ' The dropdown names the unit of the amount typed. With "mol", 2 × 18.02 gives 36.04
+        ' grams. With " g", 36.04 / 18.02 gives 2 mol.
+        If MoleculeComboBox.SelectedIndex = 0 Then
+            If IsNumeric(AmountTextBox.Text) Then
+                ResultTextBox.Text = CStr(CDbl(AmountTextBox.Text) * CDbl(MolarMassTextBox.Text))
+            Else
+                MsgBox("A value entered is non-numeric", MsgBoxStyle.Exclamation, "Error!")
+            End If
+        End If
+        If MoleculeComboBox.SelectedIndex = 1 Then
+            If IsNumeric(AmountTextBox.Text) Then
+                ' Double division by a molar mass of 0 raises no error, and the result shows as
+                ' infinite or NaN.
+                ResultTextBox.Text = CStr(CDbl(AmountTextBox.Text) / CDbl(MolarMassTextBox.Text))
+            Else
+                MsgBox("A value entered is non-numeric", MsgBoxStyle.Exclamation, "Error!")
+            End If
+        End If
+    End Sub
+    
+    Private Sub mnuHome_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles HelpMenuItem.Click
+        'PURPOSE - Open the help file
+        RegistrationModule.OpenHelpFile()
+    End Sub
+
+    Private Sub mnuAbout_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AboutMenuItem.Click
+        'PURPOSE: Open the About form
+        Dim aboutDialog As AboutForm = New AboutForm
+        With aboutDialog
+            .ShowDialog()
+            ' A form shown with ShowDialog is not disposed when closed, so it is disposed here
+            ' after the dialog returns.
+            .Dispose()
+        End With
+    End Sub
+End Class

@@ -1,0 +1,34 @@
+Partial Public Class MoleculeViewerForm
+    Inherits System.Windows.Forms.Form
+
+    ''' <summary>
+    ''' WithEvents lets Handles clauses bind to these fields. Assigning a new object to a field
+    ''' moves those handlers to it, and setting it to Nothing detaches them. Friend makes each
+    ''' control reachable from anywhere in the assembly.
+    ''' </summary>
+    Friend WithEvents MenuSectionEight As MenuItem
+    Friend WithEvents MenuSectionNine As MenuItem
+    ''' <summary>
+    ''' A ToolBarButton raises no click event of its own. Presses arrive through the owning
+    ''' ToolBar's ButtonClick event, which identifies the button pressed.
+    ''' </summary>
+    Friend WithEvents ToolBarButtonFour As ToolBarButton
+    Friend WithEvents ToolBarButtonFive As ToolBarButton
+    Friend WithEvents MenuSectionTen As MenuItem
+    Friend WithEvents AlkynesMenuItem As MenuItem
+    Friend WithEvents MenuSectionTwelve As MenuItem
+    Friend WithEvents VseprLinearMenuItem As MenuItem
+    Friend WithEvents MenuSectionThirteen As MenuItem
+    Friend WithEvents VseprTetrahedralMenuItem As MenuItem
+    Friend WithEvents VseprTrigonalBipyramidalMenuItem As MenuItem
+    Friend WithEvents VseprOctahedralMenuItem As MenuItem
+    Friend WithEvents VseprSquarePyramidalMenuItem As MenuItem
+    Friend WithEvents VseprBentTwoLonePairMenuItem As MenuItem
+    Friend WithEvents VseprSquarePlanarMenuItem As MenuItem
+    Friend WithEvents ToolBarButtonSix As ToolBarButton
+    Friend WithEvents MenuSectionFourteen As MenuItem
+    Friend WithEvents CarboxylicAcidsMenuItem As MenuItem
+    Friend WithEvents MenuSectionSixteen As MenuItem
+    Friend WithEvents TwoButanoneMenuItem As MenuItem
+
+End Class

@@ -1,0 +1,437 @@
+Imports System.Drawing.Imaging
+
+Partial Public Class MoleculeViewerForm
+    Inherits System.Windows.Forms.Form
+
+#Region " Windows Form Designer generated code "
+
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.MainPicture = New System.Windows.Forms.PictureBox()
+        Me.MainMenuBar = New System.Windows.Forms.MainMenu()
+        Me.SecondMenuItem = New System.Windows.Forms.MenuItem()
+        Me.CrystalStructuresMenuItem = New System.Windows.Forms.MenuItem()
+        Me.ScMenuItem = New System.Windows.Forms.MenuItem()
+        Me.BccMenuItem = New System.Windows.Forms.MenuItem()
+        Me.FccMenuItem = New System.Windows.Forms.MenuItem()
+        Me.HcpMenuItem = New System.Windows.Forms.MenuItem()
+        Me.FourthMenuItem = New System.Windows.Forms.MenuItem()
+        Me.MenuSectionTwelve = New System.Windows.Forms.MenuItem()
+        Me.VseprLinearMenuItem = New System.Windows.Forms.MenuItem()
+        Me.Ax3MenuItem = New System.Windows.Forms.MenuItem()
+        Me.VseprTetrahedralMenuItem = New System.Windows.Forms.MenuItem()
+        Me.VseprTrigonalBipyramidalMenuItem = New System.Windows.Forms.MenuItem()
+        Me.VseprOctahedralMenuItem = New System.Windows.Forms.MenuItem()
+        Me.Ax2eMenuItem = New System.Windows.Forms.MenuItem()
+        Me.Ax3eMenuItem = New System.Windows.Forms.MenuItem()
+        Me.Ax4eMenuItem = New System.Windows.Forms.MenuItem()
+        Me.VseprSquarePyramidalMenuItem = New System.Windows.Forms.MenuItem()
+        Me.VseprBentTwoLonePairMenuItem = New System.Windows.Forms.MenuItem()
+        Me.Ax3e2MenuItem = New System.Windows.Forms.MenuItem()
+        Me.VseprSquarePlanarMenuItem = New System.Windows.Forms.MenuItem()
+        Me.MenuSectionThirteen = New System.Windows.Forms.MenuItem()
+        Me.SeventhMenuItem = New System.Windows.Forms.MenuItem()
+        Me.MethaneMenuItem = New System.Windows.Forms.MenuItem()
+        Me.EthaneMenuItem = New System.Windows.Forms.MenuItem()
+        Me.PropaneMenuItem = New System.Windows.Forms.MenuItem()
+        Me.ButaneMenuItem = New System.Windows.Forms.MenuItem()
+        Me.PentaneMenuItem = New System.Windows.Forms.MenuItem()
+        Me.MenuSectionTen = New System.Windows.Forms.MenuItem()
+        Me.EtheneMenuItem = New System.Windows.Forms.MenuItem()
+        Me.PropeneMenuItem = New System.Windows.Forms.MenuItem()
+        Me.AlkynesMenuItem = New System.Windows.Forms.MenuItem()
+        Me.EthyneMenuItem = New System.Windows.Forms.MenuItem()
+        Me.PropyneMenuItem = New System.Windows.Forms.MenuItem()
+        Me.MenuSectionNine = New System.Windows.Forms.MenuItem()
+        Me.MethanolMenuItem = New System.Windows.Forms.MenuItem()
+        Me.EthanolMenuItem = New System.Windows.Forms.MenuItem()
+        Me.MenuSectionFourteen = New System.Windows.Forms.MenuItem()
+        Me.FormaldehydeMenuItem = New System.Windows.Forms.MenuItem()
+        Me.AcetaldehydeMenuItem = New System.Windows.Forms.MenuItem()
+        Me.BenzaldehydeMenuItem = New System.Windows.Forms.MenuItem()
+        Me.MenuSectionSixteen = New System.Windows.Forms.MenuItem()
+        Me.AcetoneMenuItem = New System.Windows.Forms.MenuItem()
+        Me.TwoButanoneMenuItem = New System.Windows.Forms.MenuItem()
+        Me.CarboxylicAcidsMenuItem = New System.Windows.Forms.MenuItem()
+        Me.FormicAcidMenuItem = New System.Windows.Forms.MenuItem()
+        Me.AceticAcidMenuItem = New System.Windows.Forms.MenuItem()
+        Me.BenzoicAcidMenuItem = New System.Windows.Forms.MenuItem()
+        Me.MenuSectionEight = New System.Windows.Forms.MenuItem()
+        Me.CaffeineMenuItem = New System.Windows.Forms.MenuItem()
+        Me.FifthMenuItem = New System.Windows.Forms.MenuItem()
+        Me.OpenMenuItem = New System.Windows.Forms.MenuItem()
+        Me.FirstMenuItem = New System.Windows.Forms.MenuItem()
+        Me.HelpMenuItem = New System.Windows.Forms.MenuItem()
+        Me.ThirdMenuItem = New System.Windows.Forms.MenuItem()
+        Me.AboutMenuItem = New System.Windows.Forms.MenuItem()
+        Me.ToolImages = New System.Windows.Forms.ImageList()
+        Me.MainToolBar = New System.Windows.Forms.ToolBar()
+        Me.CloseToolButton = New System.Windows.Forms.ToolBarButton()
+        Me.DropDownToolBarButton = New System.Windows.Forms.ToolBarButton()
+        Me.ThirdToolButton = New System.Windows.Forms.ToolBarButton()
+        Me.ToolBarButtonFour = New System.Windows.Forms.ToolBarButton()
+        Me.ToolBarButtonFive = New System.Windows.Forms.ToolBarButton()
+        Me.ToolBarButtonSix = New System.Windows.Forms.ToolBarButton()
+        Me.RotationTrackBar = New System.Windows.Forms.TrackBar()
+        Me.OpenFileDialog = New System.Windows.Forms.OpenFileDialog()
+        Me.RotateTimer = New System.Windows.Forms.Timer()
+        '
+        'MainPicture
+        '
+        Me.MainPicture.Size = New System.Drawing.Size(240, 268)
+        '
+        'MainMenuBar
+        '
+        Me.MainMenuBar.MenuItems.Add(Me.SecondMenuItem)
+        Me.MainMenuBar.MenuItems.Add(Me.FifthMenuItem)
+        Me.MainMenuBar.MenuItems.Add(Me.FirstMenuItem)
+        '
+        'SecondMenuItem
+        '
+        Me.SecondMenuItem.MenuItems.Add(Me.CrystalStructuresMenuItem)
+        Me.SecondMenuItem.MenuItems.Add(Me.FourthMenuItem)
+        Me.SecondMenuItem.MenuItems.Add(Me.MenuSectionTwelve)
+        Me.SecondMenuItem.MenuItems.Add(Me.MenuSectionThirteen)
+        Me.SecondMenuItem.MenuItems.Add(Me.SeventhMenuItem)
+        Me.SecondMenuItem.MenuItems.Add(Me.MenuSectionTen)
+        Me.SecondMenuItem.MenuItems.Add(Me.AlkynesMenuItem)
+        Me.SecondMenuItem.MenuItems.Add(Me.MenuSectionNine)
+        Me.SecondMenuItem.MenuItems.Add(Me.MenuSectionFourteen)
+        Me.SecondMenuItem.MenuItems.Add(Me.MenuSectionSixteen)
+        Me.SecondMenuItem.MenuItems.Add(Me.CarboxylicAcidsMenuItem)
+        Me.SecondMenuItem.MenuItems.Add(Me.MenuSectionEight)
+        Me.SecondMenuItem.MenuItems.Add(Me.CaffeineMenuItem)
+        Me.SecondMenuItem.Text = "View"
+        '
+        'CrystalStructuresMenuItem
+        '
+        Me.CrystalStructuresMenuItem.MenuItems.Add(Me.ScMenuItem)
+        Me.CrystalStructuresMenuItem.MenuItems.Add(Me.BccMenuItem)
+        Me.CrystalStructuresMenuItem.MenuItems.Add(Me.FccMenuItem)
+        Me.CrystalStructuresMenuItem.MenuItems.Add(Me.HcpMenuItem)
+        Me.CrystalStructuresMenuItem.Text = "Crystal Structures"
+        '
+        'ScMenuItem
+        '
+        Me.ScMenuItem.Text = "Simple Cubic (SC)"
+        '
+        'BccMenuItem
+        '
+        Me.BccMenuItem.Text = "Body Centered Cubic (BCC)"
+        '
+        'FccMenuItem
+        '
+        Me.FccMenuItem.Text = "Face Centered Cubic (FCC)"
+        '
+        'HcpMenuItem
+        '
+        Me.HcpMenuItem.Text = "Hexagonal Close Packed (HCP)"
+        '
+        'FourthMenuItem
+        '
+        Me.FourthMenuItem.Text = "-"
+        '
+        'MenuSectionTwelve
+        '
+        Me.MenuSectionTwelve.MenuItems.Add(Me.VseprLinearMenuItem)
+        Me.MenuSectionTwelve.MenuItems.Add(Me.Ax3MenuItem)
+        Me.MenuSectionTwelve.MenuItems.Add(Me.VseprTetrahedralMenuItem)
+        Me.MenuSectionTwelve.MenuItems.Add(Me.VseprTrigonalBipyramidalMenuItem)
+        Me.MenuSectionTwelve.MenuItems.Add(Me.VseprOctahedralMenuItem)
+        Me.MenuSectionTwelve.MenuItems.Add(Me.Ax2eMenuItem)
+        Me.MenuSectionTwelve.MenuItems.Add(Me.Ax3eMenuItem)
+        Me.MenuSectionTwelve.MenuItems.Add(Me.Ax4eMenuItem)
+        Me.MenuSectionTwelve.MenuItems.Add(Me.VseprSquarePyramidalMenuItem)
+        Me.MenuSectionTwelve.MenuItems.Add(Me.VseprBentTwoLonePairMenuItem)
+        Me.MenuSectionTwelve.MenuItems.Add(Me.Ax3e2MenuItem)
+        Me.MenuSectionTwelve.MenuItems.Add(Me.VseprSquarePlanarMenuItem)
+        Me.MenuSectionTwelve.Text = "VSEPR Models"
+        '
+        'VseprLinearMenuItem
+        '
+        Me.VseprLinearMenuItem.Text = "AX2 (CO2)"
+        '
+        'Ax3MenuItem
+        '
+        Me.Ax3MenuItem.Text = "AX3 (BF3)"
+        '
+        'VseprTetrahedralMenuItem
+        '
+        Me.VseprTetrahedralMenuItem.Text = "AX4 (CH4)"
+        '
+        'VseprTrigonalBipyramidalMenuItem
+        '
+        Me.VseprTrigonalBipyramidalMenuItem.Text = "AX5 (PCl5)"
+        '
+        'VseprOctahedralMenuItem
+        '
+        Me.VseprOctahedralMenuItem.Text = "AX6 (SF6)"
+        '
+        'Ax2eMenuItem
+        '
+        Me.Ax2eMenuItem.Text = "AX2E (SO2)"
+        '
+        'Ax3eMenuItem
+        '
+        Me.Ax3eMenuItem.Text = "AX3E (NH3)"
+        '
+        'Ax4eMenuItem
+        '
+        Me.Ax4eMenuItem.Text = "AX4E (TeCl4)"
+        '
+        'VseprSquarePyramidalMenuItem
+        '
+        Me.VseprSquarePyramidalMenuItem.Text = "AX5E (BrF5)"
+        '
+        'VseprBentTwoLonePairMenuItem
+        '
+        Me.VseprBentTwoLonePairMenuItem.Text = "AX2E2 (H2O)"
+        '
+        'Ax3e2MenuItem
+        '
+        Me.Ax3e2MenuItem.Text = "AX3E2 (BrF3)"
+        '
+        'VseprSquarePlanarMenuItem
+        '
+        Me.VseprSquarePlanarMenuItem.Text = "AX4E2 (XeF4)"
+        '
+        'MenuSectionThirteen
+        '
+        Me.MenuSectionThirteen.Text = "-"
+        '
+        'SeventhMenuItem
+        '
+        Me.SeventhMenuItem.MenuItems.Add(Me.MethaneMenuItem)
+        Me.SeventhMenuItem.MenuItems.Add(Me.EthaneMenuItem)
+        Me.SeventhMenuItem.MenuItems.Add(Me.PropaneMenuItem)
+        Me.SeventhMenuItem.MenuItems.Add(Me.ButaneMenuItem)
+        Me.SeventhMenuItem.MenuItems.Add(Me.PentaneMenuItem)
+        Me.SeventhMenuItem.Text = "Alkanes"
+        '
+        'MethaneMenuItem
+        '
+        Me.MethaneMenuItem.Text = "Methane"
+        '
+        'EthaneMenuItem
+        '
+        Me.EthaneMenuItem.Text = "Ethane"
+        '
+        'PropaneMenuItem
+        '
+        Me.PropaneMenuItem.Text = "Propane"
+        '
+        'ButaneMenuItem
+        '
+        Me.ButaneMenuItem.Text = "Butane"
+        '
+        'PentaneMenuItem
+        '
+        Me.PentaneMenuItem.Text = "Pentane"
+        '
+        'MenuSectionTen
+        '
+        Me.MenuSectionTen.MenuItems.Add(Me.EtheneMenuItem)
+        Me.MenuSectionTen.MenuItems.Add(Me.PropeneMenuItem)
+        Me.MenuSectionTen.Text = "Alkenes"
+        '
+        'EtheneMenuItem
+        '
+        Me.EtheneMenuItem.Text = "Ethene"
+        '
+        'PropeneMenuItem
+        '
+        Me.PropeneMenuItem.Text = "Propene"
+        '
+        'AlkynesMenuItem
+        '
+        Me.AlkynesMenuItem.MenuItems.Add(Me.EthyneMenuItem)
+        Me.AlkynesMenuItem.MenuItems.Add(Me.PropyneMenuItem)
+        Me.AlkynesMenuItem.Text = "Alkynes"
+        '
+        'EthyneMenuItem
+        '
+        Me.EthyneMenuItem.Text = "Ethyne"
+        '
+        'PropyneMenuItem
+        '
+        Me.PropyneMenuItem.Text = "Propyne"
+        '
+        'MenuSectionNine
+        '
+        Me.MenuSectionNine.MenuItems.Add(Me.MethanolMenuItem)
+        Me.MenuSectionNine.MenuItems.Add(Me.EthanolMenuItem)
+        Me.MenuSectionNine.Text = "Alcohols"
+        '
+        'MethanolMenuItem
+        '
+        Me.MethanolMenuItem.Text = "Methanol"
+        '
+        'EthanolMenuItem
+        '
+        Me.EthanolMenuItem.Text = "Ethanol"
+        '
+        'MenuSectionFourteen
+        '
+        Me.MenuSectionFourteen.MenuItems.Add(Me.FormaldehydeMenuItem)
+        Me.MenuSectionFourteen.MenuItems.Add(Me.AcetaldehydeMenuItem)
+        Me.MenuSectionFourteen.MenuItems.Add(Me.BenzaldehydeMenuItem)
+        Me.MenuSectionFourteen.Text = "Aldehydes"
+        '
+        'FormaldehydeMenuItem
+        '
+        Me.FormaldehydeMenuItem.Text = "Formaldehyde"
+        '
+        'AcetaldehydeMenuItem
+        '
+        Me.AcetaldehydeMenuItem.Text = "Acetaldehyde"
+        '
+        'BenzaldehydeMenuItem
+        '
+        Me.BenzaldehydeMenuItem.Text = "Benzaldehyde"
+        '
+        'MenuSectionSixteen
+        '
+        Me.MenuSectionSixteen.MenuItems.Add(Me.AcetoneMenuItem)
+        Me.MenuSectionSixteen.MenuItems.Add(Me.TwoButanoneMenuItem)
+        Me.MenuSectionSixteen.Text = "Ketones"
+        '
+        'AcetoneMenuItem
+        '
+        Me.AcetoneMenuItem.Text = "Acetone"
+        '
+        'TwoButanoneMenuItem
+        '
+        Me.TwoButanoneMenuItem.Text = "2-Butanone"
+        '
+        'CarboxylicAcidsMenuItem
+        '
+        Me.CarboxylicAcidsMenuItem.MenuItems.Add(Me.FormicAcidMenuItem)
+        Me.CarboxylicAcidsMenuItem.MenuItems.Add(Me.AceticAcidMenuItem)
+        Me.CarboxylicAcidsMenuItem.MenuItems.Add(Me.BenzoicAcidMenuItem)
+        Me.CarboxylicAcidsMenuItem.Text = "Carboxylic Acids"
+        '
+        'FormicAcidMenuItem
+        '
+        Me.FormicAcidMenuItem.Text = "Formic Acid"
+        '
+        'AceticAcidMenuItem
+        '
+        Me.AceticAcidMenuItem.Text = "Acetic Acid"
+        '
+        'BenzoicAcidMenuItem
+        '
+        Me.BenzoicAcidMenuItem.Text = "Benzoic Acid"
+        '
+        'MenuSectionEight
+        '
+        Me.MenuSectionEight.Text = "-"
+        '
+        'CaffeineMenuItem
+        '
+        Me.CaffeineMenuItem.Text = "Caffeine"
+        '
+        'FifthMenuItem
+        '
+        Me.FifthMenuItem.MenuItems.Add(Me.OpenMenuItem)
+        Me.FifthMenuItem.Text = "File"
+        '
+        'OpenMenuItem
+        '
+        Me.OpenMenuItem.Text = "Open..."
+        '
+        'FirstMenuItem
+        '
+        Me.FirstMenuItem.MenuItems.Add(Me.HelpMenuItem)
+        Me.FirstMenuItem.MenuItems.Add(Me.ThirdMenuItem)
+        Me.FirstMenuItem.MenuItems.Add(Me.AboutMenuItem)
+        Me.FirstMenuItem.Text = "Help"
+        '
+        'HelpMenuItem
+        '
+        Me.HelpMenuItem.Text = "Help"
+        '
+        'ThirdMenuItem
+        '
+        Me.ThirdMenuItem.Text = "-"
+        '
+        'AboutMenuItem
+        '
+        Me.AboutMenuItem.Text = "About"
+        '
+        'ToolImages
+        '
+        Me.ToolImages.ImageSize = New System.Drawing.Size(16, 16)
+        '
+        'MainToolBar
+        '
+        Me.MainToolBar.Buttons.Add(Me.CloseToolButton)
+        Me.MainToolBar.Buttons.Add(Me.DropDownToolBarButton)
+        Me.MainToolBar.Buttons.Add(Me.ThirdToolButton)
+        Me.MainToolBar.Buttons.Add(Me.ToolBarButtonFour)
+        Me.MainToolBar.Buttons.Add(Me.ToolBarButtonFive)
+        Me.MainToolBar.Buttons.Add(Me.ToolBarButtonSix)
+        Me.MainToolBar.ImageList = Me.ToolImages
+        '
+        'DropDownToolBarButton
+        '
+        Me.DropDownToolBarButton.Style = System.Windows.Forms.ToolBarButtonStyle.Separator
+        '
+        'ThirdToolButton
+        '
+        Me.ThirdToolButton.Style = System.Windows.Forms.ToolBarButtonStyle.ToggleButton
+        '
+        'ToolBarButtonFour
+        '
+        Me.ToolBarButtonFour.Style = System.Windows.Forms.ToolBarButtonStyle.ToggleButton
+        '
+        'ToolBarButtonFive
+        '
+        Me.ToolBarButtonFive.Style = System.Windows.Forms.ToolBarButtonStyle.ToggleButton
+        '
+        'ToolBarButtonSix
+        '
+        Me.ToolBarButtonSix.Style = System.Windows.Forms.ToolBarButtonStyle.ToggleButton
+        '
+        'RotationTrackBar
+        '
+        Me.RotationTrackBar.LargeChange = 1
+        Me.RotationTrackBar.Location = New System.Drawing.Point(2, 246)
+        Me.RotationTrackBar.Maximum = 24
+        Me.RotationTrackBar.Minimum = 1
+        Me.RotationTrackBar.Size = New System.Drawing.Size(98, 20)
+        Me.RotationTrackBar.Value = 10
+        '
+        'RotateTimer
+        '
+        Me.RotateTimer.Interval = 500
+        '
+        'MoleculeViewerForm
+        '
+        Me.ClientSize = New System.Drawing.Size(250, 289)
+        Me.Controls.Add(Me.RotationTrackBar)
+        Me.Controls.Add(Me.MainPicture)
+        Me.Controls.Add(Me.MainToolBar)
+        Me.Menu = Me.MainMenuBar
+        Me.Text = "ChemRef"
+
+    End Sub
+#End Region
+
+    Public Function LoadButtonImages() As Object
+        _imageAttributes = New ImageAttributes()
+        ' Only exact pure white becomes transparent when a bitmap is drawn with these
+        ' attributes, so button art needs a pure white background to show through.
+        _imageAttributes.SetColorKey(Color.White, Color.White)
+        _buttonImageOne = StartupModule.ButtonImages.ButtonImageOne
+        _baseBitmap = StartupModule.ButtonImages.BaseBitmap
+        _backgroundBitmap = StartupModule.ButtonImages.BackgroundBitmap
+        ' The manifest name is the assembly name, a dot, then the file name. Renaming the PNG
+        ' or the assembly makes the stream lookup return Nothing, and building the bitmap then
+        ' fails.
+        _crystalButtonsNormal = New Bitmap(Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream( _
+            Reflection.Assembly.GetExecutingAssembly().GetName().Name & ".z8_CrystalButtonsNormal.PNG"))
+        _crystalButtonsTranslate = New Bitmap(Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream( _
+            Reflection.Assembly.GetExecutingAssembly().GetName().Name & ".z8_CrystalButtonsTranslate.PNG"))
+    End Function
+
+End Class
