@@ -72,8 +72,8 @@ Partial Public Class About
         P5.y = 9.4281
         P5.z = -16.32994
 
-        If RegistryModule.CoolBeans() = True Then
-            lblCool.Text = "Registered to : " & RegistryModule.GetUserNameShort()
+        If RegistrationModule.StatusCode = 17 = True Then
+            lblCool.Text = "Registered to : " & RegistrationModule.CleanRegistryText()
         Else : lblCool.Text = "Unregistered!"
         End If
     End Sub
@@ -175,28 +175,28 @@ Partial Public Class About
 
         ' Screen x is taken from the point's y and screen y from its x; the same mapping must be
         ' used for the lines.
-        objDisplay.FillEllipse(blackBrush, NewP1.y + CenterX, NewP1.x + CenterY, 8, 8)
+        objDisplay.FillEllipse(blackBrush, CInt(NewP1.y + CenterX), CInt(NewP1.x + CenterY), 8, 8)
 
         NewP2 = RotateX(P2, CurrentAngle)
         P2 = NewP2
         ' The +4 is half the 8-pixel ellipse, so each bond runs from centre to centre.
-        objDisplay.DrawLine(blackPen, Temp.y + CenterX + 4, Temp.x + CenterY + 4, NewP2.y + CenterX + 4, NewP2.x + CenterY + 4)
-        objDisplay.FillEllipse(gbrush, NewP2.y + CenterX, NewP2.x + CenterY, 8, 8)
+        objDisplay.DrawLine(blackPen, CInt(Temp.y + CenterX + 4), CInt(Temp.x + CenterY + 4), CInt(NewP2.y + CenterX + 4), CInt(NewP2.x + CenterY + 4))
+        objDisplay.FillEllipse(gbrush, CInt(NewP2.y + CenterX), CInt(NewP2.x + CenterY), 8, 8)
 
         NewP3 = RotateX(P3, CurrentAngle)
         P3 = NewP3
-        objDisplay.DrawLine(blackPen, Temp.y + CenterX + 4, Temp.x + CenterY + 4, NewP3.y + CenterX + 4, NewP3.x + CenterY + 4)
-        objDisplay.FillEllipse(gbrush, NewP3.y + CenterX, NewP3.x + CenterY, 8, 8)
+        objDisplay.DrawLine(blackPen, CInt(Temp.y + CenterX + 4), CInt(Temp.x + CenterY + 4), CInt(NewP3.y + CenterX + 4), CInt(NewP3.x + CenterY + 4))
+        objDisplay.FillEllipse(gbrush, CInt(NewP3.y + CenterX), CInt(NewP3.x + CenterY), 8, 8)
 
         NewP4 = RotateX(P4, CurrentAngle)
         P4 = NewP4
-        objDisplay.DrawLine(blackPen, Temp.y + CenterX + 4, Temp.x + CenterY + 4, NewP4.y + CenterX + 4, NewP4.x + CenterY + 4)
-        objDisplay.FillEllipse(gbrush, NewP4.y + CenterX, NewP4.x + CenterY, 8, 8)
+        objDisplay.DrawLine(blackPen, CInt(Temp.y + CenterX + 4), CInt(Temp.x + CenterY + 4), CInt(NewP4.y + CenterX + 4), CInt(NewP4.x + CenterY + 4))
+        objDisplay.FillEllipse(gbrush, CInt(NewP4.y + CenterX), CInt(NewP4.x + CenterY), 8, 8)
 
         NewP5 = RotateX(P5, CurrentAngle)
         P5 = NewP5
-        objDisplay.DrawLine(blackPen, Temp.y + CenterX + 4, Temp.x + CenterY + 4, NewP5.y + CenterX + 4, NewP5.x + CenterY + 4)
-        objDisplay.FillEllipse(gbrush, NewP5.y + CenterX, NewP5.x + CenterY, 8, 8)
+        objDisplay.DrawLine(blackPen, CInt(Temp.y + CenterX + 4), CInt(Temp.x + CenterY + 4), CInt(NewP5.y + CenterX + 4), CInt(NewP5.x + CenterY + 4))
+        objDisplay.FillEllipse(gbrush, CInt(NewP5.y + CenterX), CInt(NewP5.x + CenterY), 8, 8)
 
         ' This is the only step that puts the finished frame on the visible bitmap; the back
         ' bitmap is cleared before each frame.
@@ -230,27 +230,27 @@ Partial Public Class About
         NewP1 = RotateY(P1, CurrentAngle) 'Rotate the center point
         Temp = NewP1
 
-        objDisplay.FillEllipse(blackBrush, NewP1.y + CenterX, NewP1.x + CenterY, 8, 8)
+        objDisplay.FillEllipse(blackBrush, CInt(NewP1.y + CenterX), CInt(NewP1.x + CenterY), 8, 8)
 
         NewP2 = RotateY(P2, CurrentAngle)
         P2 = NewP2
-        objDisplay.DrawLine(blackPen, Temp.y + CenterX + 4, Temp.x + CenterY + 4, NewP2.y + CenterX + 4, NewP2.x + CenterY + 4)
-        objDisplay.FillEllipse(gbrush, NewP2.y + CenterX, NewP2.x + CenterY, 8, 8)
+        objDisplay.DrawLine(blackPen, CInt(Temp.y + CenterX + 4), CInt(Temp.x + CenterY + 4), CInt(NewP2.y + CenterX + 4), CInt(NewP2.x + CenterY + 4))
+        objDisplay.FillEllipse(gbrush, CInt(NewP2.y + CenterX), CInt(NewP2.x + CenterY), 8, 8)
 
         NewP3 = RotateY(P3, CurrentAngle)
         P3 = NewP3
-        objDisplay.DrawLine(blackPen, Temp.y + CenterX + 4, Temp.x + CenterY + 4, NewP3.y + CenterX + 4, NewP3.x + CenterY + 4)
-        objDisplay.FillEllipse(gbrush, NewP3.y + CenterX, NewP3.x + CenterY, 8, 8)
+        objDisplay.DrawLine(blackPen, CInt(Temp.y + CenterX + 4), CInt(Temp.x + CenterY + 4), CInt(NewP3.y + CenterX + 4), CInt(NewP3.x + CenterY + 4))
+        objDisplay.FillEllipse(gbrush, CInt(NewP3.y + CenterX), CInt(NewP3.x + CenterY), 8, 8)
 
         NewP4 = RotateY(P4, CurrentAngle)
         P4 = NewP4
-        objDisplay.DrawLine(blackPen, Temp.y + CenterX + 4, Temp.x + CenterY + 4, NewP4.y + CenterX + 4, NewP4.x + CenterY + 4)
-        objDisplay.FillEllipse(gbrush, NewP4.y + CenterX, NewP4.x + CenterY, 8, 8)
+        objDisplay.DrawLine(blackPen, CInt(Temp.y + CenterX + 4), CInt(Temp.x + CenterY + 4), CInt(NewP4.y + CenterX + 4), CInt(NewP4.x + CenterY + 4))
+        objDisplay.FillEllipse(gbrush, CInt(NewP4.y + CenterX), CInt(NewP4.x + CenterY), 8, 8)
 
         NewP5 = RotateY(P5, CurrentAngle)
         P5 = NewP5
-        objDisplay.DrawLine(blackPen, Temp.y + CenterX + 4, Temp.x + CenterY + 4, NewP5.y + CenterX + 4, NewP5.x + CenterY + 4)
-        objDisplay.FillEllipse(gbrush, NewP5.y + CenterX, NewP5.x + CenterY, 8, 8)
+        objDisplay.DrawLine(blackPen, CInt(Temp.y + CenterX + 4), CInt(Temp.x + CenterY + 4), CInt(NewP5.y + CenterX + 4), CInt(NewP5.x + CenterY + 4))
+        objDisplay.FillEllipse(gbrush, CInt(NewP5.y + CenterX), CInt(NewP5.x + CenterY), 8, 8)
 
         objDisplay2.DrawImage(objDisplayBitmap, 0, 0)
 
@@ -279,27 +279,27 @@ Partial Public Class About
         NewP1 = RotateZ(P1, CurrentAngle) 'Rotate the center point
         Temp = NewP1
 
-        objDisplay.FillEllipse(blackBrush, NewP1.y + CenterX, NewP1.x + CenterY, 8, 8)
+        objDisplay.FillEllipse(blackBrush, CInt(NewP1.y + CenterX), CInt(NewP1.x + CenterY), 8, 8)
 
         NewP2 = RotateZ(P2, CurrentAngle)
         P2 = NewP2
-        objDisplay.DrawLine(blackPen, Temp.y + CenterX + 4, Temp.x + CenterY + 4, NewP2.y + CenterX + 4, NewP2.x + CenterY + 4)
-        objDisplay.FillEllipse(gbrush, NewP2.y + CenterX, NewP2.x + CenterY, 8, 8)
+        objDisplay.DrawLine(blackPen, CInt(Temp.y + CenterX + 4), CInt(Temp.x + CenterY + 4), CInt(NewP2.y + CenterX + 4), CInt(NewP2.x + CenterY + 4))
+        objDisplay.FillEllipse(gbrush, CInt(NewP2.y + CenterX), CInt(NewP2.x + CenterY), 8, 8)
 
         NewP3 = RotateZ(P3, CurrentAngle)
         P3 = NewP3
-        objDisplay.DrawLine(blackPen, Temp.y + CenterX + 4, Temp.x + CenterY + 4, NewP3.y + CenterX + 4, NewP3.x + CenterY + 4)
-        objDisplay.FillEllipse(gbrush, NewP3.y + CenterX, NewP3.x + CenterY, 8, 8)
+        objDisplay.DrawLine(blackPen, CInt(Temp.y + CenterX + 4), CInt(Temp.x + CenterY + 4), CInt(NewP3.y + CenterX + 4), CInt(NewP3.x + CenterY + 4))
+        objDisplay.FillEllipse(gbrush, CInt(NewP3.y + CenterX), CInt(NewP3.x + CenterY), 8, 8)
 
         NewP4 = RotateZ(P4, CurrentAngle)
         P4 = NewP4
-        objDisplay.DrawLine(blackPen, Temp.y + CenterX + 4, Temp.x + CenterY + 4, NewP4.y + CenterX + 4, NewP4.x + CenterY + 4)
-        objDisplay.FillEllipse(gbrush, NewP4.y + CenterX, NewP4.x + CenterY, 8, 8)
+        objDisplay.DrawLine(blackPen, CInt(Temp.y + CenterX + 4), CInt(Temp.x + CenterY + 4), CInt(NewP4.y + CenterX + 4), CInt(NewP4.x + CenterY + 4))
+        objDisplay.FillEllipse(gbrush, CInt(NewP4.y + CenterX), CInt(NewP4.x + CenterY), 8, 8)
 
         NewP5 = RotateZ(P5, CurrentAngle)
         P5 = NewP5
-        objDisplay.DrawLine(blackPen, Temp.y + CenterX + 4, Temp.x + CenterY + 4, NewP5.y + CenterX + 4, NewP5.x + CenterY + 4)
-        objDisplay.FillEllipse(gbrush, NewP5.y + CenterX, NewP5.x + CenterY, 8, 8)
+        objDisplay.DrawLine(blackPen, CInt(Temp.y + CenterX + 4), CInt(Temp.x + CenterY + 4), CInt(NewP5.y + CenterX + 4), CInt(NewP5.x + CenterY + 4))
+        objDisplay.FillEllipse(gbrush, CInt(NewP5.y + CenterX), CInt(NewP5.x + CenterY), 8, 8)
         objDisplay2.DrawImage(objDisplayBitmap, 0, 0)
 
         'Draw the changes to the image to the front canvas.
@@ -314,11 +314,11 @@ Partial Public Class About
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         ' With no stored short user name, the click does nothing and shows no message.
-        If RegistryModule.GetUserNameShort = "" Then
+        If RegistrationModule.CleanRegistryText = "" Then
             Exit Sub
         End If
         ' An already registered copy is never rewritten.
-        If RegistryModule.CoolBeans() Then
+        If RegistrationModule.StatusCode = 17 Then
             MsgBox("This software is already registered.", MsgBoxStyle.Information, "Already Registered")
             Exit Sub
         End If
@@ -329,15 +329,15 @@ Partial Public Class About
         Else
             ' The match is a plain string compare, so case and surrounding spaces must agree
             ' exactly.
-            If txtCool.Text = RegistryModule.GetUserValue Then
+            If txtCool.Text = RegistrationModule.ComputeRegistrationCode Then
                 ' The stored record is five comma-separated fields in this order: user value,
                 ' Check1, Check2, Check3, image path.
-                RegistryModule.WriteFileValue(RegistryModule.GetUserValue & "," & RegistryModule.Check1.ToString & "," & RegistryModule.Check2.ToString & "," & RegistryModule.Check3.ToString & "," & RegistryModule.strImagePath)
+                RegistrationModule.WriteLicenseFile(RegistrationModule.ComputeRegistrationCode & "," & RegistrationModule.ParsedValueOne.ToString & "," & RegistrationModule.ParsedValueTwo.ToString & "," & RegistrationModule.ParsedValueThree.ToString & "," & RegistrationModule.ParsedText)
                 ' Registered status is only read at load, so the user is told to restart before
                 ' the change shows.
                 MsgBox("Registration was successful!  Please click ok to terminate the application, and restart for changes to take effect.", MsgBoxStyle.Information, "Registration Success!")
                 Me.Close()
-                StarterModule.KillCrap()
+                StartupModule.DisposeForms()
                 Application.Exit()
             Else
                 MsgBox("The code entered is not valid.", MsgBoxStyle.Information, "Invalid Code")

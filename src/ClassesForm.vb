@@ -35,9 +35,9 @@ Public Class ClassesForm
         grafxx_attr.SetColorKey(White, White)
         ' Borrowed from the main form; the other chart screen draws into them too, so they are not
         ' disposed here.
-        bmp_output = StartupModule._mainForm.MainBitmap
-        abitmapbg = StartupModule._mainForm.BackgroundBitmap
-        abitmapcontrols = StartupModule._mainForm.ControlsBitmap
+        bmp_output = StartupModule._mainForm.objDisplayBitmap
+        abitmapbg = StartupModule._mainForm.objScreenBackBitmap
+        abitmapcontrols = StartupModule._mainForm.objStaticBackground
         abitmapmain = New Bitmap(GetExecutingAssembly.GetManifestResourceStream(GetExecutingAssembly.GetName().Name + ".z1_OrganicClasses.PNG"))
     End Function
     ''' <summary>

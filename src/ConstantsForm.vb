@@ -39,9 +39,9 @@ Public Class ConstantsForm
 
         ' These bitmaps belong to the main form and are drawn into, not copied. ReleaseResources
         ' leaves them undisposed.
-        BmpAct = StartupModule._mainForm.BmpAct
-        BmpBuff = StartupModule._mainForm.BmpBuff
-        BmpBack = StartupModule._mainForm.BmpBackground
+        BmpAct = StartupModule._mainForm.objDisplayBitmap
+        BmpBuff = StartupModule._mainForm.objScreenBackBitmap
+        BmpBack = StartupModule._mainForm.objStaticBackground
 
         ' The resource name is prefixed with the assembly name and must match the embedded file
         ' exactly.

@@ -22,7 +22,7 @@ Partial Public Class Main
 
     ''' <summary>
     ''' Embedded background resources chosen by the markers "Default1", "Default2" and "Default3"
-    ''' stored in strImagePath.
+    ''' stored in ParsedText.
     ''' </summary>
     Dim strBackground1 As String = "z_Back_Bubbles.PNG"
     Dim strBackground2 As String = "z_Back_Fern.jpg"
@@ -64,7 +64,7 @@ Partial Public Class Main
     End Sub
 
     ''' <summary>
-    ''' Loads the background named by strImagePath into the three working bitmaps, and the table
+    ''' Loads the background named by ParsedText into the three working bitmaps, and the table
     ''' sprite from resources. Must run before any draw.
     ''' </summary>
     Function GraphicsInit()
@@ -73,27 +73,27 @@ Partial Public Class Main
         ' Pure white pixels in the table sprite become transparent when drawn with atrImage, so
         ' the background shows through around the cells.
         atrImage.SetColorKey(Color.White, Color.White)
-        ' strImagePath holds either a file path from the image picker or one of the markers
+        ' ParsedText holds either a file path from the image picker or one of the markers
         ' "Default1" to "Default3". Three other cases all fall through to background 1: a path
         ' whose file no longer exists, an empty value, and any other text.
-        If strImagePath <> "" And File.Exists(strImagePath) = True Then
-            objDisplayBitmap = New Bitmap(strImagePath)
-            objScreenBackBitmap = New Bitmap(strImagePath)
-            objStaticBackground = New Bitmap(strImagePath)
+        If ParsedText <> "" And File.Exists(ParsedText) = True Then
+            objDisplayBitmap = New Bitmap(ParsedText)
+            objScreenBackBitmap = New Bitmap(ParsedText)
+            objStaticBackground = New Bitmap(ParsedText)
         Else
 
-            If strImagePath = "Default1" Or strImagePath = "Default2" Or strImagePath = "Default3" Then
-                If strImagePath = "Default1" Then
+            If ParsedText = "Default1" Or ParsedText = "Default2" Or ParsedText = "Default3" Then
+                If ParsedText = "Default1" Then
                     objDisplayBitmap = New Bitmap(asm.GetManifestResourceStream(asm.GetName.Name & "." & strBackground1))
                     objScreenBackBitmap = New Bitmap(asm.GetManifestResourceStream(asm.GetName.Name & "." & strBackground1))
                     objStaticBackground = New Bitmap(asm.GetManifestResourceStream(asm.GetName.Name & "." & strBackground1))
                 End If
-                If strImagePath = "Default2" Then
+                If ParsedText = "Default2" Then
                     objDisplayBitmap = New Bitmap(asm.GetManifestResourceStream(asm.GetName.Name & "." & strBackground2))
                     objScreenBackBitmap = New Bitmap(asm.GetManifestResourceStream(asm.GetName.Name & "." & strBackground2))
                     objStaticBackground = New Bitmap(asm.GetManifestResourceStream(asm.GetName.Name & "." & strBackground2))
                 End If
-                If strImagePath = "Default3" Then
+                If ParsedText = "Default3" Then
                     objDisplayBitmap = New Bitmap(asm.GetManifestResourceStream(asm.GetName.Name & "." & strBackground3))
                     objScreenBackBitmap = New Bitmap(asm.GetManifestResourceStream(asm.GetName.Name & "." & strBackground3))
                     objStaticBackground = New Bitmap(asm.GetManifestResourceStream(asm.GetName.Name & "." & strBackground3))
@@ -215,7 +215,7 @@ Partial Public Class Main
     ''' </summary>
     Private Sub Main_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         GraphicsDisposeAll()
-        KillCrap()
+        StartupModule.DisposeForms()
         Application.Exit()
     End Sub
 
@@ -228,22 +228,22 @@ Partial Public Class Main
 
         GraphicsInit()
 
-        If strImagePath = "Default1" Then
+        If ParsedText = "Default1" Then
             mnuDefault1.Checked = True
         End If
 
-        If strImagePath = "Default2" Then
+        If ParsedText = "Default2" Then
             mnuDefault2.Checked = True
         End If
 
-        If strImagePath = "Default3" Then
+        If ParsedText = "Default3" Then
             mnuDefault3.Checked = True
         End If
 
-        frmSplash.Close()
-        frmSplash.Dispose()
+        StartupModule._splashForm.Close()
+        StartupModule._splashForm.Dispose()
 
-        If CoolBeans = False Then
+        If RegistrationModule.StatusCode <> 17 Then
             ' Limited mode offers symbols and names only for elements 1 to 36, matching the cutoff
             ' in ClickMap.
             For b = 1 To 36
@@ -1223,7 +1223,7 @@ Partial Public Class Main
 
         ' In limited mode any cell above 36 is reported as 0, the same as a miss. Every caller of
         ' ClickMap therefore ignores taps and hover over the rest of the table.
-        If CoolBeans = False Then
+        If RegistrationModule.StatusCode <> 17 Then
             If ReturnVal > 36 Then
                 ReturnVal = 0
             End If
@@ -1233,95 +1233,95 @@ Partial Public Class Main
     End Function
 
     Private Sub mnuOrganicClasses_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuOrganicClasses.Click
-        Dim thisForm As New frmOrg1
+        Dim thisForm As New ClassesForm
         thisForm.Show()
         ' The main form is hidden, not closed, so the table keeps its state and graphics while the
         ' tool is open. Each click opens a new instance.
-        frmMain.Visible = False
+        StartupModule._mainForm.Visible = False
     End Sub
 
     Private Sub mnuOrganicGroups_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuOrganicGroups.Click
-        Dim thisForm As New frmOrg2
+        Dim thisForm As New MainForm2
         thisForm.Show()
-        frmMain.Visible = False
+        StartupModule._mainForm.Visible = False
     End Sub
 
     Private Sub mnuMolCalculator_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuMolCalculator.Click
-        Dim thisForm As New frmMolWtCalc
+        Dim thisForm As New MainForm5
         thisForm.Show()
-        frmMain.Visible = False
+        StartupModule._mainForm.Visible = False
     End Sub
 
     Private Sub mnuUnit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuUnit.Click
-        Dim thisForm As New frmUnits
+        Dim thisForm As New UnitConverterForm
         thisForm.Show()
-        frmMain.Visible = False
+        StartupModule._mainForm.Visible = False
     End Sub
 
     Private Sub mnuPhysConst_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuPhysConst.Click
-        Dim thisForm As New frmConstants
+        Dim thisForm As New ConstantsForm
         thisForm.Show()
-        frmMain.Visible = False
+        StartupModule._mainForm.Visible = False
     End Sub
 
     Private Sub mnuTrending_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuTrending.Click
-        Dim thisForm As New frmTrending
+        Dim thisForm As New TrendForm
         thisForm.Show()
-        frmMain.Visible = False
+        StartupModule._mainForm.Visible = False
     End Sub
 
     Private Sub mnuSolution_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSolution.Click
-        Dim thisForm As New frmSolution
+        Dim thisForm As New MainForm4
         thisForm.Show()
-        frmMain.Visible = False
+        StartupModule._mainForm.Visible = False
     End Sub
 
     Private Sub mnuMolMassConv_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuMolMassConv.Click
-        Dim thisForm As New frmMolToMass
+        Dim thisForm As New MainForm6
         thisForm.Show()
-        frmMain.Visible = False
+        StartupModule._mainForm.Visible = False
     End Sub
 
     Private Sub mnuCrystal_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuCrystal.Click
-        Dim thisForm As New frmCrystal
+        Dim thisForm As New MoleculeViewerForm
         thisForm.Show()
-        frmMain.Visible = False
+        StartupModule._mainForm.Visible = False
     End Sub
 
     Private Sub mnuMolAnalyse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuMolAnalyse.Click
-        Dim thisForm As New frmMolWtCalcFraction
+        Dim thisForm As New MainForm
         thisForm.Show()
-        frmMain.Visible = False
+        StartupModule._mainForm.Visible = False
     End Sub
 
     Private Sub mnuBackground_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuBackGround.Click
 
         OpenFileDialog1.Filter = "Image Files (*.bmp,*.jpg)|*.bmp,*.jpg"
-        OpenFileDialog1.InitialDirectory = GetCurrentPath()
+        OpenFileDialog1.InitialDirectory = GetAppDirectory()
         OpenFileDialog1.ShowDialog()
         ' Settings are written before the existence check, so a path that cannot be opened is
         ' still saved. On the next start GraphicsInit then falls back to background 1.
         If OpenFileDialog1.FileName <> "" Then
-            strImagePath = OpenFileDialog1.FileName
+            ParsedText = OpenFileDialog1.FileName
             ' The settings record is comma-separated: the first five characters of the current
-            ' settings string, then Check1, Check2, Check3, then the image path. ReadFileValue
+            ' settings string, then ParsedValueOne, ParsedValueTwo, ParsedValueThree, then the image path. ReadLicenseFile()
             ' must return at least five characters, or Substring throws.
-            WriteFileValue(ReadFileValue.Substring(0, 5) & "," & _
-                            Check1.ToString() & "," & _
-                            Check2.ToString() & "," & _
-                            Check3.ToString() & "," & _
-                            strImagePath)
+            WriteLicenseFile(ReadLicenseFile().Substring(0, 5) & "," & _
+                            ParsedValueOne.ToString() & "," & _
+                            ParsedValueTwo.ToString() & "," & _
+                            ParsedValueThree.ToString() & "," & _
+                            ParsedText)
 
             ' The old bitmaps are disposed only after the new file is confirmed to exist. A
             ' missing file therefore leaves the current background showing.
-            If strImagePath <> "" And File.Exists(strImagePath) = True Then
+            If ParsedText <> "" And File.Exists(ParsedText) = True Then
                 objDisplayBitmap.Dispose()
                 objScreenBackBitmap.Dispose()
                 objStaticBackground.Dispose()
 
-                objDisplayBitmap = New Bitmap(strImagePath)
-                objScreenBackBitmap = New Bitmap(strImagePath)
-                objStaticBackground = New Bitmap(strImagePath)
+                objDisplayBitmap = New Bitmap(ParsedText)
+                objScreenBackBitmap = New Bitmap(ParsedText)
+                objStaticBackground = New Bitmap(ParsedText)
                 picMain.Image = GraphicsDrawBackgroundAndSprite()
                 ' Choosing a custom file unchecks all three default entries.
                 mnuDefault1.Checked = False
@@ -1336,13 +1336,13 @@ Partial Public Class Main
         mnuDefault1.Checked = True
         mnuDefault2.Checked = False
         mnuDefault3.Checked = False
-        strImagePath = "Default1"
+        ParsedText = "Default1"
         ' Same record layout as in mnuBackground_Click, with the marker in place of a path.
-        WriteFileValue(ReadFileValue.Substring(0, 5) & "," & _
-                            Check1.ToString() & "," & _
-                            Check2.ToString() & "," & _
-                            Check3.ToString() & "," & _
-                            strImagePath)
+        WriteLicenseFile(ReadLicenseFile().Substring(0, 5) & "," & _
+                            ParsedValueOne.ToString() & "," & _
+                            ParsedValueTwo.ToString() & "," & _
+                            ParsedValueThree.ToString() & "," & _
+                            ParsedText)
 
         ' The old bitmaps are disposed before the replacements load, so all three are swapped
         ' together and picMain gets the new frame below.
@@ -1360,13 +1360,13 @@ Partial Public Class Main
         mnuDefault1.Checked = False
         mnuDefault2.Checked = True
         mnuDefault3.Checked = False
-        strImagePath = "Default2"
+        ParsedText = "Default2"
         ' Same record layout as in mnuBackground_Click, with the marker in place of a path.
-        WriteFileValue(ReadFileValue.Substring(0, 5) & "," & _
-                            Check1.ToString() & "," & _
-                            Check2.ToString() & "," & _
-                            Check3.ToString() & "," & _
-                            strImagePath)
+        WriteLicenseFile(ReadLicenseFile().Substring(0, 5) & "," & _
+                            ParsedValueOne.ToString() & "," & _
+                            ParsedValueTwo.ToString() & "," & _
+                            ParsedValueThree.ToString() & "," & _
+                            ParsedText)
 
 
         objDisplayBitmap.Dispose()
@@ -1384,13 +1384,13 @@ Partial Public Class Main
         mnuDefault1.Checked = False
         mnuDefault2.Checked = False
         mnuDefault3.Checked = True
-        strImagePath = "Default3"
+        ParsedText = "Default3"
         ' Same record layout as in mnuBackground_Click, with the marker in place of a path.
-        WriteFileValue(ReadFileValue.Substring(0, 5) & "," & _
-                            Check1.ToString() & "," & _
-                            Check2.ToString() & "," & _
-                            Check3.ToString() & "," & _
-                            strImagePath)
+        WriteLicenseFile(ReadLicenseFile().Substring(0, 5) & "," & _
+                            ParsedValueOne.ToString() & "," & _
+                            ParsedValueTwo.ToString() & "," & _
+                            ParsedValueThree.ToString() & "," & _
+                            ParsedText)
 
         objDisplayBitmap.Dispose()
         objScreenBackBitmap.Dispose()
@@ -1471,7 +1471,7 @@ Partial Public Class Main
     End Sub
 
     Private Sub mnuHelpHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuHelpHelp.Click
-        ShowIEhelp()
+        OpenHelpFile()
     End Sub
 
     Private Sub Main_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated

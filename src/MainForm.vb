@@ -57,10 +57,10 @@ Public Class MainForm
         ' White pixels in the overlays are drawn transparent.
         colorKeyAttributes.SetColorKey(Drawing.Color.White, Drawing.Color.White)
 
-        displayBitmap = StartupModule.ButtonImages.DisplayBitmap
+        displayBitmap = StartupModule._mainForm.objDisplayBitmap
 
-        bufferBitmap = StartupModule.ButtonImages.BufferBitmap
-        backgroundBitmap = StartupModule.ButtonImages.BackgroundBitmap
+        bufferBitmap = StartupModule._mainForm.objScreenBackBitmap
+        backgroundBitmap = StartupModule._mainForm.objStaticBackground
 
         fractionBitmap = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name + ".z9_CalcFraction.PNG"))
         calcPressBitmap = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name + ".z3_Calc_Press.PNG"))
@@ -238,7 +238,7 @@ Public Class MainForm
                 ' two-letter symbol matches "CO" ignoring case, it wins over C followed by O.
                 For elementIndex = 1 To 109
                     'For extended table support, need to be 109
-                    If Len(Symbols(elementIndex)) = 2 And UCase(Mid(segment, position, 2)) = UCase(Symbols(elementIndex)) Then
+                    If Len(AtomicSymbol(elementIndex)) = 2 And UCase(Mid(segment, position, 2)) = UCase(AtomicSymbol(elementIndex)) Then
 
                         digits = ""
 
@@ -258,30 +258,30 @@ Public Class MainForm
 
                         ' The mass includes the bracket multiplier. For "(OH)2" each O and H adds
                         ' twice its mass.
-                        totalMass += CType(AtomicMasses(elementIndex), Double) * atomCount * multiplier 'Multiply by Brackets
+                        totalMass += CType(AtomicMass(elementIndex), Double) * atomCount * multiplier 'Multiply by Brackets
 
                         If atomCount = 1 Then
                             ' segmentText echoes the typed count without the multiplier. The
                             ' multiplier is shown once around the whole segment below.
-                            segmentText += Symbols(elementIndex)
+                            segmentText += AtomicSymbol(elementIndex)
                         Else
-                            segmentText += Symbols(elementIndex) & CInt(atomCount)
+                            segmentText += AtomicSymbol(elementIndex) & CInt(atomCount)
                         End If
 
 
                         'Gotta send the brackets over here too :(
-                        AddElement(Symbols(elementIndex), (atomCount * multiplier), CType(AtomicMasses(elementIndex), Double))
+                        AddElement(AtomicSymbol(elementIndex), (atomCount * multiplier), CType(AtomicMass(elementIndex), Double))
 
                         found = True
 
                         ' Finds how many decimals the stored mass string has. With "." as
                         ' separator, "22.990" gives InStr 3 and length 6, so 3 decimals.
                         ' minDecimals keeps the smallest seen.
-                        decimals = InStr(1, AtomicMasses(elementIndex), separator, CompareMethod.Text)
+                        decimals = InStr(1, AtomicMass(elementIndex), separator, CompareMethod.Text)
 
                         If decimals > 0 Then
 
-                            decimals = Len(AtomicMasses(elementIndex)) - decimals
+                            decimals = Len(AtomicMass(elementIndex)) - decimals
 
                             If decimals < minDecimals Then
                                 minDecimals = decimals
@@ -303,7 +303,7 @@ Public Class MainForm
 
                     For elementIndex = 1 To 109
                         'For extended table support, need to be 109
-                        If Len(Symbols(elementIndex)) = 1 And UCase(Mid(segment, position, 1)) = UCase(Symbols(elementIndex)) Then
+                        If Len(AtomicSymbol(elementIndex)) = 1 And UCase(Mid(segment, position, 1)) = UCase(AtomicSymbol(elementIndex)) Then
 
                             digits = ""
 
@@ -321,25 +321,25 @@ Public Class MainForm
 
                             atomCount = CInt(digits)
 
-                            totalMass += CType(AtomicMasses(elementIndex), Double) * atomCount * multiplier 'Multiply by Brackets
+                            totalMass += CType(AtomicMass(elementIndex), Double) * atomCount * multiplier 'Multiply by Brackets
 
                             If atomCount = 1 Then
-                                segmentText += Symbols(elementIndex)
+                                segmentText += AtomicSymbol(elementIndex)
                             Else
-                                segmentText += Symbols(elementIndex) & CInt(atomCount)
+                                segmentText += AtomicSymbol(elementIndex) & CInt(atomCount)
                             End If
 
 
                             'Gotta send the brackets over here too :(
-                            AddElement(Symbols(elementIndex), (atomCount * multiplier), CType(AtomicMasses(elementIndex), Double))
+                            AddElement(AtomicSymbol(elementIndex), (atomCount * multiplier), CType(AtomicMass(elementIndex), Double))
 
                             found = True
 
-                            decimals = InStr(1, AtomicMasses(elementIndex), separator, CompareMethod.Text)
+                            decimals = InStr(1, AtomicMass(elementIndex), separator, CompareMethod.Text)
 
                             If decimals > 0 Then
 
-                                decimals = Len(AtomicMasses(elementIndex)) - decimals
+                                decimals = Len(AtomicMass(elementIndex)) - decimals
 
                                 If decimals < minDecimals Then
                                     minDecimals = decimals
@@ -379,7 +379,7 @@ Public Class MainForm
 
                 For elementIndex = 1 To 109
                     'For extended table support, need to be 109
-                    If Len(Symbols(elementIndex)) = 2 And Mid(segment, position, 2) = Symbols(elementIndex) Then
+                    If Len(AtomicSymbol(elementIndex)) = 2 And Mid(segment, position, 2) = AtomicSymbol(elementIndex) Then
 
                         digits = ""
 
@@ -397,25 +397,25 @@ Public Class MainForm
 
                         atomCount = CInt(digits)
 
-                        totalMass += CType(AtomicMasses(elementIndex), Double) * atomCount * multiplier 'Multiply by Brackets
+                        totalMass += CType(AtomicMass(elementIndex), Double) * atomCount * multiplier 'Multiply by Brackets
 
                         If atomCount = 1 Then
-                            segmentText += Symbols(elementIndex)
+                            segmentText += AtomicSymbol(elementIndex)
                         Else
-                            segmentText += Symbols(elementIndex) & CInt(atomCount)
+                            segmentText += AtomicSymbol(elementIndex) & CInt(atomCount)
                         End If
 
 
                         'Gotta send the brackets over here too :(
-                        AddElement(Symbols(elementIndex), (atomCount * multiplier), CType(AtomicMasses(elementIndex), Double))
+                        AddElement(AtomicSymbol(elementIndex), (atomCount * multiplier), CType(AtomicMass(elementIndex), Double))
 
                         found = True
 
-                        decimals = InStr(1, AtomicMasses(elementIndex), separator, CompareMethod.Text)
+                        decimals = InStr(1, AtomicMass(elementIndex), separator, CompareMethod.Text)
 
                         If decimals > 0 Then
 
-                            decimals = Len(AtomicMasses(elementIndex)) - decimals
+                            decimals = Len(AtomicMass(elementIndex)) - decimals
 
                             If decimals < minDecimals Then
                                 minDecimals = decimals
@@ -435,7 +435,7 @@ Public Class MainForm
 
                     For elementIndex = 1 To 109
                         'For extended table support, need to be 109
-                        If Len(Symbols(elementIndex)) = 1 And Mid(segment, position, 1) = Symbols(elementIndex) Then
+                        If Len(AtomicSymbol(elementIndex)) = 1 And Mid(segment, position, 1) = AtomicSymbol(elementIndex) Then
 
                             digits = ""
 
@@ -453,24 +453,24 @@ Public Class MainForm
 
                             atomCount = CInt(digits)
 
-                            totalMass += CType(AtomicMasses(elementIndex), Double) * atomCount * multiplier 'Multiply by Brackets
+                            totalMass += CType(AtomicMass(elementIndex), Double) * atomCount * multiplier 'Multiply by Brackets
 
                             If atomCount = 1 Then
-                                segmentText += Symbols(elementIndex)
+                                segmentText += AtomicSymbol(elementIndex)
                             Else
-                                segmentText += Symbols(elementIndex) & CInt(atomCount)
+                                segmentText += AtomicSymbol(elementIndex) & CInt(atomCount)
                             End If
 
                             'Gotta send the brackets over here too :(
-                            AddElement(Symbols(elementIndex), (atomCount * multiplier), CType(AtomicMasses(elementIndex), Double))
+                            AddElement(AtomicSymbol(elementIndex), (atomCount * multiplier), CType(AtomicMass(elementIndex), Double))
 
                             found = True
 
-                            decimals = InStr(1, AtomicMasses(elementIndex), separator, CompareMethod.Text)
+                            decimals = InStr(1, AtomicMass(elementIndex), separator, CompareMethod.Text)
 
                             If decimals > 0 Then
 
-                                decimals = Len(AtomicMasses(elementIndex)) - decimals
+                                decimals = Len(AtomicMass(elementIndex)) - decimals
 
                                 If decimals < minDecimals Then
                                     minDecimals = decimals

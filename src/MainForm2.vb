@@ -34,9 +34,9 @@ Public Class MainForm2
         grafxx_attr.SetColorKey(White, White)
         ' These three bitmaps come from the main form and are shared with the classes screen; only
         ' abitmapmain belongs to this form.
-        bmp_output = StartupModule._mainForm.MainBitmap
-        abitmapbg = StartupModule._mainForm.BackgroundBitmap
-        abitmapcontrols = StartupModule._mainForm.ControlsBitmap
+        bmp_output = StartupModule._mainForm.objDisplayBitmap
+        abitmapbg = StartupModule._mainForm.objScreenBackBitmap
+        abitmapcontrols = StartupModule._mainForm.objStaticBackground
         abitmapmain = New Bitmap(GetExecutingAssembly.GetManifestResourceStream(GetExecutingAssembly.GetName().Name + ".z2_OrganicFunctionalGroups.PNG"))
     End Function
     ''' <summary>

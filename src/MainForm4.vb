@@ -47,9 +47,9 @@ Partial Public Class MainForm4
         ' White pixels in the overlay images are drawn transparent.
         _imageAttributes.SetColorKey(Color.White, Color.White)
         ' Get the shared drawing images
-        _displayImage = StartupModule.ButtonImages.DisplayImage
-        _workImage = StartupModule.ButtonImages.WorkImage
-        _blankImage = StartupModule.ButtonImages.BlankImage
+        _displayImage = StartupModule._mainForm.objDisplayBitmap
+        _workImage = StartupModule._mainForm.objScreenBackBitmap
+        _blankImage = StartupModule._mainForm.objStaticBackground
         ' Extract preloaded background image from executable.
         _backImage = New Bitmap(Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(Reflection.Assembly.GetExecutingAssembly.GetName.Name & ".z5_SolutionBack.PNG"))
         _clearPressedImage = New Bitmap(Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(Reflection.Assembly.GetExecutingAssembly.GetName.Name & ".z5_Solution_Clear_Press.PNG"))
@@ -562,7 +562,7 @@ Partial Public Class MainForm4
                 'Scan the PT data for what element we are currently working with
                 For li_f = 1 To 109
                     'Is the current element in the formula string valid?
-                    If Len(ElementData.Symbols(li_f)) = 2 And UCase(Mid(p_CurrFormula, li_e, 2)) = UCase(ElementData.Symbols(li_f)) Then
+                    If Len(ElementData.AtomicSymbol(li_f)) = 2 And UCase(Mid(p_CurrFormula, li_e, 2)) = UCase(ElementData.AtomicSymbol(li_f)) Then
 
                         lv_curr_z = ""
 
@@ -583,25 +583,25 @@ Partial Public Class MainForm4
                         li_count = lv_curr_z
 
                         ' calculate current molecular mass
-                        _massSum = _massSum + CDbl(ElementData.AtomicWeights(li_f)) * li_count * p_Mult
+                        _massSum = _massSum + CDbl(ElementData.AtomicMass(li_f)) * li_count * p_Mult
 
                         ' display current formula sequence
                         If li_count = 1 Then
-                            cur = cur & ElementData.Symbols(li_f)
+                            cur = cur & ElementData.AtomicSymbol(li_f)
                         Else
-                            cur = cur & ElementData.Symbols(li_f) & li_count
+                            cur = cur & ElementData.AtomicSymbol(li_f) & li_count
                         End If
 
                         ' set boolean variable to true
                         lb_found = True
 
                         ' check for significant digits value
-                        li_sep_pos = InStr(1, ElementData.AtomicWeights(li_f), ls_sep, CompareMethod.Text)
+                        li_sep_pos = InStr(1, ElementData.AtomicMass(li_f), ls_sep, CompareMethod.Text)
                         ' if the value is greater than 0 then continue
                         If li_sep_pos > 0 Then
 
                             'Number of digits after the decimal place
-                            li_digits = Len(ElementData.AtomicWeights(li_f)) - li_sep_pos
+                            li_digits = Len(ElementData.AtomicMass(li_f)) - li_sep_pos
 
                             ' if number of digits is less than the current value then assign
                             If li_digits < _significantDigits Then
@@ -628,7 +628,7 @@ Partial Public Class MainForm4
                     ' scan the periodic table for one character elements only
                     For li_f = 1 To 109
 
-                        If Len(ElementData.Symbols(li_f)) = 1 And UCase(Mid(p_CurrFormula, li_e, 1)) = UCase(ElementData.Symbols(li_f)) Then
+                        If Len(ElementData.AtomicSymbol(li_f)) = 1 And UCase(Mid(p_CurrFormula, li_e, 1)) = UCase(ElementData.AtomicSymbol(li_f)) Then
 
                             lv_curr_z = ""
                             For li_pos_curr = ((li_e + 1)) To lv_len
@@ -643,21 +643,21 @@ Partial Public Class MainForm4
                             If lv_curr_z = "" Then lv_curr_z = "1"
                             li_count = lv_curr_z
 
-                            _massSum = _massSum + CDbl(ElementData.AtomicWeights(li_f)) * li_count * p_Mult
+                            _massSum = _massSum + CDbl(ElementData.AtomicMass(li_f)) * li_count * p_Mult
 
                             If li_count = 1 Then
-                                cur = cur & ElementData.Symbols(li_f)
+                                cur = cur & ElementData.AtomicSymbol(li_f)
                             Else
-                                cur = cur & ElementData.Symbols(li_f) & li_count
+                                cur = cur & ElementData.AtomicSymbol(li_f) & li_count
                             End If
 
                             lb_found = True
 
                             'where is the decimal separator? (doesn't exist = 0)
-                            li_sep_pos = InStr(1, ElementData.AtomicWeights(li_f), ls_sep, CompareMethod.Text)
+                            li_sep_pos = InStr(1, ElementData.AtomicMass(li_f), ls_sep, CompareMethod.Text)
                             If li_sep_pos > 0 Then
                                 'Number of digits after the decimal place
-                                li_digits = Len(ElementData.AtomicWeights(li_f)) - li_sep_pos
+                                li_digits = Len(ElementData.AtomicMass(li_f)) - li_sep_pos
                                 If li_digits < _significantDigits Then
                                     _significantDigits = li_digits
                                 End If
@@ -692,7 +692,7 @@ Partial Public Class MainForm4
 
                     ' Here the pair must match the stored symbol exactly, so the capital letters
                     ' decide where each symbol starts.
-                    If Len(ElementData.Symbols(li_f)) = 2 And Mid(p_CurrFormula, li_e, 2) = ElementData.Symbols(li_f) Then
+                    If Len(ElementData.AtomicSymbol(li_f)) = 2 And Mid(p_CurrFormula, li_e, 2) = ElementData.AtomicSymbol(li_f) Then
 
                         lv_curr_z = ""
 
@@ -711,26 +711,26 @@ Partial Public Class MainForm4
                         li_count = lv_curr_z
 
                         ' calculate current molecular mass
-                        _massSum = _massSum + CDbl(ElementData.AtomicWeights(li_f)) * li_count * p_Mult
+                        _massSum = _massSum + CDbl(ElementData.AtomicMass(li_f)) * li_count * p_Mult
 
 
                         ' display current formula sequence
                         If li_count = 1 Then
-                            cur = cur & ElementData.Symbols(li_f)
+                            cur = cur & ElementData.AtomicSymbol(li_f)
                         Else
-                            cur = cur & ElementData.Symbols(li_f) & li_count
+                            cur = cur & ElementData.AtomicSymbol(li_f) & li_count
                         End If
 
                         ' set boolean variable to true
                         lb_found = True
 
                         ' check for significant digits value
-                        li_sep_pos = InStr(1, ElementData.AtomicWeights(li_f), ls_sep, CompareMethod.Text)
+                        li_sep_pos = InStr(1, ElementData.AtomicMass(li_f), ls_sep, CompareMethod.Text)
                         ' if the value is greater than 0 then continue
                         If li_sep_pos > 0 Then
 
                             'Number of digits after the decimal place
-                            li_digits = Len(ElementData.AtomicWeights(li_f)) - li_sep_pos
+                            li_digits = Len(ElementData.AtomicMass(li_f)) - li_sep_pos
 
                             ' if number of digits is less than the current value then assign
                             If li_digits < _significantDigits Then
@@ -749,7 +749,7 @@ Partial Public Class MainForm4
                 ' if this element is not valid then check if it is one character long
                 If Not lb_found Then
                     For li_f = 1 To 109
-                        If Len(ElementData.Symbols(li_f)) = 1 And Mid(p_CurrFormula, li_e, 1) = ElementData.Symbols(li_f) Then
+                        If Len(ElementData.AtomicSymbol(li_f)) = 1 And Mid(p_CurrFormula, li_e, 1) = ElementData.AtomicSymbol(li_f) Then
 
                             lv_curr_z = ""
                             For li_pos_curr = ((li_e + 1)) To lv_len
@@ -762,22 +762,22 @@ Partial Public Class MainForm4
 
                             If lv_curr_z = "" Then lv_curr_z = "1"
                             li_count = lv_curr_z
-                            _massSum = _massSum + CDbl(ElementData.AtomicWeights(li_f)) * li_count * p_Mult
+                            _massSum = _massSum + CDbl(ElementData.AtomicMass(li_f)) * li_count * p_Mult
 
 
                             If li_count = 1 Then
-                                cur = cur & ElementData.Symbols(li_f)
+                                cur = cur & ElementData.AtomicSymbol(li_f)
                             Else
-                                cur = cur & ElementData.Symbols(li_f) & li_count
+                                cur = cur & ElementData.AtomicSymbol(li_f) & li_count
                             End If
 
                             lb_found = True
 
                             'where is the decimal separator? (doesn't exist = 0)
-                            li_sep_pos = InStr(1, ElementData.AtomicWeights(li_f), ls_sep, CompareMethod.Text)
+                            li_sep_pos = InStr(1, ElementData.AtomicMass(li_f), ls_sep, CompareMethod.Text)
                             If li_sep_pos > 0 Then
                                 'Number of digits after the decimal place
-                                li_digits = Len(ElementData.AtomicWeights(li_f)) - li_sep_pos
+                                li_digits = Len(ElementData.AtomicMass(li_f)) - li_sep_pos
                                 If li_digits < _significantDigits Then
                                     _significantDigits = li_digits
                                 End If
@@ -795,7 +795,7 @@ Partial Public Class MainForm4
 
         End If
 
-        ' cur holds only matched symbols, in the casing of ElementData.Symbols, with counts of 1
+        ' cur holds only matched symbols, in the casing of ElementData.AtomicSymbol, with counts of 1
         ' left out; characters that matched nothing do not appear. A multiplier above 1 wraps the
         ' segment, so "OH" with multiplier 2 is shown as "(OH)2".
         If p_Mult > 1 Then

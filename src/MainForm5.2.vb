@@ -41,9 +41,9 @@ Partial Public Class MainForm5
 
         ' These three bitmaps belong to StartupModule.ButtonImages. ReleaseImages leaves them
         ' alone and disposes only the three loaded below.
-        aBmpTarget = StartupModule.ButtonImages.ba
-        aBmpDoubleBuffer = StartupModule.ButtonImages.bb
-        aSource1 = StartupModule.ButtonImages.bc
+        aBmpTarget = StartupModule._mainForm.objDisplayBitmap
+        aBmpDoubleBuffer = StartupModule._mainForm.objScreenBackBitmap
+        aSource1 = StartupModule._mainForm.objStaticBackground
 
         ' Embedded resource names are the assembly name plus the file name, so renaming either one
         ' breaks these loads.
@@ -274,7 +274,7 @@ Partial Public Class MainForm5
                 ' rather than as two one-letter symbols.
                 For tofrom = 1 To 109
                     'Start scanning for 2 character atomic symbols
-                    If Len(ElementData.lq(tofrom)) = 2 And UCase(Mid(estr, comissipos, 2)) = UCase(ElementData.lq(tofrom)) Then
+                    If Len(ElementData.AtomicSymbol(tofrom)) = 2 And UCase(Mid(estr, comissipos, 2)) = UCase(ElementData.AtomicSymbol(tofrom)) Then
                         'Now scan for a number just after the found atomic symbol
                         tempv = ""
                         For abstdpos = comissipos + 2 To theelength
@@ -292,24 +292,24 @@ Partial Public Class MainForm5
                         elementpos = CInt(tempv)
 
                         'Count the exponent times of this element from start
-                        totalMass = totalMass + (CDbl(ElementData.bd1079611730f613(tofrom)) * elementpos * qty)
+                        totalMass = totalMass + (CDbl(ElementData.AtomicMass(tofrom)) * elementpos * qty)
 
                         ' A count of 1 is never written out, so H1 normalises to H.
                         If elementpos = 1 Then
                             'update entire input combined formula string
-                            segformula = segformula & ElementData.lq(tofrom)
+                            segformula = segformula & ElementData.AtomicSymbol(tofrom)
                         Else
                             'update entire input combined formula string
-                            segformula = segformula & ElementData.lq(tofrom) & elementpos
+                            segformula = segformula & ElementData.AtomicSymbol(tofrom) & elementpos
                         End If
 
                         'take note of one species found
                         recognized = True
 
                         'update maximum allowable significant digits
-                        izo3 = InStr(1, ElementData.bd1079611730f613(tofrom), delimpos, CompareMethod.Text)
+                        izo3 = InStr(1, ElementData.AtomicMass(tofrom), delimpos, CompareMethod.Text)
                         If izo3 > 0 Then
-                            izo1 = Len(ElementData.bd1079611730f613(tofrom)) - izo3
+                            izo1 = Len(ElementData.AtomicMass(tofrom)) - izo3
                             If izo1 < reallygropress Then
                                 reallygropress = izo1
                             End If
@@ -331,7 +331,7 @@ Partial Public Class MainForm5
                     'Scan only one letter in the bigger elements list
                     For tofrom = 1 To 109
                         ' This is tried only when no two-letter symbol matched at this position.
-                        If Len(ElementData.lq(tofrom)) = 1 And UCase(Mid(estr, comissipos, 1)) = UCase(ElementData.lq(tofrom)) Then
+                        If Len(ElementData.AtomicSymbol(tofrom)) = 1 And UCase(Mid(estr, comissipos, 1)) = UCase(ElementData.AtomicSymbol(tofrom)) Then
                             'Now scan for a number just after the found  element
                             tempv = ""
                             For abstdpos = comissipos + 1 To theelength
@@ -348,22 +348,22 @@ Partial Public Class MainForm5
                             elementpos = CInt(tempv)
 
                             'Count the exponent times of this element from start
-                            totalMass = totalMass + (CDbl(ElementData.bd1079611730f613(tofrom)) * elementpos * qty)
+                            totalMass = totalMass + (CDbl(ElementData.AtomicMass(tofrom)) * elementpos * qty)
 
                             If elementpos = 1 Then
                                 'update entire input combined formula string
-                                segformula = segformula & ElementData.lq(tofrom)
+                                segformula = segformula & ElementData.AtomicSymbol(tofrom)
                             Else
                                 'update entire input combined formula string
-                                segformula = segformula & ElementData.lq(tofrom) & elementpos
+                                segformula = segformula & ElementData.AtomicSymbol(tofrom) & elementpos
                             End If
 
                             recognized = True
 
                             'update maximum allowable significant digits
-                            izo3 = InStr(1, ElementData.bd1079611730f613(tofrom), delimpos, CompareMethod.Text)
+                            izo3 = InStr(1, ElementData.AtomicMass(tofrom), delimpos, CompareMethod.Text)
                             If izo3 > 0 Then
-                                izo1 = Len(ElementData.bd1079611730f613(tofrom)) - izo3
+                                izo1 = Len(ElementData.AtomicMass(tofrom)) - izo3
                                 If izo1 < reallygropress Then
                                     reallygropress = izo1
                                 End If
@@ -394,7 +394,7 @@ Partial Public Class MainForm5
                 ' stored symbol are never recognised.
                 For tofrom = 1 To 109
                     'Start scanning for 2 character atomic symbols
-                    If Len(ElementData.lq(tofrom)) = 2 And Mid(estr, comissipos, 2) = ElementData.lq(tofrom) Then
+                    If Len(ElementData.AtomicSymbol(tofrom)) = 2 And Mid(estr, comissipos, 2) = ElementData.AtomicSymbol(tofrom) Then
                         'Now scan for a number just after the found atomic symbol
                         tempv = ""
                         For abstdpos = comissipos + 2 To theelength
@@ -410,23 +410,23 @@ Partial Public Class MainForm5
                         elementpos = CInt(tempv)
 
                         'Count the exponent times of this element from start
-                        totalMass = totalMass + (CDbl(ElementData.bd1079611730f613(tofrom)) * elementpos * qty)
+                        totalMass = totalMass + (CDbl(ElementData.AtomicMass(tofrom)) * elementpos * qty)
 
                         If elementpos = 1 Then
                             'update entire input combined formula string
-                            segformula = segformula & ElementData.lq(tofrom)
+                            segformula = segformula & ElementData.AtomicSymbol(tofrom)
                         Else
                             'update entire input combined formula string
-                            segformula = segformula & ElementData.lq(tofrom) & elementpos
+                            segformula = segformula & ElementData.AtomicSymbol(tofrom) & elementpos
                         End If
 
                         'take note of one species found
                         recognized = True
 
                         'update maximum allowable significant digits
-                        izo3 = InStr(1, ElementData.bd1079611730f613(tofrom), delimpos, CompareMethod.Text)
+                        izo3 = InStr(1, ElementData.AtomicMass(tofrom), delimpos, CompareMethod.Text)
                         If izo3 > 0 Then
-                            izo1 = Len(ElementData.bd1079611730f613(tofrom)) - izo3
+                            izo1 = Len(ElementData.AtomicMass(tofrom)) - izo3
                             If izo1 < reallygropress Then
                                 reallygropress = izo1
                             End If
@@ -447,7 +447,7 @@ Partial Public Class MainForm5
                     'Then recognize the small element which is either one character or a two letter element missing
                     'Scan only one letter in the bigger elements list
                     For tofrom = 1 To 109
-                        If Len(ElementData.lq(tofrom)) = 1 And Mid(estr, comissipos, 1) = ElementData.lq(tofrom) Then
+                        If Len(ElementData.AtomicSymbol(tofrom)) = 1 And Mid(estr, comissipos, 1) = ElementData.AtomicSymbol(tofrom) Then
                             'Now scan for a number just after the found  element
                             tempv = ""
                             For abstdpos = comissipos + 1 To theelength
@@ -463,23 +463,23 @@ Partial Public Class MainForm5
                             elementpos = CInt(tempv)
 
                             'Count the exponent times of this element from start
-                            totalMass = totalMass + (CDbl(ElementData.bd1079611730f613(tofrom)) * elementpos * qty)
+                            totalMass = totalMass + (CDbl(ElementData.AtomicMass(tofrom)) * elementpos * qty)
 
                             If elementpos = 1 Then
                                 'update entire input combined formula string
-                                segformula = segformula & ElementData.lq(tofrom)
+                                segformula = segformula & ElementData.AtomicSymbol(tofrom)
                             Else
                                 'update entire input combined formula string
-                                segformula = segformula & ElementData.lq(tofrom) & elementpos
+                                segformula = segformula & ElementData.AtomicSymbol(tofrom) & elementpos
                             End If
 
 
                             recognized = True
 
                             'update maximum allowable significant digits
-                            izo3 = InStr(1, ElementData.bd1079611730f613(tofrom), delimpos, CompareMethod.Text)
+                            izo3 = InStr(1, ElementData.AtomicMass(tofrom), delimpos, CompareMethod.Text)
                             If izo3 > 0 Then
-                                izo1 = Len(ElementData.bd1079611730f613(tofrom)) - izo3
+                                izo1 = Len(ElementData.AtomicMass(tofrom)) - izo3
                                 If izo1 < reallygropress Then
                                     reallygropress = izo1
                                 End If

@@ -31,9 +31,9 @@ Partial Public Class MainForm6
         ' White pixels become transparent in every overlay drawn with these attributes, so each
         ' button image only covers its own shape.
         myImageAttributes.SetColorKey(Color.White, Color.White)
-        blank = StartupModule.ButtonImages.ba
-        no_blank = StartupModule.ButtonImages.bb
-        black_blank = StartupModule.ButtonImages.bc
+        blank = StartupModule._mainForm.objDisplayBitmap
+        no_blank = StartupModule._mainForm.objScreenBackBitmap
+        black_blank = StartupModule._mainForm.objStaticBackground
         text_clear_pressed = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name & ".z5_Solution_Clear_Press.PNG"))
         state_calculate_pressed = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name & ".z5_Solution_Calc_Press.PNG"))
         black_no_blank = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name & ".z6_MolMassBack.PNG"))

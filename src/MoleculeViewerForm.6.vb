@@ -413,7 +413,7 @@ Partial Public Class MoleculeViewerForm
     ''' <summary>
     ''' This handler stops rotation and clears the selection, then opens the help file.
     ''' </summary>
-    Private Sub OnClearClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles re.Click
+    Private Sub OnClearClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles HelpMenuItem.Click
         ' Every handler here starts the same way: stop auto-rotation and release the pushed
         ' toolbar button before the view changes. This keeps the timer and the button state in
         ' step.
@@ -425,7 +425,7 @@ Partial Public Class MoleculeViewerForm
     ''' <summary>
     ''' This handler stops rotation and clears the selection, then shows the about box modally.
     ''' </summary>
-    Private Sub OnHelpClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles f2dff18ebe593df9.Click
+    Private Sub OnHelpClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles AboutMenuItem.Click
         If Me.RotateTimer.Enabled = True Then Me.RotateTimer.Enabled = False
         If Me.ToolBarButtonFive.Pushed = True Then Me.ToolBarButtonFive.Pushed = False
         ClearSelection()
@@ -441,7 +441,7 @@ Partial Public Class MoleculeViewerForm
     ''' Loads a molecule from a user-chosen file, then resets the view the same way the built-in
     ''' molecule handlers do.
     ''' </summary>
-    Private Sub OnOpenFileClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles adc822c3b0c66bdb.Click
+    Private Sub OnOpenFileClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles OpenMenuItem.Click
         If Me.RotateTimer.Enabled = True Then Me.RotateTimer.Enabled = False
         If Me.ToolBarButtonFive.Pushed = True Then Me.ToolBarButtonFive.Pushed = False
         If Me.ToolBarButtonSix.Pushed = True Then Me.ToolBarButtonFive.Pushed = False
@@ -484,7 +484,7 @@ Partial Public Class MoleculeViewerForm
     ''' The lattice handlers share one order: stop rotation, set the mode, reset the slider and
     ''' scale, build the lattice, then render.
     ''' </summary>
-    Private Sub OnFccClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles rj.Click
+    Private Sub OnFccClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles FccMenuItem.Click
         If Me.RotateTimer.Enabled = True Then Me.RotateTimer.Enabled = False
         If Me.ToolBarButtonFive.Pushed = True Then Me.ToolBarButtonFive.Pushed = False
         ClearSelection()
@@ -499,7 +499,7 @@ Partial Public Class MoleculeViewerForm
         BuildLattice("FCC")
         MainPicture.Image = RenderMolecule()
     End Sub
-    Private Sub OnBccClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles rk.Click
+    Private Sub OnBccClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles BccMenuItem.Click
         If Me.RotateTimer.Enabled = True Then Me.RotateTimer.Enabled = False
         If Me.ToolBarButtonFive.Pushed = True Then Me.ToolBarButtonFive.Pushed = False
         ClearSelection()
@@ -510,7 +510,7 @@ Partial Public Class MoleculeViewerForm
         BuildLattice("BCC")
         MainPicture.Image = RenderMolecule()
     End Sub
-    Private Sub OnHcpClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles c078d5330bf93d1a.Click
+    Private Sub OnHcpClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles HcpMenuItem.Click
         If Me.RotateTimer.Enabled = True Then Me.RotateTimer.Enabled = False
         If Me.ToolBarButtonFive.Pushed = True Then Me.ToolBarButtonFive.Pushed = False
         ClearSelection()
@@ -521,7 +521,7 @@ Partial Public Class MoleculeViewerForm
         BuildLattice("HCP")
         MainPicture.Image = RenderMolecule()
     End Sub
-    Private Sub OnScClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles ad95c175bf83ddda.Click
+    Private Sub OnScClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles ScMenuItem.Click
         If Me.RotateTimer.Enabled = True Then Me.RotateTimer.Enabled = False
         If Me.ToolBarButtonFive.Pushed = True Then Me.ToolBarButtonFive.Pushed = False
         ClearSelection()
@@ -537,7 +537,7 @@ Partial Public Class MoleculeViewerForm
     ''' fit to view, reset the slider, then render. The names passed match the keys tested in
     ''' LoadMoleculeAtoms.
     ''' </summary>
-    Private Sub OnMethaneClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles rn.Click
+    Private Sub OnMethaneClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles MethaneMenuItem.Click
         If Me.RotateTimer.Enabled = True Then Me.RotateTimer.Enabled = False
         If Me.ToolBarButtonFive.Pushed = True Then Me.ToolBarButtonFive.Pushed = False
         ClearSelection()
@@ -553,7 +553,7 @@ Partial Public Class MoleculeViewerForm
         RotationTrackBar.Value = 10
         MainPicture.Image = RenderMolecule()
     End Sub
-    Private Sub OnEthaneClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles e7597495fb0076ee.Click
+    Private Sub OnEthaneClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles EthaneMenuItem.Click
         If Me.RotateTimer.Enabled = True Then Me.RotateTimer.Enabled = False
         If Me.ToolBarButtonFive.Pushed = True Then Me.ToolBarButtonFive.Pushed = False
         ClearSelection()
@@ -565,7 +565,7 @@ Partial Public Class MoleculeViewerForm
         RotationTrackBar.Value = 10
         MainPicture.Image = RenderMolecule()
     End Sub
-    Private Sub OnPropaneClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles ru.Click
+    Private Sub OnPropaneClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles PropaneMenuItem.Click
         If Me.RotateTimer.Enabled = True Then Me.RotateTimer.Enabled = False
         If Me.ToolBarButtonFive.Pushed = True Then Me.ToolBarButtonFive.Pushed = False
         ClearSelection()
@@ -577,7 +577,7 @@ Partial Public Class MoleculeViewerForm
         RotationTrackBar.Value = 10
         MainPicture.Image = RenderMolecule()
     End Sub
-    Private Sub OnButaneClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles rv.Click
+    Private Sub OnButaneClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles ButaneMenuItem.Click
         If Me.RotateTimer.Enabled = True Then Me.RotateTimer.Enabled = False
         If Me.ToolBarButtonFive.Pushed = True Then Me.ToolBarButtonFive.Pushed = False
         ClearSelection()
@@ -589,7 +589,7 @@ Partial Public Class MoleculeViewerForm
         RotationTrackBar.Value = 10
         MainPicture.Image = RenderMolecule()
     End Sub
-    Private Sub OnPentaneClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles rr.Click
+    Private Sub OnPentaneClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles PentaneMenuItem.Click
         If Me.RotateTimer.Enabled = True Then Me.RotateTimer.Enabled = False
         If Me.ToolBarButtonFive.Pushed = True Then Me.ToolBarButtonFive.Pushed = False
         ClearSelection()
@@ -601,7 +601,7 @@ Partial Public Class MoleculeViewerForm
         RotationTrackBar.Value = 10
         MainPicture.Image = RenderMolecule()
     End Sub
-    Private Sub OnEtheneClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles sc.Click
+    Private Sub OnEtheneClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles EtheneMenuItem.Click
         If Me.RotateTimer.Enabled = True Then Me.RotateTimer.Enabled = False
         If Me.ToolBarButtonFive.Pushed = True Then Me.ToolBarButtonFive.Pushed = False
         ClearSelection()
@@ -613,7 +613,7 @@ Partial Public Class MoleculeViewerForm
         RotationTrackBar.Value = 10
         MainPicture.Image = RenderMolecule()
     End Sub
-    Private Sub OnPropeneClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles sd.Click
+    Private Sub OnPropeneClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles PropeneMenuItem.Click
         If Me.RotateTimer.Enabled = True Then Me.RotateTimer.Enabled = False
         If Me.ToolBarButtonFive.Pushed = True Then Me.ToolBarButtonFive.Pushed = False
         ClearSelection()
@@ -625,7 +625,7 @@ Partial Public Class MoleculeViewerForm
         RotationTrackBar.Value = 10
         MainPicture.Image = RenderMolecule()
     End Sub
-    Private Sub OnEthyneClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles b43f71ebe4a661fb.Click
+    Private Sub OnEthyneClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles EthyneMenuItem.Click
         If Me.RotateTimer.Enabled = True Then Me.RotateTimer.Enabled = False
         If Me.ToolBarButtonFive.Pushed = True Then Me.ToolBarButtonFive.Pushed = False
         ClearSelection()
@@ -637,7 +637,7 @@ Partial Public Class MoleculeViewerForm
         RotationTrackBar.Value = 10
         MainPicture.Image = RenderMolecule()
     End Sub
-    Private Sub OnPropyneClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles se.Click
+    Private Sub OnPropyneClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles PropyneMenuItem.Click
         If Me.RotateTimer.Enabled = True Then Me.RotateTimer.Enabled = False
         If Me.ToolBarButtonFive.Pushed = True Then Me.ToolBarButtonFive.Pushed = False
         ClearSelection()

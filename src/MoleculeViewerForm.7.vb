@@ -52,7 +52,7 @@ Partial Public Class MoleculeViewerForm
 		MainPicture.Image = RenderMolecule()
 	End Sub
 
-	Private Sub OnAx2Click(ByVal sender As Object, ByVal ee As System.EventArgs) Handles Ax2MenuItem.Click
+	Private Sub OnAx2Click(ByVal sender As Object, ByVal ee As System.EventArgs) Handles VseprLinearMenuItem.Click
 		If RotateTimer.Enabled Then RotateTimer.Enabled = False
 		If ToolBarButtonFive.Pushed Then ToolBarButtonFive.Pushed = False
 
@@ -98,7 +98,7 @@ Partial Public Class MoleculeViewerForm
 		MainPicture.Image = RenderMolecule()
 	End Sub
 
-	Private Sub OnAx4Click(ByVal sender As Object, ByVal ee As System.EventArgs) Handles Ax4MenuItem.Click
+	Private Sub OnAx4Click(ByVal sender As Object, ByVal ee As System.EventArgs) Handles VseprTetrahedralMenuItem.Click
 		If RotateTimer.Enabled Then RotateTimer.Enabled = False
 		If ToolBarButtonFive.Pushed Then ToolBarButtonFive.Pushed = False
 
@@ -115,7 +115,7 @@ Partial Public Class MoleculeViewerForm
 		MainPicture.Image = RenderMolecule()
 	End Sub
 
-	Private Sub OnAx5Click(ByVal sender As Object, ByVal ee As System.EventArgs) Handles Ax5MenuItem.Click
+	Private Sub OnAx5Click(ByVal sender As Object, ByVal ee As System.EventArgs) Handles VseprTrigonalBipyramidalMenuItem.Click
 		If RotateTimer.Enabled Then RotateTimer.Enabled = False
 		If ToolBarButtonFive.Pushed Then ToolBarButtonFive.Pushed = False
 
@@ -132,7 +132,7 @@ Partial Public Class MoleculeViewerForm
 		MainPicture.Image = RenderMolecule()
 	End Sub
 
-	Private Sub OnAx6Click(ByVal sender As Object, ByVal ee As System.EventArgs) Handles Ax6MenuItem.Click
+	Private Sub OnAx6Click(ByVal sender As Object, ByVal ee As System.EventArgs) Handles VseprOctahedralMenuItem.Click
 		If RotateTimer.Enabled Then RotateTimer.Enabled = False
 		If ToolBarButtonFive.Pushed Then ToolBarButtonFive.Pushed = False
 

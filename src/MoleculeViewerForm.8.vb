@@ -123,7 +123,7 @@ Handles RotationTrackBar.ValueChanged
     ''' <summary>
     ''' Each tick rotates every entry by one step of 10 and redraws.
     ''' </summary>
-    Private Sub NudgeAllAtoms(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AutoRotateTimer.Tick
+    Private Sub NudgeAllAtoms(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RotateTimer.Tick
         Dim i As Integer
         For i = 0 To _lastAtomIndex
             _atoms(i) = RotateYReverse(_atoms(i), 10)

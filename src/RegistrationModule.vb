@@ -180,7 +180,7 @@ Module RegistrationModule
         Return numTotal_0
     End Function
     Public Function GetAppDirectory() As String
-        Return System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase.ToString)
+        Return System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location)
     End Function
     Public Function WriteLicenseFile(ByVal licenseText As String) As Boolean
         Dim filePath As String
@@ -356,15 +356,15 @@ Module RegistrationModule
         Dim intcounterTwo As Integer
         Dim shortName As String
 
-        If System.IO.File.Exists(System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase.ToString) + MessageLookup.GetMessage(21)) = False Then
+        If System.IO.File.Exists(System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location) + MessageLookup.GetMessage(21)) = False Then
             Dim writer As System.IO.StreamWriter
-            writer = New System.IO.StreamWriter(System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase.ToString) + MessageLookup.GetMessage(21))
+            writer = New System.IO.StreamWriter(System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location) + MessageLookup.GetMessage(21))
             writer.WriteLine(MessageLookup.GetMessage(22))
             writer.Flush()
             writer.Close()
         End If
 
-        Dim reader As New System.IO.StreamReader(System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase.ToString) + MessageLookup.GetMessage(21))
+        Dim reader As New System.IO.StreamReader(System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location) + MessageLookup.GetMessage(21))
         Dim storedCode As String
         storedCode = reader.ReadLine()
         reader.Close()

@@ -1,15 +1,15 @@
 Module StartupModule
 
     Public _splashForm As SplashForm
-    Public _mainForm As MainForm3
+    Public _mainForm As Main
 
 
-    Public Sub RunApplication()
+    Public Sub Main()
         ShowSplash()
 
         RegistrationModule.InitializeSettings()
         Application.DoEvents()
-        ElementData.ma()
+        ElementData.PopulateArrays()
 
         Application.DoEvents()
         RunMainForm()
@@ -19,7 +19,7 @@ Module StartupModule
         _splashForm.Show()
     End Function
     Public Function RunMainForm()
-        _mainForm = New MainForm3
+        _mainForm = New Main
         Application.Run(_mainForm)
     End Function
     Public Function DisposeForms()

@@ -39,9 +39,9 @@ Public Class TrendForm
     Public Function LoadImages() As Object
         ia = New System.Drawing.Imaging.ImageAttributes()
         ia.SetColorKey(System.Drawing.Color.White, System.Drawing.Color.White)
-        b = StartupModule.ButtonImages.PlotImage
-        b2 = StartupModule.ButtonImages.BufferImage
-        b3 = StartupModule.ButtonImages.BackImage
+        b = StartupModule._mainForm.objDisplayBitmap
+        b2 = StartupModule._mainForm.objScreenBackBitmap
+        b3 = StartupModule._mainForm.objStaticBackground
         bFM = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name & ".z4_Plot_Press.PNG"))
         bFCP = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name & ".z4_Clear_Press.PNG"))
         bFCC = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name & ".z4_PlotBack.PNG"))
@@ -96,7 +96,7 @@ Public Class TrendForm
 
                 If LabelsMenuItem.Checked = True Then
                     ' fY holds the atomic number, which indexes Symbols.
-                    g1.DrawString(ElementData.Symbols(CInt(fY(iPoint))), fsR, fr2, lX(iPoint) + 5, lY(iPoint) - 7)
+                    g1.DrawString(ElementData.AtomicSymbol(CInt(fY(iPoint))), fsR, fr2, lX(iPoint) + 5, lY(iPoint) - 7)
                 End If
 
                 ' The first point has no predecessor. Later points join the previous one in
@@ -203,7 +203,7 @@ Public Class TrendForm
                 ' ValueLabel the property value.
                 If e.X >= lX(ii) - 3 And e.X <= lX(ii) + 3 Then
                     If e.Y >= lY(ii) - 3 And e.Y <= lY(ii) + 3 Then
-                        strName = ElementData.Names(CInt(fY(ii)))
+                        strName = ElementData.AtomicName(CInt(fY(ii)))
                         stryValue = CStr(fY(ii))
                         strNumber = CStr(fScale(ii))
                         Exit For
@@ -266,13 +266,13 @@ Public Class TrendForm
 
         Dim strInfo() As String
 
-        If TrendComboBox.Text = "Mass" Then strInfo = ElementData.Masses
-        If TrendComboBox.Text = "Elec. Neg." Then strInfo = ElementData.Electronegativities
-        If TrendComboBox.Text = "Density" Then strInfo = ElementData.Densities
-        If TrendComboBox.Text = "Radius" Then strInfo = ElementData.Radii
-        If TrendComboBox.Text = "1st IE" Then strInfo = ElementData.IonizationEnergies
-        If TrendComboBox.Text = "M.P." Then strInfo = ElementData.MeltingPoints
-        If TrendComboBox.Text = "B.P." Then strInfo = ElementData.BoilingPoints
+        If TrendComboBox.Text = "Mass" Then strInfo = ElementData.AtomicMass
+        If TrendComboBox.Text = "Elec. Neg." Then strInfo = ElementData.AtomicElectroNegativities
+        If TrendComboBox.Text = "Density" Then strInfo = ElementData.AtomicDensity
+        If TrendComboBox.Text = "Radius" Then strInfo = ElementData.AtomicRadius
+        If TrendComboBox.Text = "1st IE" Then strInfo = ElementData.AtomicFirstIE
+        If TrendComboBox.Text = "M.P." Then strInfo = ElementData.AtomicMeltingPoint
+        If TrendComboBox.Text = "B.P." Then strInfo = ElementData.AtomicBoilingPoint
 
         bField = True
 

@@ -59,9 +59,9 @@ Partial Public Class UnitConverterForm
         Me._imageAttributes.SetColorKey(Color.White, Color.White)
         ' The canvas, buffer and background bitmaps come from the main form. They are shared, not
         ' loaded here, and ReleaseResources does not dispose them.
-        Me._canvasImage = StartupModule._mainForm.CanvasBitmap
-        Me._bufferImage = StartupModule._mainForm.BufferBitmap
-        Me._backgroundImage = StartupModule._mainForm.BackgroundBitmap
+        Me._canvasImage = StartupModule._mainForm.objDisplayBitmap
+        Me._bufferImage = StartupModule._mainForm.objScreenBackBitmap
+        Me._backgroundImage = StartupModule._mainForm.objStaticBackground
         ' The number in each tab resource name follows the _category numbering: 1 is angle through
         ' 9 is temperature and volume.
         Me._angleTabImage = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream(System.Reflection.Assembly.GetExecutingAssembly().GetName().Name & ".zu_con1.PNG"))
