@@ -58,6 +58,7 @@ Partial Class ClassesForm
     '
         Me.MainToolBar.Buttons.Add(Me.ExitButton)
         Me.MainToolBar.ImageList = Me.ToolImages
+        Me.MainToolBar.Dock = System.Windows.Forms.DockStyle.Bottom
     '
     'ToolImages
     '

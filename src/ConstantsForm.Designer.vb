@@ -78,6 +78,7 @@ Partial Class ConstantsForm
         '
         Me.MainToolBar.Buttons.Add(Me.CloseToolBarButton)
         Me.MainToolBar.ImageList = Me.ToolImages
+        Me.MainToolBar.Dock = System.Windows.Forms.DockStyle.Bottom
         '
         'UnitsPictureBox
         '
@@ -192,7 +193,7 @@ Partial Class ConstantsForm
         '
         'ConstantsForm
         '
-        Me.ClientSize = New System.Drawing.Size(250, 281)
+        Me.ClientSize = New System.Drawing.Size(250, 296)
         Me.Controls.Add(Me.UnitsPictureBox)
         Me.Controls.Add(Me.ValueLabel)
         Me.Controls.Add(Me.SymbolsPictureBox)
@@ -201,6 +202,7 @@ Partial Class ConstantsForm
         Me.Controls.Add(Me.DummyTextBox)
         Me.Controls.Add(Me.MainPictureBox)
         Me.Controls.Add(Me.MainToolBar)
+        Me.MainToolBar.BringToFront()
         Me.Menu = Me.MenuBar
         Me.Text = "ChemRef"
 

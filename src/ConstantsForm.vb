@@ -193,8 +193,8 @@ Public Class ConstantsForm
             SpecificComboBox.Items.Add("magnetic flux quantum")
             SpecificComboBox.Items.Add("Bohr magneton")
             SpecificComboBox.Items.Add("nuclear magneton")
-            ' DummyTextBox sits at y 288, below the 281-pixel client area, so focus moves to a
-            ' control that is not visible.
+            ' DummyTextBox sits at y 288, behind the toolbar, so focus moves to a control that is
+            ' not visible.
             DummyTextBox.Focus()
             SpecificComboBox.SelectedIndex = 0
         ElseIf TypeComboBox.Text = "Atomic Constants" Then

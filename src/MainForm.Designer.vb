@@ -46,6 +46,7 @@ Partial Class MainForm
         '
         Me.MainToolbar.Buttons.Add(Me.CloseButton)
         Me.MainToolbar.ImageList = Me.ToolImages
+        Me.MainToolbar.Dock = System.Windows.Forms.DockStyle.Bottom
         '
         'CloseButton
         '
@@ -114,7 +115,7 @@ Partial Class MainForm
         '
         'MainForm
         '
-        Me.ClientSize = New System.Drawing.Size(258, 289)
+        Me.ClientSize = New System.Drawing.Size(258, 296)
         Me.Controls.Add(Me.ProgressIndicator)
         Me.Controls.Add(Me.OutputBox)
         Me.Controls.Add(Me.InputBox)

@@ -60,6 +60,7 @@ Partial Class MainForm2
     '
         Me.MainToolBar.Buttons.Add(Me.ExitButton)
         Me.MainToolBar.ImageList = Me.ToolImages
+        Me.MainToolBar.Dock = System.Windows.Forms.DockStyle.Bottom
     '
     'MainPicture
     '

@@ -148,6 +148,7 @@ Partial Public Class MainForm4
         '
         Me.MainToolBar.Buttons.Add(Me.CloseButton)
         Me.MainToolBar.ImageList = Me.ToolImages
+        Me.MainToolBar.Dock = System.Windows.Forms.DockStyle.Bottom
         '
         'MainForm4
         '

@@ -55,6 +55,7 @@ Partial Public Class MainForm5
         '
         Me.MainToolBar.Buttons.Add(Me.ExitButton)
         Me.MainToolBar.ImageList = Me.ToolImages
+        Me.MainToolBar.Dock = System.Windows.Forms.DockStyle.Bottom
         '
         'MainMenuBar
         '
@@ -127,7 +128,7 @@ Partial Public Class MainForm5
         '
         'MainForm5
         '
-        Me.ClientSize = New System.Drawing.Size(258, 289)
+        Me.ClientSize = New System.Drawing.Size(258, 296)
         Me.Controls.Add(Me.StatusProgress)
         Me.Controls.Add(Me.FormulaOutput)
         Me.Controls.Add(Me.FormulaInput)

@@ -54,6 +54,7 @@ Partial Public Class MainForm6
         '
         Me.MainToolBar.Buttons.Add(Me.ExitToolBarButton)
         Me.MainToolBar.ImageList = Me.ToolImages
+        Me.MainToolBar.Dock = System.Windows.Forms.DockStyle.Bottom
         '
         'MoleculeComboBox
         '

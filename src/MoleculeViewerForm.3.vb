@@ -371,6 +371,7 @@ Partial Public Class MoleculeViewerForm
         Me.MainToolBar.Buttons.Add(Me.ToolBarButtonFive)
         Me.MainToolBar.Buttons.Add(Me.ToolBarButtonSix)
         Me.MainToolBar.ImageList = Me.ToolImages
+        Me.MainToolBar.Dock = System.Windows.Forms.DockStyle.Bottom
         '
         'DropDownToolBarButton
         '
@@ -407,7 +408,7 @@ Partial Public Class MoleculeViewerForm
         '
         'MoleculeViewerForm
         '
-        Me.ClientSize = New System.Drawing.Size(250, 289)
+        Me.ClientSize = New System.Drawing.Size(250, 320)
         Me.Controls.Add(Me.RotationTrackBar)
         Me.Controls.Add(Me.MainPicture)
         Me.Controls.Add(Me.MainToolBar)

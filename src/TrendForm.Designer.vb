@@ -84,6 +84,7 @@ Partial Class TrendForm
         '
         Me.MainToolBar.Buttons.Add(Me.CloseButton)
         Me.MainToolBar.ImageList = Me.ToolImages
+        Me.MainToolBar.Dock = System.Windows.Forms.DockStyle.Bottom
         '
         'ToolImages
         '

@@ -42,6 +42,7 @@ Partial Public Class UnitConverterForm
         Me.FromUnitCombo = New System.Windows.Forms.ComboBox
         Me.ButtonToolBar.Buttons.Add(Me.CloseButton)
         Me.ButtonToolBar.ImageList = Me.ToolImages
+        Me.ButtonToolBar.Dock = System.Windows.Forms.DockStyle.Bottom
         Me.ToolImages.ImageSize = New System.Drawing.Size(16, 16)
         Me.MainMenuBar.MenuItems.Add(Me.HelpMenu)
         Me.HelpMenu.MenuItems.Add(Me.HelpMenuItem)
