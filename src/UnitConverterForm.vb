@@ -758,7 +758,7 @@ Partial Public Class UnitConverterForm
         Me._forceUnits(13) = "0.2248089|pound-force"
 
         'create strings for pressure conversion
-        Me._pressureUnits(0) = "0.0000102|atmosphere "
+        Me._pressureUnits(0) = "0.0000098692|atmosphere "
         Me._pressureUnits(1) = "0.00001|bar"
         Me._pressureUnits(2) = "0.0007501|cm of mercury"
         Me._pressureUnits(3) = "100|centipascal"
