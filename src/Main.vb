@@ -1296,7 +1296,7 @@ Partial Public Class Main
 
     Private Sub mnuBackground_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuBackGround.Click
 
-        OpenFileDialog1.Filter = "Image Files (*.bmp,*.jpg)|*.bmp,*.jpg"
+        OpenFileDialog1.Filter = "Image Files (*.bmp;*.jpg)|*.bmp;*.jpg"
         OpenFileDialog1.InitialDirectory = GetAppDirectory()
         OpenFileDialog1.ShowDialog()
         ' Settings are written before the existence check, so a path that cannot be opened is
