@@ -75,9 +75,11 @@ Partial Public Class Main
         atrImage.SetColorKey(Color.White, Color.White)
         ' ParsedText holds either a file path from the image picker or one of the markers
         ' "Default1" to "Default3". Three other cases all fall through to background 1: a path
-        ' whose file no longer exists, an empty value, and any other text.
+        ' whose file no longer exists, an empty value, and any other text. The bitmap shown is a
+        ' 32-bit copy where the source may be 24-bit (JPEG, BMP): Mono's PictureBox paints no 24-bit
+        ' image.
         If ParsedText <> "" And File.Exists(ParsedText) = True Then
-            objDisplayBitmap = New Bitmap(ParsedText)
+            objDisplayBitmap = New Bitmap(New Bitmap(ParsedText))
             objScreenBackBitmap = New Bitmap(ParsedText)
             objStaticBackground = New Bitmap(ParsedText)
         Else
@@ -89,12 +91,12 @@ Partial Public Class Main
                     objStaticBackground = New Bitmap(asm.GetManifestResourceStream(asm.GetName.Name & "." & strBackground1))
                 End If
                 If ParsedText = "Default2" Then
-                    objDisplayBitmap = New Bitmap(asm.GetManifestResourceStream(asm.GetName.Name & "." & strBackground2))
+                    objDisplayBitmap = New Bitmap(New Bitmap(asm.GetManifestResourceStream(asm.GetName.Name & "." & strBackground2)))
                     objScreenBackBitmap = New Bitmap(asm.GetManifestResourceStream(asm.GetName.Name & "." & strBackground2))
                     objStaticBackground = New Bitmap(asm.GetManifestResourceStream(asm.GetName.Name & "." & strBackground2))
                 End If
                 If ParsedText = "Default3" Then
-                    objDisplayBitmap = New Bitmap(asm.GetManifestResourceStream(asm.GetName.Name & "." & strBackground3))
+                    objDisplayBitmap = New Bitmap(New Bitmap(asm.GetManifestResourceStream(asm.GetName.Name & "." & strBackground3)))
                     objScreenBackBitmap = New Bitmap(asm.GetManifestResourceStream(asm.GetName.Name & "." & strBackground3))
                     objStaticBackground = New Bitmap(asm.GetManifestResourceStream(asm.GetName.Name & "." & strBackground3))
                 End If
@@ -1319,7 +1321,7 @@ Partial Public Class Main
                 objScreenBackBitmap.Dispose()
                 objStaticBackground.Dispose()
 
-                objDisplayBitmap = New Bitmap(ParsedText)
+                objDisplayBitmap = New Bitmap(New Bitmap(ParsedText))
                 objScreenBackBitmap = New Bitmap(ParsedText)
                 objStaticBackground = New Bitmap(ParsedText)
                 picMain.Image = GraphicsDrawBackgroundAndSprite()
@@ -1372,7 +1374,7 @@ Partial Public Class Main
         objDisplayBitmap.Dispose()
         objScreenBackBitmap.Dispose()
         objStaticBackground.Dispose()
-        objDisplayBitmap = New Bitmap(asm.GetManifestResourceStream(asm.GetName.Name & "." & strBackground2))
+        objDisplayBitmap = New Bitmap(New Bitmap(asm.GetManifestResourceStream(asm.GetName.Name & "." & strBackground2)))
         objScreenBackBitmap = New Bitmap(asm.GetManifestResourceStream(asm.GetName.Name & "." & strBackground2))
         objStaticBackground = New Bitmap(asm.GetManifestResourceStream(asm.GetName.Name & "." & strBackground2))
         picMain.Image = GraphicsDrawBackgroundAndSprite()
@@ -1395,7 +1397,7 @@ Partial Public Class Main
         objDisplayBitmap.Dispose()
         objScreenBackBitmap.Dispose()
         objStaticBackground.Dispose()
-        objDisplayBitmap = New Bitmap(asm.GetManifestResourceStream(asm.GetName.Name & "." & strBackground3))
+        objDisplayBitmap = New Bitmap(New Bitmap(asm.GetManifestResourceStream(asm.GetName.Name & "." & strBackground3)))
         objScreenBackBitmap = New Bitmap(asm.GetManifestResourceStream(asm.GetName.Name & "." & strBackground3))
         objStaticBackground = New Bitmap(asm.GetManifestResourceStream(asm.GetName.Name & "." & strBackground3))
         picMain.Image = GraphicsDrawBackgroundAndSprite()

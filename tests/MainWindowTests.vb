@@ -141,6 +141,7 @@ Public Class MainWindowTests
                 Assert.Equal(record.Substring(0, 5), ChemRef.RegistrationModule.ReadLicenseFile().Substring(0, 5))
                 Assert.NotSame(old, main.objDisplayBitmap)
                 Assert.Same(main.objDisplayBitmap, main.picMain.Image)
+                Assert.Equal(PixelFormat.Format32bppArgb, main.picMain.Image.PixelFormat)
                 Assert.Equal(If(n = 1, ImageFormat.Png, ImageFormat.Jpeg), main.objStaticBackground.RawFormat)
                 Assert.True(IsYellow(main.objDisplayBitmap, 2, 8), "frame redrawn")
             Next
@@ -172,6 +173,7 @@ Public Class MainWindowTests
             Assert.Equal(file, RecordField(4))
             Assert.False(main.mnuDefault1.Checked Or main.mnuDefault2.Checked Or main.mnuDefault3.Checked)
             Assert.Same(main.objDisplayBitmap, main.picMain.Image)
+            Assert.Equal(PixelFormat.Format32bppArgb, main.picMain.Image.PixelFormat)
             Assert.True(main.objDisplayBitmap.GetPixel(230, 260).G > 100 And main.objDisplayBitmap.GetPixel(230, 260).R < 50, "own picture shown")
             Assert.True(IsYellow(main.objDisplayBitmap, 2, 8), "frame redrawn")
         Finally
