@@ -447,7 +447,7 @@ Partial Public Class MoleculeViewerForm
         If Me.ToolBarButtonSix.Pushed = True Then Me.ToolBarButtonFive.Pushed = False
         ClearSelection()
 
-        OpenFileDialog.Filter = "Molecule Files|*.txt,*.pdb"
+        OpenFileDialog.Filter = "Molecule Files|*.txt;*.pdb"
         OpenFileDialog.ShowDialog()
         ' The dialog's return value is not checked. Only a non-empty FileName leads to a load.
         If OpenFileDialog.FileName <> "" Then

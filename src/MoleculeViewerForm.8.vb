@@ -14,8 +14,8 @@ Partial Public Class MoleculeViewerForm
         If e.X > 100 And e.Y > 245 Then
             Exit Sub
         End If
-        ' Drag handling is skipped while _isMouseDown is set.
-        If _isMouseDown Then Exit Sub
+        ' Drag handling is skipped while _isMouseDown is set, and for a move with no button down.
+        If _isMouseDown Or e.Button = MouseButtons.None Then Exit Sub
         ' Each axis reacts only after the pointer has moved more than 10 pixels from the stored
         ' point. It then applies one fixed step of 10 however far the pointer moved, and only then
         ' updates the stored point. Both axes can step in one event.
