@@ -16,12 +16,6 @@ Public MustInherit Class CalculatorTestBase
         Return Nothing
     End Function
 
-    ''' <summary>Presses and releases the stylus at one point of a picture.</summary>
-    Protected Shared Sub Tap(ByVal picture As Control, ByVal x As Integer, ByVal y As Integer)
-        Mouse(picture, "OnMouseDown", x, y)
-        Mouse(picture, "OnMouseUp", x, y)
-    End Sub
-
     ''' <summary>Closes a tool and then the main window.</summary>
     Protected Shared Sub CloseAll(ByVal tool As Form)
         If tool IsNot Nothing AndAlso Not tool.IsDisposed Then tool.Close()
@@ -293,27 +287,6 @@ End Class
 
 Public Class CalculatorAboutTests
     Inherits CalculatorTestBase
-    ''' <summary>Picks a Help > About item and presses OK on the dialog it shows; returns its status line.</summary>
-    Private Function ShowAbout(ByVal about As MenuItem) As String
-        Dim seen As String = Nothing
-        Dim closer As New Timer With {.Interval = 100}
-        AddHandler closer.Tick, Sub()
-                                    For Each o As Form In Application.OpenForms
-                                        Dim dialog As ChemRef.AboutForm = TryCast(o, ChemRef.AboutForm)
-                                        If dialog IsNot Nothing AndAlso dialog.Visible Then
-                                            closer.Stop()
-                                            seen = dialog.RegisteredToLabel.Text
-                                            dialog.OkButton.PerformClick()
-                                            Exit For
-                                        End If
-                                    Next
-                                End Sub
-        closer.Start()
-        about.PerformClick()
-        closer.Dispose()
-        Return seen
-    End Function
-
     <Fact>
     Public Sub AboutOfEachCalculatorShowsTheDialogUntilOk()
         Dim unregistered As String = ChemRef.MessageLookup.GetMessage(8)

@@ -9,21 +9,6 @@ Public Class MainWindowTests
     <DllImport("libc")> Private Shared Function dup2(ByVal fd As Integer, ByVal fd2 As Integer) As Integer
     End Function
 
-    ''' <summary>Runs act on the first shown form other than Main, from inside its modal loop.</summary>
-    Private Shared Sub OnModal(ByVal act As Action(Of Form))
-        Dim t As New Timer With {.Interval = 200}
-        AddHandler t.Tick, Sub()
-                               For Each f As Form In Application.OpenForms
-                                   If Not TypeOf f Is ChemRef.Main AndAlso f.Visible Then
-                                       t.Stop()
-                                       act(f)
-                                       Return
-                                   End If
-                               Next
-                           End Sub
-        t.Start()
-    End Sub
-
     Private Shared Function IsYellow(ByVal b As Bitmap, ByVal x As Integer, ByVal y As Integer) As Boolean
         Return b.GetPixel(x, y).ToArgb() = Color.Yellow.ToArgb()
     End Function
@@ -160,14 +145,15 @@ Public Class MainWindowTests
         Dim listed As Boolean
         Try
             main.mnuDefault2.PerformClick()
-            OnModal(Sub(f)
+            Using OnModal(Sub(f)
                         Dim view As ListView = f.Controls.OfType(Of ListView)().First()
                         Dim entry As ListViewItem = view.Items.Cast(Of ListViewItem)().FirstOrDefault(Function(i) i.Text = "own-background.jpg")
                         listed = entry IsNot Nothing
                         If listed Then entry.Selected = True
                         f.Controls.OfType(Of Button)().First(Function(b) b.Text = If(listed, "Open", "Cancel")).PerformClick()
                     End Sub)
-            main.mnuBackGround.PerformClick()
+                main.mnuBackGround.PerformClick()
+            End Using
             Assert.True(listed, "the dialog lists the JPEG")
             Assert.Equal(file, ChemRef.RegistrationModule.ParsedText)
             Assert.Equal(file, RecordField(4))

@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.Reflection
 Imports ChemRef
 Imports Atom = ChemRef.MoleculeViewerForm.Atom
 
@@ -60,13 +59,7 @@ Public Class MoleculeViewerTests
     ''' <summary>Raises the toolbar's ButtonClick with the button, toggling it first as a click does.</summary>
     Private Shared Sub Press(ByVal v As MoleculeViewerForm, ByVal b As ToolBarButton)
         If b.Style = ToolBarButtonStyle.ToggleButton Then b.Pushed = Not b.Pushed
-        GetType(ToolBar).GetMethod("OnButtonClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(v.MainToolBar, New Object() {New ToolBarButtonClickEventArgs(b)})
-    End Sub
-
-    ''' <summary>Taps the picture at (x, y): press and release.</summary>
-    Private Shared Sub Tap(ByVal v As MoleculeViewerForm, ByVal x As Integer, ByVal y As Integer)
-        Mouse(v.MainPicture, "OnMouseDown", x, y)
-        Mouse(v.MainPicture, "OnMouseUp", x, y)
+        CallPrivate(v.MainToolBar, "OnButtonClick", New ToolBarButtonClickEventArgs(b))
     End Sub
 
     ''' <summary>The point turned by deg degrees about an axis, in the viewer's sense (RotateX/Y/Z).</summary>
@@ -212,10 +205,8 @@ Public Class MoleculeViewerTests
         File.WriteAllText(Path.Combine(dir, "notes.doc"), "x")
         Dim v As MoleculeViewerForm = OpenViewer()
         Dim listed As New List(Of String)
-        Dim ticker As New Timer With {.Interval = 300}
-        AddHandler ticker.Tick, Sub()
-                                    ticker.Stop()
-                                    Dim dialog As Form = Application.OpenForms.Cast(Of Form)().First(Function(f) f.Modal)
+        Dim ticker As Timer = Nothing
+        Dim pick As Action(Of Form) = Sub(dialog)
                                     Dim view As ListView = FindControl(Of ListView)(dialog)
                                     listed.AddRange(view.Items.Cast(Of ListViewItem)().Select(Function(it) it.Text))
                                     Dim chosen As ListViewItem = view.Items.Cast(Of ListViewItem)().FirstOrDefault(Function(it) it.Text = "water.txt")
@@ -228,7 +219,7 @@ Public Class MoleculeViewerTests
                                 End Sub
         Try
             v.OpenFileDialog.InitialDirectory = dir
-            ticker.Start()
+            ticker = OnModal(pick)
             CallPrivate(v, "OnOpenFileClicked", v.OpenMenuItem, EventArgs.Empty)
             Assert.Equal({"other.pdb", "water.txt"}, listed.OrderBy(Function(t) t).ToArray())
             Dim a() As Atom = Atoms(v)
@@ -243,7 +234,7 @@ Public Class MoleculeViewerTests
             Assert.Contains(Color.FromArgb(240, 0, 0).ToArgb(), seen)
             Assert.Contains(Color.PapayaWhip.ToArgb(), seen)
         Finally
-            ticker.Dispose()
+            ticker?.Dispose()
             CloseAll(v)
             Directory.Delete(dir, True)
         End Try
@@ -306,7 +297,7 @@ Public Class MoleculeViewerTests
 
             Press(v, v.ToolBarButtonFour)
             Dim before() As Atom = Atoms(v)
-            Tap(v, 135, 255)
+            Tap(v.MainPicture, 135, 255)
             Assert.Equal(before(0).X + 10, Atoms(v)(0).X, 6)
             Assert.Equal(before(0).Z, Atoms(v)(0).Z, 6)
             Press(v, v.ToolBarButtonFour)
@@ -345,14 +336,14 @@ Public Class MoleculeViewerTests
             v.MethaneMenuItem.PerformClick()
             ' Moved off the origin first (translate mode, +x and -y arrows).
             Press(v, v.ToolBarButtonFour)
-            Tap(v, 135, 255)
-            Tap(v, 181, 255)
+            Tap(v.MainPicture, 135, 255)
+            Tap(v.MainPicture, 181, 255)
             Press(v, v.ToolBarButtonFour)
             Press(v, v.ToolBarButtonSix)
             Dim order() As Integer = {2, 0, 3}
             For k As Integer = 0 To 2
                 Dim p As Point = Centre(v, order(k))
-                Tap(v, p.X, p.Y)
+                Tap(v.MainPicture, p.X, p.Y)
                 If k < 2 Then
                     Assert.Equal(k + 1, Atoms(v)(order(k)).SerialNumber)
                     Assert.Equal(Color.Yellow.ToArgb(), CType(v.MainPicture.Image, Bitmap).GetPixel(p.X, p.Y).ToArgb())
@@ -459,24 +450,22 @@ Public Class MoleculeViewerTests
     Public Sub HelpStopsAutoRotationAndAboutShowsTheAboutBox()
         Dim v As MoleculeViewerForm = OpenViewer()
         Dim shown As Form = Nothing
-        Dim ticker As New Timer With {.Interval = 300}
-        AddHandler ticker.Tick, Sub()
-                                    ticker.Stop()
-                                    shown = Application.OpenForms.Cast(Of Form)().First(Function(f) f.Modal)
-                                    shown.Close()
-                                End Sub
+        Dim ticker As Timer = Nothing
         Try
             Press(v, v.ToolBarButtonFive)
             v.HelpMenuItem.PerformClick()
             Assert.False(v.RotateTimer.Enabled)
             Assert.False(v.ToolBarButtonFive.Pushed)
-            ticker.Start()
+            ticker = OnModal(Sub(f)
+                                 shown = f
+                                 f.Close()
+                             End Sub)
             v.AboutMenuItem.PerformClick()
             Assert.IsType(Of AboutForm)(shown)
             Assert.True(shown.IsDisposed)
             Assert.True(v.Visible)
         Finally
-            ticker.Dispose()
+            ticker?.Dispose()
             CloseAll(v)
         End Try
     End Sub

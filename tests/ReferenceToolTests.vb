@@ -36,18 +36,13 @@ Public Class UnitConverterTests
         Return Application.OpenForms(Application.OpenForms.Count - 1)
     End Function
 
-    Private Shared Sub Press(ByVal f As ChemRef.UnitConverterForm, ByVal x As Integer, ByVal y As Integer)
-        Mouse(f.MainPicture, "OnMouseDown", x, y)
-        Mouse(f.MainPicture, "OnMouseUp", x, y)
-    End Sub
-
     ' Tab, units, value, then Calc; returns the result box.
     Private Shared Function Convert(ByVal f As ChemRef.UnitConverterForm, ByVal category As Integer, ByVal fromIndex As Integer, ByVal toIndex As Integer, ByVal value As String) As String
-        Press(f, 200, TabY(category - 1))
+        Tap(f.MainPicture, 200, TabY(category - 1))
         CType(GetField(f, "_FromUnitCombo"), ComboBox).SelectedIndex = fromIndex
         CType(GetField(f, "_ToUnitCombo"), ComboBox).SelectedIndex = toIndex
         f.UnitValueBox.Text = value
-        Press(f, 120, 146)
+        Tap(f.MainPicture, 120, 146)
         Return f.UnitResultBox.Text
     End Function
 
@@ -61,7 +56,7 @@ Public Class UnitConverterTests
             ' angle, energy, force, length, mass, power, pressure, temperature, volume
             Dim counts() As Integer = {2, 23, 14, 19, 15, 25, 14, 3, 26}
             For c As Integer = 1 To 9
-                Press(f, 200, TabY(c - 1))
+                Tap(f.MainPicture, 200, TabY(c - 1))
                 Assert.Equal(counts(c - 1), fromCombo.Items.Count)
                 Assert.Equal(counts(c - 1), toCombo.Items.Count)
             Next
@@ -84,7 +79,7 @@ Public Class UnitConverterTests
         Dim f As ChemRef.UnitConverterForm = OpenConverter(main)
         Try
             Assert.Equal("1000", Convert(f, 4, 9, 11, "1"))
-            Press(f, 40, 146)
+            Tap(f.MainPicture, 40, 146)
             Assert.Equal("", f.UnitValueBox.Text)
             Assert.Equal("", f.UnitResultBox.Text)
         Finally
@@ -130,8 +125,7 @@ Public Class TrendTests
     Private Shared Sub Plot(ByVal f As ChemRef.TrendForm, ByVal first As Integer, ByVal last As Integer)
         f.StartComboBox.SelectedIndex = first - 1
         f.EndComboBox.SelectedIndex = last - 1
-        Mouse(f.PlotBox, "OnMouseDown", 210, 210)
-        Mouse(f.PlotBox, "OnMouseUp", 210, 210)
+        Tap(f.PlotBox, 210, 210)
     End Sub
 
     ' The plotted points' entries (1 to lNum) of one of the form's arrays.
@@ -307,21 +301,7 @@ Public Class ReferenceHelpTests
                 Dim helpMenu As Menu = f.Menu.MenuItems(f.Menu.MenuItems.Count - 1)
                 Assert.Equal(New String() {"Help", "-", "About"}, helpMenu.MenuItems.Cast(Of MenuItem).Select(Function(m) m.Text).ToArray())
                 helpMenu.MenuItems(0).PerformClick()
-                Dim shown As String = Nothing
-                Dim t As New Timer With {.Interval = 200}
-                AddHandler t.Tick, Sub()
-                                       For Each a As Form In Application.OpenForms
-                                           If TypeOf a Is ChemRef.AboutForm Then
-                                               t.Stop()
-                                               shown = CType(a, ChemRef.AboutForm).RegisteredToLabel.Text
-                                               CType(a, ChemRef.AboutForm).OkButton.PerformClick()
-                                               Exit For
-                                           End If
-                                       Next
-                                   End Sub
-                t.Start()
-                helpMenu.MenuItems(2).PerformClick()
-                t.Dispose()
+                Dim shown As String = ShowAbout(helpMenu.MenuItems(2))
                 Assert.Equal(ChemRef.MessageLookup.GetMessage(8), shown)
                 f.Close()
                 Assert.True(main.Visible)

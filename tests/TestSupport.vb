@@ -45,6 +45,40 @@ Public Module TestSupport
         m.Invoke(target, New Object() {New MouseEventArgs(button, 1, x, y, 0)})
     End Sub
 
+    ''' <summary>Presses and releases the stylus at one point of a picture.</summary>
+    Public Sub Tap(ByVal picture As Control, ByVal x As Integer, ByVal y As Integer)
+        Mouse(picture, "OnMouseDown", x, y)
+        Mouse(picture, "OnMouseUp", x, y)
+    End Sub
+
+    ''' <summary>Runs act on the next modal form, from inside its modal loop; dispose the timer after.</summary>
+    Public Function OnModal(ByVal act As Action(Of Form)) As Timer
+        Dim t As New Timer With {.Interval = 200}
+        AddHandler t.Tick, Sub()
+                               For Each f As Form In Application.OpenForms
+                                   If f.Modal AndAlso f.Visible Then
+                                       t.Stop()
+                                       act(f)
+                                       Return
+                                   End If
+                               Next
+                           End Sub
+        t.Start()
+        Return t
+    End Function
+
+    ''' <summary>Picks a Help > About item and presses OK on the AboutForm it shows; returns its status line.</summary>
+    Public Function ShowAbout(ByVal about As MenuItem) As String
+        Dim seen As String = Nothing
+        Using OnModal(Sub(f)
+                          seen = CType(f, ChemRef.AboutForm).RegisteredToLabel.Text
+                          CType(f, ChemRef.AboutForm).OkButton.PerformClick()
+                      End Sub)
+            about.PerformClick()
+        End Using
+        Return seen
+    End Function
+
     ''' <summary>Calls a private handler of a form by name.</summary>
     Public Function CallPrivate(ByVal target As Object, ByVal name As String, ByVal ParamArray args() As Object) As Object
         Return target.GetType().GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(target, args)
