@@ -106,12 +106,14 @@ Partial Class ConstantsForm
         'SpecificComboBox
         '
         Me.SpecificComboBox.Font = New System.Drawing.Font("Arial Narrow", 9.0!, System.Drawing.FontStyle.Regular)
+        Me.SpecificComboBox.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.SpecificComboBox.Location = New System.Drawing.Point(29, 92)
         Me.SpecificComboBox.Size = New System.Drawing.Size(179, 24)
         '
         'TypeComboBox
         '
         Me.TypeComboBox.Font = New System.Drawing.Font("Arial Narrow", 9.0!, System.Drawing.FontStyle.Regular)
+        Me.TypeComboBox.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.TypeComboBox.Location = New System.Drawing.Point(29, 43)
         Me.TypeComboBox.Size = New System.Drawing.Size(179, 24)
         '

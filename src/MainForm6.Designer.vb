@@ -59,6 +59,7 @@ Partial Public Class MainForm6
         'MoleculeComboBox
         '
         Me.MoleculeComboBox.Font = New System.Drawing.Font("Book Antiqua", 12.0!, System.Drawing.FontStyle.Regular)
+        Me.MoleculeComboBox.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.MoleculeComboBox.Location = New System.Drawing.Point(188, 110)
         Me.MoleculeComboBox.Size = New System.Drawing.Size(48, 28)
         '

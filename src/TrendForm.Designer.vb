@@ -121,18 +121,21 @@ Partial Class TrendForm
         'EndComboBox
         '
         Me.EndComboBox.Font = New System.Drawing.Font("SimSun", 11.25!, System.Drawing.FontStyle.Regular)
+        Me.EndComboBox.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.EndComboBox.Location = New System.Drawing.Point(135, 223)
         Me.EndComboBox.Size = New System.Drawing.Size(47, 23)
         '
         'StartComboBox
         '
         Me.StartComboBox.Font = New System.Drawing.Font("SimSun", 11.25!, System.Drawing.FontStyle.Regular)
+        Me.StartComboBox.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.StartComboBox.Location = New System.Drawing.Point(89, 223)
         Me.StartComboBox.Size = New System.Drawing.Size(47, 23)
         '
         'TrendComboBox
         '
         Me.TrendComboBox.Font = New System.Drawing.Font("SimSun", 11.25!, System.Drawing.FontStyle.Regular)
+        Me.TrendComboBox.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.TrendComboBox.Location = New System.Drawing.Point(1, 223)
         Me.TrendComboBox.Size = New System.Drawing.Size(89, 23)
         '

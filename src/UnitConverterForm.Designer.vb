@@ -59,8 +59,10 @@ Partial Public Class UnitConverterForm
         Me.UnitValueBox.Location = New System.Drawing.Point(8, 108)
         Me.UnitValueBox.Size = New System.Drawing.Size(160, 22)
         Me.UnitValueBox.Text = ""
+        Me.ToUnitCombo.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.ToUnitCombo.Location = New System.Drawing.Point(8, 80)
         Me.ToUnitCombo.Size = New System.Drawing.Size(160, 22)
+        Me.FromUnitCombo.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.FromUnitCombo.Location = New System.Drawing.Point(8, 32)
         Me.FromUnitCombo.Size = New System.Drawing.Size(160, 22)
         Me.ClientSize = New System.Drawing.Size(266, 313)
