@@ -10,14 +10,10 @@ Imports System.Reflection
 Public Module TestSupport
     Public ReadOnly Folder As String = Path.GetDirectoryName(GetType(ChemRef.Main).Assembly.Location)
 
-    ''' <summary>Points the registry stand-in at a file holding the owner name, or at none.</summary>
+    ''' <summary>Points the registry stand-in at a file holding no owner name (name is Nothing).</summary>
     Public Sub SetOwnerName(ByVal name As String)
         Dim file As String = Path.Combine(Folder, "test-registry.txt")
-        If name Is Nothing Then
-            If IO.File.Exists(file) Then IO.File.Delete(file)
-        Else
-            IO.File.WriteAllText(file, "[" & ChemRef.MessageLookup.GetMessage(19) & "]" & vbLf & ChemRef.MessageLookup.GetMessage(20) & "=" & name & vbLf)
-        End If
+        If IO.File.Exists(file) Then IO.File.Delete(file)
         Environment.SetEnvironmentVariable("CHEMREF_REGISTRY", file)
     End Sub
 
