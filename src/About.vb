@@ -331,7 +331,7 @@ Partial Public Class About
             ' exactly.
             If txtCool.Text = RegistrationModule.ComputeRegistrationCode Then
                 ' The stored record is five comma-separated fields in this order: user value,
-                ' Check1, Check2, Check3, image path.
+                ' ParsedValueOne, ParsedValueTwo, ParsedValueThree, image path.
                 RegistrationModule.WriteLicenseFile(RegistrationModule.ComputeRegistrationCode & "," & RegistrationModule.ParsedValueOne.ToString & "," & RegistrationModule.ParsedValueTwo.ToString & "," & RegistrationModule.ParsedValueThree.ToString & "," & RegistrationModule.ParsedText)
                 ' Registered status is only read at load, so the user is told to restart before
                 ' the change shows.

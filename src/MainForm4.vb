@@ -117,7 +117,7 @@ Partial Public Class MainForm4
     Public Function ReleaseResources() As Object
         _imageAttributes = Nothing
         ' Only the three bitmaps loaded in LoadImages are disposed here; _displayImage, _workImage
-        ' and _blankImage come from StartupModule.ButtonImages and are left as they are.
+        ' and _blankImage come from StartupModule._mainForm and are left as they are.
         _backImage.Dispose()
         _calcPressedImage.Dispose()
         _clearPressedImage.Dispose()

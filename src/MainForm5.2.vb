@@ -39,7 +39,7 @@ Partial Public Class MainForm5
         'make the background on the pics white transparent
         aTransformedAttributes.SetColorKey(Color.White, Color.White)
 
-        ' These three bitmaps belong to StartupModule.ButtonImages. ReleaseImages leaves them
+        ' These three bitmaps belong to StartupModule._mainForm. ReleaseImages leaves them
         ' alone and disposes only the three loaded below.
         aBmpTarget = StartupModule._mainForm.objDisplayBitmap
         aBmpDoubleBuffer = StartupModule._mainForm.objScreenBackBitmap

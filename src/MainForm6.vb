@@ -23,7 +23,7 @@ Partial Public Class MainForm6
 
     ''' <summary>
     ''' Must run before any RenderMolecule call. The first three bitmaps are taken from
-    ''' StartupModule.ButtonImages, and the rest are loaded from embedded PNG resources by name.
+    ''' StartupModule._mainForm, and the rest are loaded from embedded PNG resources by name.
     ''' </summary>
     Public Function LoadImages() As Object
         'purpose: Load images into bitmap variables for load performance 
@@ -105,7 +105,7 @@ Partial Public Class MainForm6
 
     ''' <summary>
     ''' Only disposes the bitmaps that LoadImages created from resources. The three taken from
-    ''' StartupModule.ButtonImages are not disposed here. RenderMolecule cannot be used after this.
+    ''' StartupModule._mainForm are not disposed here. RenderMolecule cannot be used after this.
     ''' </summary>
     Public Function ReleaseImages() As Object
         'Purpose: Released images from memory

@@ -95,7 +95,7 @@ Public Class TrendForm
                 g1.FillEllipse(fr, lX(iPoint) - 2, lY(iPoint) - 2, 4, 4)
 
                 If LabelsMenuItem.Checked = True Then
-                    ' fY holds the atomic number, which indexes Symbols.
+                    ' fY holds the atomic number, which indexes AtomicSymbol.
                     g1.DrawString(ElementData.AtomicSymbol(CInt(fY(iPoint))), fsR, fr2, lX(iPoint) + 5, lY(iPoint) - 7)
                 End If
 
@@ -118,7 +118,7 @@ Public Class TrendForm
     Public Function ReleaseResources() As Object
         ia = Nothing
         ' Only the bitmaps LoadImages created are disposed here. b, b2 and b3 come from
-        ' StartupModule.ButtonImages and are left alone. RenderPlot cannot run after this.
+        ' StartupModule._mainForm and are left alone. RenderPlot cannot run after this.
         bFM.Dispose()
         bFCP.Dispose()
         bFCC.Dispose()
