@@ -4,6 +4,14 @@ Partial Public Class About
     'Form overrides dispose to clean up the component list.
     Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
         MyBase.Dispose(disposing)
+        If disposing Then
+            Timer1.Dispose()
+            objDisplayBitmap.Dispose()
+            objDisplayBitmap2.Dispose()
+            blackPen.Dispose()
+            blackBrush.Dispose()
+            gbrush.Dispose()
+        End If
     End Sub
 
     Friend WithEvents MainMenu1 As System.Windows.Forms.MainMenu

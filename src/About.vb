@@ -204,6 +204,8 @@ Partial Public Class About
 
         'Draw the changes to the image to the front canvas.
         picMethane.Image = objDisplayBitmap2
+        objDisplay.Dispose()
+        objDisplay2.Dispose()
 
     End Function
 
@@ -256,6 +258,8 @@ Partial Public Class About
 
         'Draw the changes to the image to the front canvas.
         picMethane.Image = objDisplayBitmap2
+        objDisplay.Dispose()
+        objDisplay2.Dispose()
 
     End Function
 
@@ -304,6 +308,8 @@ Partial Public Class About
 
         'Draw the changes to the image to the front canvas.
         picMethane.Image = objDisplayBitmap2
+        objDisplay.Dispose()
+        objDisplay2.Dispose()
     End Function
 
     Public Structure Pointdata

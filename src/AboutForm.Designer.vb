@@ -3,6 +3,14 @@ Partial Class AboutForm
 
     Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
         MyBase.Dispose(disposing)
+        If disposing Then
+            RefreshTimer.Dispose()
+            TempImage.Dispose()
+            PictureImage.Dispose()
+            PaintPen.Dispose()
+            PaintBrush1.Dispose()
+            PaintBrush2.Dispose()
+        End If
     End Sub
 
     Friend WithEvents AppMenu As System.Windows.Forms.MainMenu

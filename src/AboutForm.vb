@@ -228,6 +228,8 @@ Public Class AboutForm
 
         'Display the whole result on our image in memory.
         MethanePicture.Image = PictureImage
+        TempGraphics.Dispose()
+        PictureGraphics.Dispose()
 
 
     End Function
@@ -283,6 +285,8 @@ Public Class AboutForm
 
         'Display the whole result on our image in memory.
         MethanePicture.Image = PictureImage
+        TempGraphics.Dispose()
+        PictureGraphics.Dispose()
 
     End Function
 
@@ -333,6 +337,8 @@ Public Class AboutForm
 
         'Display the whole result on our image in memory.
         MethanePicture.Image = PictureImage
+        TempGraphics.Dispose()
+        PictureGraphics.Dispose()
 
 
     End Function

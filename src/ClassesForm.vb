@@ -56,9 +56,12 @@ Public Class ClassesForm
             backBuffer.DrawImage(abitmapmain, destRect_graphics, 0, 0, .Width, .Height, System.Drawing.GraphicsUnit.Pixel, grafxx_attr)
         End With
         agraphics.DrawImage(abitmapbg, 0, 0)
+        backBuffer.Dispose()
+        agraphics.Dispose()
         Return bmp_output
     End Function
     Public Function ReleaseResources() As Object
+        grafxx_attr.Dispose()
         grafxx_attr = Nothing
         ' Disposes only the chart this form loaded itself.
         abitmapmain.Dispose()

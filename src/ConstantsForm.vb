@@ -76,6 +76,8 @@ Public Class ConstantsForm
 
         'draws constants image on main image
         RactAttr.DrawImage(BmpBuff, 0, 0)
+        RbuffAttr.Dispose()
+        RactAttr.Dispose()
 
         ' Returns the main form's bitmap itself, so MainPictureBox shows the same object the main
         ' form holds.
@@ -84,6 +86,7 @@ Public Class ConstantsForm
     End Function
     Public Function ReleaseResources() As Object
 
+        ImgAttr.Dispose()
         ImgAttr = Nothing
         ' Only this bitmap was created here, so only it is disposed.
         BmpConstantBack.Dispose()

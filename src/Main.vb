@@ -189,6 +189,8 @@ Partial Public Class Main
         ' The same objDisplayBitmap instance is returned on every call. picMain.Image keeps
         ' pointing at that one bitmap until a background change replaces it.
         objDisplay.DrawImage(objScreenBackBitmap, 0, 0)
+        objScreenBack.Dispose()
+        objDisplay.Dispose()
         Return objDisplayBitmap
     End Function
     ''' <summary>
@@ -197,6 +199,7 @@ Partial Public Class Main
     ''' exiting.
     ''' </summary>
     Public Function GraphicsDisposeAll()
+        atrImage.Dispose()
         atrImage = Nothing
         objDisplayBitmap.Dispose()
         objScreenBackBitmap.Dispose()
@@ -370,8 +373,8 @@ Partial Public Class Main
         Dim x As Integer
 
         x = ClickMap(e.X, e.Y)
-        ' Hover redraws only when the cell changes. LastClick is shared with taps, so hovering
-        ' over the element just tapped does nothing.
+        ' Hover redraws only when the cell changes. LastClick is shared with taps and list picks,
+        ' so hovering over the element just tapped or picked does nothing.
         If x <> 0 And x <> LastClick Then
             strActiveElement = AtomicSymbol(x)
             strElementName = AtomicName(x)
@@ -1433,6 +1436,7 @@ Partial Public Class Main
         strElementIE = AtomicFirstIE(a)
         strElementMP = AtomicMeltingPoint(a)
         strElementBP = AtomicBoilingPoint(a)
+        LastClick = a
         picMain.Image = GraphicsDrawBackgroundAndSprite()
     End Sub
 
@@ -1462,6 +1466,7 @@ Partial Public Class Main
         strElementIE = AtomicFirstIE(a)
         strElementMP = AtomicMeltingPoint(a)
         strElementBP = AtomicBoilingPoint(a)
+        LastClick = a
         picMain.Image = GraphicsDrawBackgroundAndSprite()
     End Sub
 

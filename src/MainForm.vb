@@ -105,6 +105,8 @@ Public Class MainForm
         End If
 
         displayGraphics.DrawImage(bufferBitmap, 0, 0)
+        bufferGraphics.Dispose()
+        displayGraphics.Dispose()
 
         Return displayBitmap
 
@@ -114,6 +116,7 @@ Public Class MainForm
     ''' Disposes only the bitmaps this form loaded. The StartupModule bitmaps are left alone.
     ''' </summary>
     Public Function ReleaseImages() As Object
+        colorKeyAttributes.Dispose()
         colorKeyAttributes = Nothing
         fractionBitmap.Dispose()
         clearPressBitmap.Dispose()
@@ -506,8 +509,8 @@ Public Class MainForm
 
     ''' <summary>
     ''' Splits the input at brackets into flat segments, each with a multiplier, then processes them
-    ''' in order. Nesting is not tracked. Each ")" applies its count only to the text since the
-    ''' previous bracket.
+    ''' in order. Each ")" applies its count to every segment since its own "(", nested groups
+    ''' included.
     ''' </summary>
     Private Function CalculateFormula()
 
@@ -521,6 +524,9 @@ Public Class MainForm
         ' Segments are stored from index 1, so index 0 is never used and at most 100 segments fit.
         Dim segments(100) As String
         Dim multipliers(100) As Integer
+        ' groupStart(d) is the last segment before the "(" open at depth d.
+        Dim groupStart(100) As Integer
+        Dim depth, multiplier, k As Integer
 
         resultText = ""
         totalMass = 0
@@ -558,6 +564,8 @@ Public Class MainForm
                         multipliers(segmentCount) = 1
                     End If
                     current = ""
+                    depth += 1
+                    groupStart(depth) = segmentCount
                 End If
 
 
@@ -569,13 +577,14 @@ Public Class MainForm
                     If current = "" Then
                     Else
                         segments(segmentCount) = current
+                        multipliers(segmentCount) = 1
                     End If
                     current = ""
                     digits = ""
                     ' A ")" at the very end has no digits after it, so the loop below never runs
                     ' and the multiplier is set here.
                     If position = Len(InputBox.Text) And Mid(InputBox.Text, Len(InputBox.Text), 1) = ")" Then
-                        multipliers(segmentCount) = 1
+                        multiplier = 1
                     End If
 
                     ' Reads the count after ")" and advances position past it, so "(OH)2" does not
@@ -587,11 +596,11 @@ Public Class MainForm
 
                             If digitPos = Len(InputBox.Text) Then
                                 If digits = "" Then
-                                    multipliers(segmentCount) = 1
+                                    multiplier = 1
                                     position = position + Len(digits)
                                     Exit For
                                 Else
-                                    multipliers(segmentCount) = CInt(digits)
+                                    multiplier = CInt(digits)
                                     position = position + Len(digits)
                                     Exit For
                                 End If
@@ -600,17 +609,21 @@ Public Class MainForm
                         Else
 
                             If digits = "" Then
-                                multipliers(segmentCount) = 1
+                                multiplier = 1
                                 position = position + Len(digits)
                                 Exit For
                             Else
-                                multipliers(segmentCount) = CInt(digits)
+                                multiplier = CInt(digits)
                                 position = position + Len(digits)
                                 Exit For
                             End If
 
                         End If
                     Next
+                    For k = groupStart(depth) + 1 To segmentCount
+                        multipliers(k) = multipliers(k) * multiplier
+                    Next
+                    If depth > 0 Then depth -= 1
 
                 End If
 

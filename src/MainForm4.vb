@@ -108,6 +108,8 @@ Partial Public Class MainForm4
 
         ' Draw the complete image onto the pictureBox
         _displayGraphics.DrawImage(_workImage, 0, 0)
+        _workGraphics.Dispose()
+        _displayGraphics.Dispose()
         ' The same _displayImage object is returned every time; only its pixels are replaced by
         ' the copy above.
         Return _displayImage
@@ -115,6 +117,7 @@ Partial Public Class MainForm4
     End Function
 
     Public Function ReleaseResources() As Object
+        _imageAttributes.Dispose()
         _imageAttributes = Nothing
         ' Only the three bitmaps loaded in LoadImages are disposed here; _displayImage, _workImage
         ' and _blankImage come from StartupModule._mainForm and are left as they are.
@@ -319,6 +322,9 @@ Partial Public Class MainForm4
         ' {1, 2}.
         Dim lw_con As Double, li_j, li_d, li_temp_z As Integer, ls_temp_currnum As String, li_e, li_f As Integer, li_m(100) As Integer, ls_frm(100) As String
         Dim ls_curr_mul As String
+        ' li_start(d) is the last segment before the "(" open at depth d; a ")" multiplies every
+        ' segment after it, nested groups included.
+        Dim li_start(100), li_depth, li_mult, li_k As Integer
         ' verify that input is numeric
 
         If IsNumeric(Me.ConcentrationInputBox.Text) And IsNumeric(Me.VolumeInputBox.Text) Then
@@ -363,6 +369,8 @@ Partial Public Class MainForm4
 
                     'clear for parenthesis
                     ls_temp_currnum = ""
+                    li_depth = li_depth + 1
+                    li_start(li_depth) = li_j
 
                 End If
 
@@ -375,6 +383,7 @@ Partial Public Class MainForm4
                     End If
                     If ls_temp_currnum <> "" Then
                         ls_frm(li_j) = ls_temp_currnum
+                        li_m(li_j) = 1
                     End If
                     ls_temp_currnum = ""
                     ls_curr_mul = ""
@@ -383,7 +392,7 @@ Partial Public Class MainForm4
                     ' and the scan below never runs.
                     If li_e = Len(Me.FormulaInputBox.Text) And Mid(Me.FormulaInputBox.Text, Len(Me.FormulaInputBox.Text), 1) = ")" Then
 
-                        li_m(li_j) = 1
+                        li_mult = 1
 
                     End If
 
@@ -397,10 +406,10 @@ Partial Public Class MainForm4
                             If li_f = Len(Me.FormulaInputBox.Text) Then
 
                                 If ls_curr_mul = "" Then
-                                    li_m(li_j) = 1
+                                    li_mult = 1
                                     li_e = li_e + Len(ls_curr_mul)
                                 Else
-                                    li_m(li_j) = ls_curr_mul
+                                    li_mult = ls_curr_mul
                                     li_e = li_e + Len(ls_curr_mul)
                                 End If
 
@@ -412,12 +421,12 @@ Partial Public Class MainForm4
                             ' keeps multiplier 1 and li_e stays on ")".
                             If ls_curr_mul = "" Then
 
-                                li_m(li_j) = 1
+                                li_mult = 1
                                 li_e = li_e + Len(ls_curr_mul)
                                 Exit For
                             Else
 
-                                li_m(li_j) = ls_curr_mul
+                                li_mult = ls_curr_mul
                                 li_e = li_e + Len(ls_curr_mul)
                                 Exit For
                             End If
@@ -425,6 +434,10 @@ Partial Public Class MainForm4
                         End If
 
                     Next
+                    For li_k = li_start(li_depth) + 1 To li_j
+                        li_m(li_k) = li_m(li_k) * li_mult
+                    Next
+                    If li_depth > 0 Then li_depth = li_depth - 1
 
                 End If
             Else

@@ -114,6 +114,8 @@ Partial Public Class MainForm5
 
         ' This single copy is what makes the finished frame appear.
         aTargetGraphics.DrawImage(aBmpDoubleBuffer, 0, 0)
+        aTargetGraphicsDoubleBuffer.Dispose()
+        aTargetGraphics.Dispose()
 
         Return aBmpTarget
 
@@ -121,6 +123,7 @@ Partial Public Class MainForm5
 
     Public Function ReleaseImages() As Object
         'end of load
+        aTransformedAttributes.Dispose()
         aTransformedAttributes = Nothing
         ' Only the bitmaps this form loaded from resources are disposed here.
         aSource2.Dispose()
@@ -521,6 +524,10 @@ Partial Public Class MainForm5
         Dim bigstrlen, izo1, tempv, asoftwaredevelopmentproject As Integer
         Dim izopos() As String
         Dim izoqty() As Integer
+        ' izostart(d) is the last segment before the bracket open at depth d, so a closing
+        ' bracket multiplies every segment after it, nested groups included.
+        Dim izostart(100) As Integer
+        Dim izodepth, izomult, izok As Integer
         ' Segments are stored from index 1 up to izocount; index 0 is never used.
         ReDim izopos(100)
         ReDim izoqty(100)
@@ -541,6 +548,8 @@ Partial Public Class MainForm5
                     If posbeg <> "" Then izopos(izocount) = posbeg
                     If posbeg <> "" Then izoqty(izocount) = 1
                     posbeg = ""
+                    izodepth = izodepth + 1
+                    izostart(izodepth) = izocount
                 End If
 
                 'end parenthesis found after "(" was found read for multiplier
@@ -548,11 +557,12 @@ Partial Public Class MainForm5
                     'Start a new element here
                     If posbeg <> "" Then izocount = izocount + 1
                     If posbeg <> "" Then izopos(izocount) = posbeg
+                    If posbeg <> "" Then izoqty(izocount) = 1
                     posbeg = ""
                     seepos = ""
                     'last element is a parenthesis
                     If izo1 = Len(FormulaInput.Text) And Mid(FormulaInput.Text, Len(FormulaInput.Text), 1) = ")" Then
-                        izoqty(izocount) = 1
+                        izomult = 1
                     End If
                     'If last item is ) then we need to assume a 1
                     'Now scan for a number just after the found ")"
@@ -563,11 +573,11 @@ Partial Public Class MainForm5
                             'If last item is a number
                             If tempv = Len(FormulaInput.Text) Then
                                 If seepos = "" Then
-                                    izoqty(izocount) = 1
+                                    izomult = 1
 
                                     izo1 = izo1 + Len(seepos)
                                 Else
-                                    izoqty(izocount) = CInt(seepos)
+                                    izomult = CInt(seepos)
                                     ' Advancing izo1 past the digits keeps the outer loop from
                                     ' reading them as formula text.
                                     izo1 = izo1 + Len(seepos)
@@ -577,18 +587,22 @@ Partial Public Class MainForm5
                         Else
                             'if last item is not a number then default to 1
                             If seepos = "" Then
-                                izoqty(izocount) = 1
+                                izomult = 1
 
                                 izo1 = izo1 + Len(seepos)
                                 Exit For
                             Else
-                                izoqty(izocount) = CInt(seepos)
+                                izomult = CInt(seepos)
                                 'add the length of izoqty to the current text seek pos
                                 izo1 = izo1 + Len(seepos)
                                 Exit For
                             End If
                         End If
                     Next tempv
+                    For izok = izostart(izodepth) + 1 To izocount
+                        izoqty(izok) = izoqty(izok) * izomult
+                    Next izok
+                    If izodepth > 0 Then izodepth = izodepth - 1
                 End If
             Else
                 ' Any character that is not a bracket, digits included, is collected into the

@@ -100,6 +100,8 @@ Partial Public Class MainForm6
         ' The finished frame is copied into blank. The same Bitmap is returned on every call, so
         ' the picture box always holds that one instance.
         g0.DrawImage(no_blank, 0, 0)
+        g.Dispose()
+        g0.Dispose()
         Return blank
     End Function
 
@@ -109,6 +111,7 @@ Partial Public Class MainForm6
     ''' </summary>
     Public Function ReleaseImages() As Object
         'Purpose: Released images from memory
+        Me.myImageAttributes.Dispose()
         Me.myImageAttributes = Nothing
         Me.black_no_blank.Dispose()
         Me.state_clear_pressed.Dispose()

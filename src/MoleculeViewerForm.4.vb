@@ -149,6 +149,8 @@ Partial Public Class MoleculeViewerForm
 		' The frame is composed on _baseBitmap first and copied to the returned bitmap in one
 		' call.
 		_backBufferGraphics.DrawImage(_baseBitmap, 0, 0)
+		_overlayGraphics.Dispose()
+		_backBufferGraphics.Dispose()
 		Return _buttonImageOne
 	End Function
 
@@ -157,6 +159,7 @@ Partial Public Class MoleculeViewerForm
 	''' RenderMolecule must not run after this. Always returns Nothing.
 	''' </summary>
 	Public Function ReleaseResources() As Object
+		_imageAttributes.Dispose()
 		_imageAttributes = Nothing
 		' Assigning Nothing to the Rectangle structure resets it to an empty rectangle.
 		_drawBounds = Nothing

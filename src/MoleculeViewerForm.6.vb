@@ -444,12 +444,14 @@ Partial Public Class MoleculeViewerForm
     Private Sub OnOpenFileClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles OpenMenuItem.Click
         If Me.RotateTimer.Enabled = True Then Me.RotateTimer.Enabled = False
         If Me.ToolBarButtonFive.Pushed = True Then Me.ToolBarButtonFive.Pushed = False
-        If Me.ToolBarButtonSix.Pushed = True Then Me.ToolBarButtonFive.Pushed = False
+        If Me.ToolBarButtonSix.Pushed = True Then Me.ToolBarButtonSix.Pushed = False
         ClearSelection()
 
         OpenFileDialog.Filter = "Molecule Files|*.txt;*.pdb"
+        OpenFileDialog.FileName = ""
         OpenFileDialog.ShowDialog()
-        ' The dialog's return value is not checked. Only a non-empty FileName leads to a load.
+        ' The dialog's return value is not checked. Cancel leaves FileName empty, and only a
+        ' non-empty FileName leads to a load.
         If OpenFileDialog.FileName <> "" Then
 
 

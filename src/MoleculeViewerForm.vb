@@ -160,9 +160,15 @@ Partial Public Class MoleculeViewerForm
     End Sub
 
     ''' <summary>
-    ''' Passes the disposing flag straight to the Form version so the base cleanup still runs.
+    ''' Disposes the timer, image list and file dialog, which no container holds, and passes the
+    ''' disposing flag to the Form version so the base cleanup still runs.
     ''' </summary>
     Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
+    If disposing Then
+        RotateTimer.Dispose()
+        ToolImages.Dispose()
+        OpenFileDialog.Dispose()
+    End If
     MyBase.Dispose(disposing)
     End Sub
 

@@ -303,6 +303,8 @@ Module RegistrationModule
         r12 = x1 * x2 + y1 * y2 + z1 * z2
 
         quot = r12 / (r1 * r2)
+        ' Rounding can put parallel vectors just outside -1 to 1, where Acos gives NaN.
+        quot = System.Math.Max(-1, System.Math.Min(1, quot))
         angle = System.Math.Acos(quot)
         Return angle * (180 / System.Math.PI)
     End Function

@@ -112,10 +112,13 @@ Public Class TrendForm
         End If
 
         g.DrawImage(b2, 0, 0)
+        g1.Dispose()
+        g.Dispose()
         Return b
     End Function
 
     Public Function ReleaseResources() As Object
+        ia.Dispose()
         ia = Nothing
         ' Only the bitmaps LoadImages created are disposed here. b, b2 and b3 come from
         ' StartupModule._mainForm and are left alone. RenderPlot cannot run after this.
@@ -196,7 +199,7 @@ Public Class TrendForm
 
         ' 199 is the bottom edge of the plot frame drawn in RenderPlot.
         If e.Y < 199 Then
-            For ii = 1 To 109
+            For ii = 1 To lNum
                 ' The 7 by 7 pixel hit box matches the 6 pixel circle drawn for each point, and
                 ' the first match wins. If nothing is hit, the labels repeat the last hit element,
                 ' since the fields keep their values. NumberLabel gets the atomic number and
@@ -263,6 +266,7 @@ Public Class TrendForm
             lY(ib) = 0
             lX(ib) = 0
         Next
+        lNum = 0
 
         Dim strInfo() As String
 
@@ -352,6 +356,7 @@ Public Class TrendForm
             lY(ib) = 0
             lX(ib) = 0
         Next
+        lNum = 0
 
 
         ValueLabel.Text = ""

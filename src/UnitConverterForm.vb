@@ -177,6 +177,8 @@ Partial Public Class UnitConverterForm
             Me._bufferGraphics.DrawImage(Me._calcPressedImage, Me._drawRect, 0, 0, Me._drawRect.Width, Me._drawRect.Height, GraphicsUnit.Pixel, Me._imageAttributes)
         End If
         Me._canvasGraphics.DrawImage(Me._bufferImage, 0, 0)
+        Me._bufferGraphics.Dispose()
+        Me._canvasGraphics.Dispose()
         Return Me._canvasImage
     End Function
 
@@ -185,6 +187,7 @@ Partial Public Class UnitConverterForm
     ''' called again on this instance. That is why this runs from Closing.
     ''' </summary>
     Public Function ReleaseResources() As Object
+        Me._imageAttributes.Dispose()
         Me._imageAttributes = Nothing
         Me._leftPartImage.Dispose()
         Me._angleTabImage.Dispose()
@@ -202,15 +205,15 @@ Partial Public Class UnitConverterForm
         Me._drawRect = Nothing
         Me._canvasGraphics = Nothing
         Me._bufferGraphics = Nothing
-        Array.Clear(Me._lengthUnits, 0, Me._lengthUnits.GetUpperBound(0))
-        Array.Clear(Me._massUnits, 0, Me._massUnits.GetUpperBound(0))
-        Array.Clear(Me._volumeUnits, 0, Me._volumeUnits.GetUpperBound(0))
-        Array.Clear(Me._powerUnits, 0, Me._powerUnits.GetUpperBound(0))
-        Array.Clear(Me._energyUnits, 0, Me._energyUnits.GetUpperBound(0))
-        Array.Clear(Me._forceUnits, 0, Me._forceUnits.GetUpperBound(0))
-        Array.Clear(Me._pressureUnits, 0, Me._pressureUnits.GetUpperBound(0))
-        Array.Clear(Me._angleUnits, 0, Me._angleUnits.GetUpperBound(0))
-        Array.Clear(Me._unitFactors, 0, Me._unitFactors.GetUpperBound(0))
+        Array.Clear(Me._lengthUnits, 0, Me._lengthUnits.Length)
+        Array.Clear(Me._massUnits, 0, Me._massUnits.Length)
+        Array.Clear(Me._volumeUnits, 0, Me._volumeUnits.Length)
+        Array.Clear(Me._powerUnits, 0, Me._powerUnits.Length)
+        Array.Clear(Me._energyUnits, 0, Me._energyUnits.Length)
+        Array.Clear(Me._forceUnits, 0, Me._forceUnits.Length)
+        Array.Clear(Me._pressureUnits, 0, Me._pressureUnits.Length)
+        Array.Clear(Me._angleUnits, 0, Me._angleUnits.Length)
+        Array.Clear(Me._unitFactors, 0, Me._unitFactors.Length)
         GC.Collect()
         Return Nothing
     End Function

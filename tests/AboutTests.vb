@@ -45,6 +45,8 @@ Public Class AboutTests
             Assert.True(turned, "methane turns")
             Assert.False(stray, "REGISTER without an owner name shows nothing")
             Assert.True(about.IsDisposed)
+            Assert.False(about.Timer1.Enabled, "closing stops the timer")
+            Assert.True(Released(GetField(about, "objDisplay")), "each frame releases its drawing surfaces")
         Finally
             t.Dispose()
             main.Close()

@@ -66,6 +66,10 @@ Public Class MolecularWeightTests
             Tap(f.MainPicture, 190, 170)
             Assert.Equal("K(OH)2", f.FormulaOutput.Text)
             Assert.Equal(73.112, CDbl(f.MassOutput.Text), 9)
+            ' A closing bracket keeps the inner group's count and multiplies by its own.
+            f.FormulaInput.Text = "((O)2)"
+            Tap(f.MainPicture, 190, 170)
+            Assert.Equal(31.998, CDbl(f.MassOutput.Text), 9)
             ChemRef.RegistrationModule.AngleValue = 1
             f.FormulaInput.Text = "xyz"
             Tap(f.MainPicture, 190, 170)
@@ -160,6 +164,9 @@ Public Class WeightFractionTests
             lines = f.OutputBox.Text.Split(New String() {vbCrLf}, StringSplitOptions.None)
             Assert.Equal("Input As: K(OH)2", lines(0))
             Assert.Equal("Elemental: KO2H2", lines(1))
+            f.InputBox.Text = "((O)2)"
+            Tap(f.DisplayPicture, 190, 170)
+            Assert.Equal("Elemental: O2", f.OutputBox.Text.Split(New String() {vbCrLf}, StringSplitOptions.None)(1))
 
             f.InputBox.Text = "h2o"
             Tap(f.DisplayPicture, 190, 170)
@@ -195,6 +202,7 @@ Public Class SolutionTests
             Assert.Equal("NaCl", f.FormulaResultBox.Text)
             Assert.Equal("58.443", f.MassResultBox.Text)
             Assert.Equal(14.61075, CDbl(f.WeightBox.Text), 9)
+            Assert.True(Released(GetField(f, "_workGraphics")), "each frame releases its drawing surfaces")
             Tap(f.MainPicture, 50, 175)
             For Each box As TextBox In New TextBox() {f.FormulaInputBox, f.ConcentrationInputBox, f.VolumeInputBox, f.FormulaResultBox, f.MassResultBox, f.WeightBox}
                 Assert.Equal("", box.Text)
@@ -225,6 +233,9 @@ Public Class SolutionTests
             Tap(f.MainPicture, 180, 175)
             Assert.Equal("(OH)2", f.FormulaResultBox.Text)
             Assert.Equal(34.014, CDbl(f.MassResultBox.Text), 9)
+            f.FormulaInputBox.Text = "((O)2)"
+            Tap(f.MainPicture, 180, 175)
+            Assert.Equal(31.998, CDbl(f.MassResultBox.Text), 9)
 
             f.FormulaInputBox.Text = "zno"
             Tap(f.MainPicture, 180, 175)

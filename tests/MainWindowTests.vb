@@ -60,6 +60,7 @@ Public Class MainWindowTests
             Mouse(main.picMain, "OnMouseMove", 100, 48)
             Assert.Equal("Fe", GetField(main, "strActiveElement"))
             Assert.True(IsYellow(frame, 94, 48), "iron outlined")
+            Assert.True(Released(main.objDisplay) AndAlso Released(main.objScreenBack), "each frame releases its drawing surfaces")
 
             Mouse(main.picMain, "OnMouseMove", 10, 61)
             Mouse(main.picMain, "OnMouseDown", 10, 61)

@@ -98,6 +98,7 @@ Public Class MoleculeViewerTests
             Assert.Equal(21, Atoms(v).Length)
             Assert.Same(StartupModule._mainForm.objDisplayBitmap, v.MainPicture.Image)
             Assert.Contains(Color.FromArgb(128, 128, 128).ToArgb(), Pixels(v).Keys)
+            Assert.True(Released(GetField(v, "_overlayGraphics")), "each frame releases its drawing surfaces")
             For Each item As MenuItem In {v.ScMenuItem, v.BccMenuItem, v.Ax2eMenuItem, v.Ax3eMenuItem, v.Ax4eMenuItem, v.VseprSquarePyramidalMenuItem, v.VseprBentTwoLonePairMenuItem, v.Ax3e2MenuItem, v.VseprSquarePlanarMenuItem, v.PropeneMenuItem, v.PropyneMenuItem, v.EthanolMenuItem, v.OpenMenuItem, v.TwoButanoneMenuItem, v.AcetaldehydeMenuItem, v.FormaldehydeMenuItem, v.FormicAcidMenuItem, v.AceticAcidMenuItem}
                 Assert.False(item.Enabled, item.Text)
             Next

@@ -65,6 +65,7 @@ Public Class UnitConverterTests
             Assert.Equal("1000", Convert(f, 4, 9, 11, "1"))
             Assert.Equal("kilometers", fromCombo.Text)
             Assert.Equal("meters", toCombo.Text)
+            Assert.True(Released(GetField(f, "_bufferGraphics")), "each frame releases its drawing surfaces")
             f.Close()
             Assert.True(main.Visible)
         Finally
@@ -159,6 +160,11 @@ Public Class TrendTests
             Assert.Equal(New Integer() {80}, Points(Of Integer)(f, "lY"))
             Plot(f, 24, 26)
             Assert.Equal(New Integer() {80, 80, 80}, Points(Of Integer)(f, "lY"))
+            ' A range with no data (start above end) is reported and leaves no points behind.
+            Using OnModal(Sub(m) m.Close())
+                Plot(f, 11, 1)
+            End Using
+            Assert.Empty(Points(Of Integer)(f, "lX"))
             f.Close()
             Assert.True(main.Visible)
         Finally

@@ -80,6 +80,16 @@ Public Module TestSupport
         Return target.GetType().GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(target, args)
     End Function
 
+    ''' <summary>True once a drawing surface has been disposed (any use of it then throws).</summary>
+    Public Function Released(ByVal g As Graphics) As Boolean
+        Try
+            Dim bounds As RectangleF = g.ClipBounds
+            Return False
+        Catch ex As ArgumentException
+            Return True
+        End Try
+    End Function
+
     ''' <summary>Reads a private field of a form.</summary>
     Public Function GetField(ByVal target As Object, ByVal name As String) As Object
         Return target.GetType().GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(target)
