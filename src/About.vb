@@ -337,8 +337,8 @@ Partial Public Class About
             ' exactly.
             If txtCool.Text = RegistrationModule.ComputeRegistrationCode Then
                 ' The stored record is five comma-separated fields in this order: user value,
-                ' ParsedValueOne, ParsedValueTwo, ParsedValueThree, image path.
-                RegistrationModule.WriteLicenseFile(RegistrationModule.ComputeRegistrationCode & "," & RegistrationModule.ParsedValueOne.ToString & "," & RegistrationModule.ParsedValueTwo.ToString & "," & RegistrationModule.ParsedValueThree.ToString & "," & RegistrationModule.ParsedText)
+                ' UseSignificantDigits, CaseInsensitive, ShowTrendLabels, image path.
+                RegistrationModule.WriteLicenseFile(RegistrationModule.ComputeRegistrationCode & "," & RegistrationModule.UseSignificantDigits.ToString & "," & RegistrationModule.CaseInsensitive.ToString & "," & RegistrationModule.ShowTrendLabels.ToString & "," & RegistrationModule.ImagePath)
                 ' Registered status is only read at load, so the user is told to restart before
                 ' the change shows.
                 MsgBox("Registration was successful!  Please click ok to terminate the application, and restart for changes to take effect.", MsgBoxStyle.Information, "Registration Success!")

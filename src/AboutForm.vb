@@ -362,7 +362,7 @@ Public Class AboutForm
         If (RegistrationTextBox.Text = RegistrationModule.ComputeRegistrationCode()) Then
             ' The licence line is comma-separated in this order: code, the three parsed values,
             ' then the parsed text.
-            RegistrationModule.WriteLicenseFile(RegistrationModule.ComputeRegistrationCode() + "," + RegistrationModule.ParsedValueOne.ToString + "," + RegistrationModule.ParsedValueTwo.ToString + "," + RegistrationModule.ParsedValueThree.ToString + "," + RegistrationModule.ParsedText)
+            RegistrationModule.WriteLicenseFile(RegistrationModule.ComputeRegistrationCode() + "," + RegistrationModule.UseSignificantDigits.ToString + "," + RegistrationModule.CaseInsensitive.ToString + "," + RegistrationModule.ShowTrendLabels.ToString + "," + RegistrationModule.ImagePath)
             MsgBox(MessageLookup.GetMessage(13), MsgBoxStyle.Information, MessageLookup.GetMessage(14))
             ' After a successful write the form closes, the shared forms are released, and the
             ' whole application is told to exit.

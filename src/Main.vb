@@ -22,7 +22,7 @@ Partial Public Class Main
 
     ''' <summary>
     ''' Embedded background resources chosen by the markers "Default1", "Default2" and "Default3"
-    ''' stored in ParsedText.
+    ''' stored in ImagePath.
     ''' </summary>
     Dim strBackground1 As String = "z_Back_Bubbles.PNG"
     Dim strBackground2 As String = "z_Back_Fern.jpg"
@@ -64,7 +64,7 @@ Partial Public Class Main
     End Sub
 
     ''' <summary>
-    ''' Loads the background named by ParsedText into the three working bitmaps, and the table
+    ''' Loads the background named by ImagePath into the three working bitmaps, and the table
     ''' sprite from resources. Must run before any draw.
     ''' </summary>
     Function GraphicsInit()
@@ -73,29 +73,29 @@ Partial Public Class Main
         ' Pure white pixels in the table sprite become transparent when drawn with atrImage, so
         ' the background shows through around the cells.
         atrImage.SetColorKey(Color.White, Color.White)
-        ' ParsedText holds either a file path from the image picker or one of the markers
+        ' ImagePath holds either a file path from the image picker or one of the markers
         ' "Default1" to "Default3". Three other cases all fall through to background 1: a path
         ' whose file no longer exists, an empty value, and any other text. The bitmap shown is a
         ' 32-bit copy where the source may be 24-bit (JPEG, BMP): Mono's PictureBox paints no 24-bit
         ' image.
-        If ParsedText <> "" And File.Exists(ParsedText) = True Then
-            objDisplayBitmap = New Bitmap(New Bitmap(ParsedText))
-            objScreenBackBitmap = New Bitmap(ParsedText)
-            objStaticBackground = New Bitmap(ParsedText)
+        If ImagePath <> "" And File.Exists(ImagePath) = True Then
+            objDisplayBitmap = New Bitmap(New Bitmap(ImagePath))
+            objScreenBackBitmap = New Bitmap(ImagePath)
+            objStaticBackground = New Bitmap(ImagePath)
         Else
 
-            If ParsedText = "Default1" Or ParsedText = "Default2" Or ParsedText = "Default3" Then
-                If ParsedText = "Default1" Then
+            If ImagePath = "Default1" Or ImagePath = "Default2" Or ImagePath = "Default3" Then
+                If ImagePath = "Default1" Then
                     objDisplayBitmap = New Bitmap(asm.GetManifestResourceStream(asm.GetName.Name & "." & strBackground1))
                     objScreenBackBitmap = New Bitmap(asm.GetManifestResourceStream(asm.GetName.Name & "." & strBackground1))
                     objStaticBackground = New Bitmap(asm.GetManifestResourceStream(asm.GetName.Name & "." & strBackground1))
                 End If
-                If ParsedText = "Default2" Then
+                If ImagePath = "Default2" Then
                     objDisplayBitmap = New Bitmap(New Bitmap(asm.GetManifestResourceStream(asm.GetName.Name & "." & strBackground2)))
                     objScreenBackBitmap = New Bitmap(asm.GetManifestResourceStream(asm.GetName.Name & "." & strBackground2))
                     objStaticBackground = New Bitmap(asm.GetManifestResourceStream(asm.GetName.Name & "." & strBackground2))
                 End If
-                If ParsedText = "Default3" Then
+                If ImagePath = "Default3" Then
                     objDisplayBitmap = New Bitmap(New Bitmap(asm.GetManifestResourceStream(asm.GetName.Name & "." & strBackground3)))
                     objScreenBackBitmap = New Bitmap(asm.GetManifestResourceStream(asm.GetName.Name & "." & strBackground3))
                     objStaticBackground = New Bitmap(asm.GetManifestResourceStream(asm.GetName.Name & "." & strBackground3))
@@ -233,15 +233,15 @@ Partial Public Class Main
 
         GraphicsInit()
 
-        If ParsedText = "Default1" Then
+        If ImagePath = "Default1" Then
             mnuDefault1.Checked = True
         End If
 
-        If ParsedText = "Default2" Then
+        If ImagePath = "Default2" Then
             mnuDefault2.Checked = True
         End If
 
-        If ParsedText = "Default3" Then
+        If ImagePath = "Default3" Then
             mnuDefault3.Checked = True
         End If
 
@@ -1246,13 +1246,13 @@ Partial Public Class Main
     End Sub
 
     Private Sub mnuOrganicGroups_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuOrganicGroups.Click
-        Dim thisForm As New MainForm2
+        Dim thisForm As New FunctionalGroupsForm
         thisForm.Show()
         StartupModule._mainForm.Visible = False
     End Sub
 
     Private Sub mnuMolCalculator_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuMolCalculator.Click
-        Dim thisForm As New MainForm5
+        Dim thisForm As New MolecularWeightForm
         thisForm.Show()
         StartupModule._mainForm.Visible = False
     End Sub
@@ -1276,13 +1276,13 @@ Partial Public Class Main
     End Sub
 
     Private Sub mnuSolution_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSolution.Click
-        Dim thisForm As New MainForm4
+        Dim thisForm As New SolutionForm
         thisForm.Show()
         StartupModule._mainForm.Visible = False
     End Sub
 
     Private Sub mnuMolMassConv_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuMolMassConv.Click
-        Dim thisForm As New MainForm6
+        Dim thisForm As New MolMassForm
         thisForm.Show()
         StartupModule._mainForm.Visible = False
     End Sub
@@ -1294,7 +1294,7 @@ Partial Public Class Main
     End Sub
 
     Private Sub mnuMolAnalyse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuMolAnalyse.Click
-        Dim thisForm As New MainForm
+        Dim thisForm As New WeightFractionForm
         thisForm.Show()
         StartupModule._mainForm.Visible = False
     End Sub
@@ -1307,26 +1307,26 @@ Partial Public Class Main
         ' Settings are written before the existence check, so a path that cannot be opened is
         ' still saved. On the next start GraphicsInit then falls back to background 1.
         If OpenFileDialog1.FileName <> "" Then
-            ParsedText = OpenFileDialog1.FileName
+            ImagePath = OpenFileDialog1.FileName
             ' The settings record is comma-separated: the first five characters of the current
-            ' settings string, then ParsedValueOne, ParsedValueTwo, ParsedValueThree, then the image path. ReadLicenseFile()
+            ' settings string, then UseSignificantDigits, CaseInsensitive, ShowTrendLabels, then the image path. ReadLicenseFile()
             ' must return at least five characters, or Substring throws.
             WriteLicenseFile(ReadLicenseFile().Substring(0, 5) & "," & _
-                            ParsedValueOne.ToString() & "," & _
-                            ParsedValueTwo.ToString() & "," & _
-                            ParsedValueThree.ToString() & "," & _
-                            ParsedText)
+                            UseSignificantDigits.ToString() & "," & _
+                            CaseInsensitive.ToString() & "," & _
+                            ShowTrendLabels.ToString() & "," & _
+                            ImagePath)
 
             ' The old bitmaps are disposed only after the new file is confirmed to exist. A
             ' missing file therefore leaves the current background showing.
-            If ParsedText <> "" And File.Exists(ParsedText) = True Then
+            If ImagePath <> "" And File.Exists(ImagePath) = True Then
                 objDisplayBitmap.Dispose()
                 objScreenBackBitmap.Dispose()
                 objStaticBackground.Dispose()
 
-                objDisplayBitmap = New Bitmap(New Bitmap(ParsedText))
-                objScreenBackBitmap = New Bitmap(ParsedText)
-                objStaticBackground = New Bitmap(ParsedText)
+                objDisplayBitmap = New Bitmap(New Bitmap(ImagePath))
+                objScreenBackBitmap = New Bitmap(ImagePath)
+                objStaticBackground = New Bitmap(ImagePath)
                 picMain.Image = GraphicsDrawBackgroundAndSprite()
                 ' Choosing a custom file unchecks all three default entries.
                 mnuDefault1.Checked = False
@@ -1341,13 +1341,13 @@ Partial Public Class Main
         mnuDefault1.Checked = True
         mnuDefault2.Checked = False
         mnuDefault3.Checked = False
-        ParsedText = "Default1"
+        ImagePath = "Default1"
         ' Same record layout as in mnuBackground_Click, with the marker in place of a path.
         WriteLicenseFile(ReadLicenseFile().Substring(0, 5) & "," & _
-                            ParsedValueOne.ToString() & "," & _
-                            ParsedValueTwo.ToString() & "," & _
-                            ParsedValueThree.ToString() & "," & _
-                            ParsedText)
+                            UseSignificantDigits.ToString() & "," & _
+                            CaseInsensitive.ToString() & "," & _
+                            ShowTrendLabels.ToString() & "," & _
+                            ImagePath)
 
         ' The old bitmaps are disposed before the replacements load, so all three are swapped
         ' together and picMain gets the new frame below.
@@ -1365,13 +1365,13 @@ Partial Public Class Main
         mnuDefault1.Checked = False
         mnuDefault2.Checked = True
         mnuDefault3.Checked = False
-        ParsedText = "Default2"
+        ImagePath = "Default2"
         ' Same record layout as in mnuBackground_Click, with the marker in place of a path.
         WriteLicenseFile(ReadLicenseFile().Substring(0, 5) & "," & _
-                            ParsedValueOne.ToString() & "," & _
-                            ParsedValueTwo.ToString() & "," & _
-                            ParsedValueThree.ToString() & "," & _
-                            ParsedText)
+                            UseSignificantDigits.ToString() & "," & _
+                            CaseInsensitive.ToString() & "," & _
+                            ShowTrendLabels.ToString() & "," & _
+                            ImagePath)
 
 
         objDisplayBitmap.Dispose()
@@ -1389,13 +1389,13 @@ Partial Public Class Main
         mnuDefault1.Checked = False
         mnuDefault2.Checked = False
         mnuDefault3.Checked = True
-        ParsedText = "Default3"
+        ImagePath = "Default3"
         ' Same record layout as in mnuBackground_Click, with the marker in place of a path.
         WriteLicenseFile(ReadLicenseFile().Substring(0, 5) & "," & _
-                            ParsedValueOne.ToString() & "," & _
-                            ParsedValueTwo.ToString() & "," & _
-                            ParsedValueThree.ToString() & "," & _
-                            ParsedText)
+                            UseSignificantDigits.ToString() & "," & _
+                            CaseInsensitive.ToString() & "," & _
+                            ShowTrendLabels.ToString() & "," & _
+                            ImagePath)
 
         objDisplayBitmap.Dispose()
         objScreenBackBitmap.Dispose()

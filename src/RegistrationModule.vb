@@ -13,11 +13,11 @@ Module RegistrationModule
     Public RegisteredUserName As String
     Public RegistrationCode As String
     Public StatusCode As Integer
-    Public ParsedValueOne As Integer
-    Public ParsedValueTwo As Integer
-    Public ParsedValueThree As Integer
-    Public ParsedText As String
-    Public AngleValue As Double
+    Public UseSignificantDigits As Integer
+    Public CaseInsensitive As Integer
+    Public ShowTrendLabels As Integer
+    Public ImagePath As String
+    Public LastMolarMass As Double
 
     <DllImport("coredll.dll", EntryPoint:="CreateProcess")> _
     Public Function CreateProcess(ByVal imageName As String, ByVal cmdLine As String, ByVal lpProcessAttributes As IntPtr, ByVal lpThreadAttributes As IntPtr, ByVal boolInheritHandles As Integer, ByVal dwCreationFlags As Integer, ByVal lpEnvironment As IntPtr, ByVal lpCurrentDir As IntPtr, ByVal si() As Byte, ByVal pi As ProcessInformation) As Integer
@@ -330,10 +330,10 @@ Module RegistrationModule
 
             arrUserInfo = strUserInfo.Split(",")
 
-            ParsedValueOne = arrUserInfo(1)
-            ParsedValueTwo = arrUserInfo(2)
-            ParsedValueThree = arrUserInfo(3)
-            ParsedText = arrUserInfo(4)
+            UseSignificantDigits = arrUserInfo(1)
+            CaseInsensitive = arrUserInfo(2)
+            ShowTrendLabels = arrUserInfo(3)
+            ImagePath = arrUserInfo(4)
 
             'Compares the string form the file with a new string created with just registry info. If they match, the user is presumed registered.
             If strUserInfo.Substring(0, 5) = ComputeRegistrationCode() Then

@@ -57,10 +57,10 @@ Module StartupModule
 
             arrUserInfo = strUserInfo.Split(",")
 
-            RegistrationModule.ParsedValueOne = arrUserInfo(1)
-            RegistrationModule.ParsedValueTwo = arrUserInfo(2)
-            RegistrationModule.ParsedValueThree = arrUserInfo(3)
-            RegistrationModule.ParsedText = arrUserInfo(4)
+            RegistrationModule.UseSignificantDigits = arrUserInfo(1)
+            RegistrationModule.CaseInsensitive = arrUserInfo(2)
+            RegistrationModule.ShowTrendLabels = arrUserInfo(3)
+            RegistrationModule.ImagePath = arrUserInfo(4)
 
             If strUserInfo.Substring(0, 5) = RegistrationModule.ComputeRegistrationCode Then
                 RegistrationModule.RegisteredUserName = RegistrationModule.CleanRegistryText

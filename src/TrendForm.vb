@@ -137,12 +137,12 @@ Public Class TrendForm
 
     Private Sub TrendForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        ' ParsedValueThree restores the saved label choice. Any value other than 0 or 1 leaves the
+        ' ShowTrendLabels restores the saved label choice. Any value other than 0 or 1 leaves the
         ' menu item as designed.
-        If RegistrationModule.ParsedValueThree = 0 Then
+        If RegistrationModule.ShowTrendLabels = 0 Then
             LabelsMenuItem.Checked = False
         End If
-        If RegistrationModule.ParsedValueThree = 1 Then
+        If RegistrationModule.ShowTrendLabels = 1 Then
 
             LabelsMenuItem.Checked = True
         End If
@@ -370,27 +370,27 @@ Public Class TrendForm
         If LabelsMenuItem.Checked = True Then
             LabelsMenuItem.Checked = False
             If LabelsMenuItem.Checked = False Then
-                RegistrationModule.ParsedValueThree = 0
+                RegistrationModule.ShowTrendLabels = 0
             End If
             If LabelsMenuItem.Checked = True Then
-                RegistrationModule.ParsedValueThree = 1
+                RegistrationModule.ShowTrendLabels = 1
             End If
 
             ' The first five characters of the file are kept, and the label flag is written as the
             ' fourth comma-separated field. The change shows on the next render.
-            RegistrationModule.WriteLicenseFile(RegistrationModule.ReadLicenseFile().Substring(0, 5) & "," & RegistrationModule.ParsedValueOne.ToString & "," & RegistrationModule.ParsedValueTwo.ToString & "," & RegistrationModule.ParsedValueThree.ToString & "," & RegistrationModule.ParsedText)
+            RegistrationModule.WriteLicenseFile(RegistrationModule.ReadLicenseFile().Substring(0, 5) & "," & RegistrationModule.UseSignificantDigits.ToString & "," & RegistrationModule.CaseInsensitive.ToString & "," & RegistrationModule.ShowTrendLabels.ToString & "," & RegistrationModule.ImagePath)
         Else
             If LabelsMenuItem.Checked = False Then
                 LabelsMenuItem.Checked = True
                 If LabelsMenuItem.Checked = False Then
-                    RegistrationModule.ParsedValueThree = 0
+                    RegistrationModule.ShowTrendLabels = 0
                 End If
                 If LabelsMenuItem.Checked = True Then
-                    RegistrationModule.ParsedValueThree = 1
+                    RegistrationModule.ShowTrendLabels = 1
                 End If
 
 
-                RegistrationModule.WriteLicenseFile(RegistrationModule.ReadLicenseFile().Substring(0, 5) & "," & RegistrationModule.ParsedValueOne.ToString & "," & RegistrationModule.ParsedValueTwo.ToString & "," & RegistrationModule.ParsedValueThree.ToString & "," & RegistrationModule.ParsedText)
+                RegistrationModule.WriteLicenseFile(RegistrationModule.ReadLicenseFile().Substring(0, 5) & "," & RegistrationModule.UseSignificantDigits.ToString & "," & RegistrationModule.CaseInsensitive.ToString & "," & RegistrationModule.ShowTrendLabels.ToString & "," & RegistrationModule.ImagePath)
             End If
         End If
     End Sub

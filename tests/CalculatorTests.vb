@@ -6,8 +6,8 @@ Public MustInherit Class CalculatorTestBase
     ''' <summary>Starts the main window with both options off and opens a tool from its menu.</summary>
     Protected Shared Function Open(Of T As Form)(ByVal item As Func(Of ChemRef.Main, MenuItem)) As T
         Dim main As ChemRef.Main = StartMain()
-        ChemRef.RegistrationModule.ParsedValueOne = 0
-        ChemRef.RegistrationModule.ParsedValueTwo = 0
+        ChemRef.RegistrationModule.UseSignificantDigits = 0
+        ChemRef.RegistrationModule.CaseInsensitive = 0
         item(main).PerformClick()
         For Each f As Form In Application.OpenForms
             If TypeOf f Is T Then Return f
@@ -35,14 +35,14 @@ Public Class MolecularWeightTests
 
     <Fact>
     Public Sub EqualsShowsFormulaAndMassAndKeepsTheMass()
-        Dim f As ChemRef.MainForm5 = Open(Of ChemRef.MainForm5)(Function(m) m.mnuMolCalculator)
+        Dim f As ChemRef.MolecularWeightForm = Open(Of ChemRef.MolecularWeightForm)(Function(m) m.mnuMolCalculator)
         Try
             Assert.False(ChemRef.StartupModule._mainForm.Visible)
             f.FormulaInput.Text = "H2O"
             Tap(f.MainPicture, 190, 170)
             Assert.Equal("H2O", f.FormulaOutput.Text)
             Assert.Equal("18.015", f.MassOutput.Text)
-            Assert.Equal(18.015, ChemRef.RegistrationModule.AngleValue, 9)
+            Assert.Equal(18.015, ChemRef.RegistrationModule.LastMolarMass, 9)
             Tap(f.MainPicture, 100, 170)
             Assert.Equal("", f.FormulaInput.Text)
             f.Close()
@@ -54,7 +54,7 @@ Public Class MolecularWeightTests
 
     <Fact>
     Public Sub BracketsMultiplyAndNoElementsIsReported()
-        Dim f As ChemRef.MainForm5 = Open(Of ChemRef.MainForm5)(Function(m) m.mnuMolCalculator)
+        Dim f As ChemRef.MolecularWeightForm = Open(Of ChemRef.MolecularWeightForm)(Function(m) m.mnuMolCalculator)
         Try
             Assert.NotEqual(17, ChemRef.RegistrationModule.StatusCode)
             Assert.Equal(6, f.FormulaInput.MaxLength)
@@ -70,12 +70,12 @@ Public Class MolecularWeightTests
             f.FormulaInput.Text = "((O)2)"
             Tap(f.MainPicture, 190, 170)
             Assert.Equal(31.998, CDbl(f.MassOutput.Text), 9)
-            ChemRef.RegistrationModule.AngleValue = 1
+            ChemRef.RegistrationModule.LastMolarMass = 1
             f.FormulaInput.Text = "xyz"
             Tap(f.MainPicture, 190, 170)
             Assert.Equal("No elements detected!", f.FormulaOutput.Text)
             Assert.Equal("", f.MassOutput.Text)
-            Assert.Equal(1, ChemRef.RegistrationModule.AngleValue)
+            Assert.Equal(1, ChemRef.RegistrationModule.LastMolarMass)
         Finally
             CloseAll(f)
         End Try
@@ -83,7 +83,7 @@ Public Class MolecularWeightTests
 
     <Fact>
     Public Sub OptionsRoundAndIgnoreCaseAndAreRestoredAtLoad()
-        Dim f As ChemRef.MainForm5 = Open(Of ChemRef.MainForm5)(Function(m) m.mnuMolCalculator)
+        Dim f As ChemRef.MolecularWeightForm = Open(Of ChemRef.MolecularWeightForm)(Function(m) m.mnuMolCalculator)
         Try
             f.FormulaInput.Text = "zno"
             Tap(f.MainPicture, 190, 170)
@@ -96,7 +96,7 @@ Public Class MolecularWeightTests
             Assert.Equal("10", SavedOptions())
             Tap(f.MainPicture, 190, 170)
             Assert.Equal("81.38", f.MassOutput.Text)
-            Assert.Equal(81.379, ChemRef.RegistrationModule.AngleValue, 9)
+            Assert.Equal(81.379, ChemRef.RegistrationModule.LastMolarMass, 9)
 
             f.CaseInsensitiveItem.PerformClick()
             Assert.Equal("11", SavedOptions())
@@ -108,14 +108,14 @@ Public Class MolecularWeightTests
 
             ChemRef.StartupModule._mainForm.mnuMolCalculator.PerformClick()
             For Each o As Form In Application.OpenForms
-                If TypeOf o Is ChemRef.MainForm5 Then f = o
+                If TypeOf o Is ChemRef.MolecularWeightForm Then f = o
             Next
             Assert.True(f.SignificantDigitsItem.Checked)
             Assert.True(f.CaseInsensitiveItem.Checked)
             f.SignificantDigitsItem.PerformClick()
             f.CaseInsensitiveItem.PerformClick()
             Assert.Equal("00", SavedOptions())
-            Assert.Equal(0, ChemRef.RegistrationModule.ParsedValueOne)
+            Assert.Equal(0, ChemRef.RegistrationModule.UseSignificantDigits)
         Finally
             CloseAll(f)
         End Try
@@ -128,7 +128,7 @@ Public Class WeightFractionTests
 
     <Fact>
     Public Sub EqualsListsTotalAndSharesLargestFirst()
-        Dim f As ChemRef.MainForm = Open(Of ChemRef.MainForm)(Function(m) m.mnuMolAnalyse)
+        Dim f As ChemRef.WeightFractionForm = Open(Of ChemRef.WeightFractionForm)(Function(m) m.mnuMolAnalyse)
         Try
             f.InputBox.Text = "H2O"
             Tap(f.DisplayPicture, 190, 170)
@@ -149,7 +149,7 @@ Public Class WeightFractionTests
 
     <Fact>
     Public Sub CountsMergeBracketsMultiplyAndCaseOption()
-        Dim f As ChemRef.MainForm = Open(Of ChemRef.MainForm)(Function(m) m.mnuMolAnalyse)
+        Dim f As ChemRef.WeightFractionForm = Open(Of ChemRef.WeightFractionForm)(Function(m) m.mnuMolAnalyse)
         Try
             Assert.Equal(6, f.InputBox.MaxLength)
             f.InputBox.Text = "C2H5OH"
@@ -189,7 +189,7 @@ Public Class SolutionTests
 
     <Fact>
     Public Sub CalculateGivesMolarMassAndMassToWeighOut()
-        Dim f As ChemRef.MainForm4 = Open(Of ChemRef.MainForm4)(Function(m) m.mnuSolution)
+        Dim f As ChemRef.SolutionForm = Open(Of ChemRef.SolutionForm)(Function(m) m.mnuSolution)
         Try
             f.FormulaInputBox.Text = "NaCl"
             f.ConcentrationInputBox.Text = "1"
@@ -216,7 +216,7 @@ Public Class SolutionTests
 
     <Fact>
     Public Sub UnitsBracketsOptionsAndNoElements()
-        Dim f As ChemRef.MainForm4 = Open(Of ChemRef.MainForm4)(Function(m) m.mnuSolution)
+        Dim f As ChemRef.SolutionForm = Open(Of ChemRef.SolutionForm)(Function(m) m.mnuSolution)
         Try
             Assert.Equal(6, f.FormulaInputBox.MaxLength)
             f.FormulaInputBox.Text = "Ca(OH)"
@@ -263,15 +263,15 @@ Public Class MolMassTests
 
     <Fact>
     Public Sub RetrieveTheWeightCalculatorsMassAndConvertBothWays()
-        Dim w As ChemRef.MainForm5 = Open(Of ChemRef.MainForm5)(Function(m) m.mnuMolCalculator)
-        Dim f As ChemRef.MainForm6 = Nothing
+        Dim w As ChemRef.MolecularWeightForm = Open(Of ChemRef.MolecularWeightForm)(Function(m) m.mnuMolCalculator)
+        Dim f As ChemRef.MolMassForm = Nothing
         Try
             w.FormulaInput.Text = "H2O"
             Tap(w.MainPicture, 190, 170)
             w.Close()
             ChemRef.StartupModule._mainForm.mnuMolMassConv.PerformClick()
             For Each o As Form In Application.OpenForms
-                If TypeOf o Is ChemRef.MainForm6 Then f = o
+                If TypeOf o Is ChemRef.MolMassForm Then f = o
             Next
             Tap(f.MainPictureBox, 180, 75)
             Assert.Equal("18.015", f.MolarMassTextBox.Text)
@@ -301,18 +301,18 @@ Public Class CalculatorAboutTests
     <Fact>
     Public Sub AboutOfEachCalculatorShowsTheDialogUntilOk()
         Dim unregistered As String = ChemRef.MessageLookup.GetMessage(8)
-        Dim f As Form = Open(Of ChemRef.MainForm5)(Function(m) m.mnuMolCalculator)
+        Dim f As Form = Open(Of ChemRef.MolecularWeightForm)(Function(m) m.mnuMolCalculator)
         Try
-            Assert.Equal(unregistered, ShowAbout(CType(f, ChemRef.MainForm5).AboutItem))
+            Assert.Equal(unregistered, ShowAbout(CType(f, ChemRef.MolecularWeightForm).AboutItem))
             CloseAll(f)
-            f = Open(Of ChemRef.MainForm)(Function(m) m.mnuMolAnalyse)
-            Assert.Equal(unregistered, ShowAbout(CType(f, ChemRef.MainForm).AboutItem))
+            f = Open(Of ChemRef.WeightFractionForm)(Function(m) m.mnuMolAnalyse)
+            Assert.Equal(unregistered, ShowAbout(CType(f, ChemRef.WeightFractionForm).AboutItem))
             CloseAll(f)
-            f = Open(Of ChemRef.MainForm4)(Function(m) m.mnuSolution)
-            Assert.Equal(unregistered, ShowAbout(CType(f, ChemRef.MainForm4).AboutItem))
+            f = Open(Of ChemRef.SolutionForm)(Function(m) m.mnuSolution)
+            Assert.Equal(unregistered, ShowAbout(CType(f, ChemRef.SolutionForm).AboutItem))
             CloseAll(f)
-            f = Open(Of ChemRef.MainForm6)(Function(m) m.mnuMolMassConv)
-            Assert.Equal(unregistered, ShowAbout(CType(f, ChemRef.MainForm6).AboutMenuItem))
+            f = Open(Of ChemRef.MolMassForm)(Function(m) m.mnuMolMassConv)
+            Assert.Equal(unregistered, ShowAbout(CType(f, ChemRef.MolMassForm).AboutMenuItem))
             Assert.True(f.Visible)
         Finally
             CloseAll(f)

@@ -122,7 +122,7 @@ Public Class MainWindowTests
                 For k As Integer = 1 To 3
                     Assert.Equal(k = n, items(k).Checked)
                 Next
-                Assert.Equal("Default" & n, ChemRef.RegistrationModule.ParsedText)
+                Assert.Equal("Default" & n, ChemRef.RegistrationModule.ImagePath)
                 Assert.Equal("Default" & n, RecordField(4))
                 Assert.Equal(record.Substring(0, 5), ChemRef.RegistrationModule.ReadLicenseFile().Substring(0, 5))
                 Assert.NotSame(old, main.objDisplayBitmap)
@@ -134,7 +134,7 @@ Public Class MainWindowTests
         Finally
             main.Close()
             WriteSettings(record)
-            ChemRef.RegistrationModule.ParsedText = Nothing
+            ChemRef.RegistrationModule.ImagePath = Nothing
         End Try
     End Sub
 
@@ -156,7 +156,7 @@ Public Class MainWindowTests
                 main.mnuBackGround.PerformClick()
             End Using
             Assert.True(listed, "the dialog lists the JPEG")
-            Assert.Equal(file, ChemRef.RegistrationModule.ParsedText)
+            Assert.Equal(file, ChemRef.RegistrationModule.ImagePath)
             Assert.Equal(file, RecordField(4))
             Assert.False(main.mnuDefault1.Checked Or main.mnuDefault2.Checked Or main.mnuDefault3.Checked)
             Assert.Same(main.objDisplayBitmap, main.picMain.Image)
@@ -166,7 +166,7 @@ Public Class MainWindowTests
         Finally
             main.Close()
             WriteSettings(record)
-            ChemRef.RegistrationModule.ParsedText = Nothing
+            ChemRef.RegistrationModule.ImagePath = Nothing
             IO.File.Delete(file)
         End Try
     End Sub
@@ -176,27 +176,27 @@ Public Class MainWindowTests
         Dim file As String = MakeJpeg("saved-background.jpg")
         Try
             ' As InitializeSettings sets it from the record's field 4 when an owner name is set.
-            ChemRef.RegistrationModule.ParsedText = "Default3"
+            ChemRef.RegistrationModule.ImagePath = "Default3"
             Dim main As ChemRef.Main = StartMain()
             Assert.True(main.mnuDefault3.Checked And Not main.mnuDefault1.Checked And Not main.mnuDefault2.Checked)
             Assert.Equal(ImageFormat.Jpeg, main.objStaticBackground.RawFormat)
             main.Close()
 
-            ChemRef.RegistrationModule.ParsedText = file
+            ChemRef.RegistrationModule.ImagePath = file
             main = StartMain()
             Assert.False(main.mnuDefault1.Checked Or main.mnuDefault2.Checked Or main.mnuDefault3.Checked)
             Assert.True(main.objStaticBackground.GetPixel(230, 260).G > 100 And main.objStaticBackground.GetPixel(230, 260).R < 50, "saved picture")
             main.Close()
 
             ' A saved path whose file is gone falls back to background 1.
-            ChemRef.RegistrationModule.ParsedText = file & ".gone"
+            ChemRef.RegistrationModule.ImagePath = file & ".gone"
             main = StartMain()
             Assert.True(main.mnuDefault1.Checked)
             Assert.Equal(ImageFormat.Png, main.objStaticBackground.RawFormat)
             Assert.Same(main.objDisplayBitmap, main.picMain.Image)
             main.Close()
         Finally
-            ChemRef.RegistrationModule.ParsedText = Nothing
+            ChemRef.RegistrationModule.ImagePath = Nothing
             IO.File.Delete(file)
         End Try
     End Sub
@@ -230,10 +230,10 @@ Public Class MainWindowTests
         Try
             Dim tools As New Dictionary(Of MenuItem, Type) From {
                 {main.mnuCrystal, GetType(ChemRef.MoleculeViewerForm)}, {main.mnuOrganicClasses, GetType(ChemRef.ClassesForm)},
-                {main.mnuOrganicGroups, GetType(ChemRef.MainForm2)}, {main.mnuPhysConst, GetType(ChemRef.ConstantsForm)},
-                {main.mnuMolCalculator, GetType(ChemRef.MainForm5)}, {main.mnuMolAnalyse, GetType(ChemRef.MainForm)},
-                {main.mnuUnit, GetType(ChemRef.UnitConverterForm)}, {main.mnuMolMassConv, GetType(ChemRef.MainForm6)},
-                {main.mnuSolution, GetType(ChemRef.MainForm4)}, {main.mnuTrending, GetType(ChemRef.TrendForm)}}
+                {main.mnuOrganicGroups, GetType(ChemRef.FunctionalGroupsForm)}, {main.mnuPhysConst, GetType(ChemRef.ConstantsForm)},
+                {main.mnuMolCalculator, GetType(ChemRef.MolecularWeightForm)}, {main.mnuMolAnalyse, GetType(ChemRef.WeightFractionForm)},
+                {main.mnuUnit, GetType(ChemRef.UnitConverterForm)}, {main.mnuMolMassConv, GetType(ChemRef.MolMassForm)},
+                {main.mnuSolution, GetType(ChemRef.SolutionForm)}, {main.mnuTrending, GetType(ChemRef.TrendForm)}}
             For Each pair As KeyValuePair(Of MenuItem, Type) In tools
                 pair.Key.PerformClick()
                 Application.DoEvents()

@@ -221,7 +221,7 @@ Public Class TrendTests
             Assert.Equal(0, BluePixels(main.objDisplayBitmap))
             f.LabelsMenuItem.PerformClick()
             Assert.True(f.LabelsMenuItem.Checked)
-            Assert.Equal(1, ChemRef.RegistrationModule.ParsedValueThree)
+            Assert.Equal(1, ChemRef.RegistrationModule.ShowTrendLabels)
             Assert.Equal("1", ChemRef.RegistrationModule.ReadLicenseFile().Split(","c)(3))
             Plot(f, 1, 11)
             Assert.True(BluePixels(main.objDisplayBitmap) > 0)
@@ -231,7 +231,7 @@ Public Class TrendTests
             again.LabelsMenuItem.PerformClick()
             Assert.Equal("0", ChemRef.RegistrationModule.ReadLicenseFile().Split(","c)(3))
         Finally
-            ChemRef.RegistrationModule.ParsedValueThree = 0
+            ChemRef.RegistrationModule.ShowTrendLabels = 0
             WriteSettings(saved)
             If Not f.IsDisposed Then f.Close()
             If again IsNot Nothing Then again.Close()
@@ -273,7 +273,7 @@ Public Class OrganicChartTests
     Public Sub ScrollBarScrollsTheGroupsChart()
         Dim main As ChemRef.Main = StartMain()
         main.mnuOrganicGroups.PerformClick()
-        Dim f As ChemRef.MainForm2 = Application.OpenForms(Application.OpenForms.Count - 1)
+        Dim f As ChemRef.FunctionalGroupsForm = Application.OpenForms(Application.OpenForms.Count - 1)
         Try
             Assert.False(main.Visible)
             Assert.Equal(0, CType(GetField(f, "destRect_graphics"), Rectangle).Y)

@@ -10,7 +10,7 @@ Public Class ToolbarTests
     Public Sub EveryToolBarButtonIsInsideTheFormAndOnTop()
         Dim main As ChemRef.Main = StartMain()
         Try
-            For Each form As Form In New Form() {New ChemRef.ClassesForm, New ChemRef.MainForm2, New ChemRef.ConstantsForm, New ChemRef.UnitConverterForm, New ChemRef.TrendForm, New ChemRef.MainForm, New ChemRef.MainForm4, New ChemRef.MainForm5, New ChemRef.MainForm6, New ChemRef.MoleculeViewerForm}
+            For Each form As Form In New Form() {New ChemRef.ClassesForm, New ChemRef.FunctionalGroupsForm, New ChemRef.ConstantsForm, New ChemRef.UnitConverterForm, New ChemRef.TrendForm, New ChemRef.WeightFractionForm, New ChemRef.SolutionForm, New ChemRef.MolecularWeightForm, New ChemRef.MolMassForm, New ChemRef.MoleculeViewerForm}
                 form.Show()
                 Application.DoEvents()
                 Dim bar As ToolBar = ToolBarOf(form)

@@ -12,7 +12,7 @@ Imports System.Drawing.Graphics
 ''' <summary>
 ''' Shows the functional-groups chart, scrolled vertically by PageScrollBar.
 ''' </summary>
-Public Class MainForm2
+Public Class FunctionalGroupsForm
     Inherits System.Windows.Forms.Form
 
     Private grafxx_attr As ImageAttributes
@@ -71,7 +71,7 @@ Public Class MainForm2
         backBuffer = Nothing
         GC.Collect()
     End Function
-    Private Sub MainForm2_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FunctionalGroupsForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ToolImages.Images.Add(RegistrationModule.LoadIcon("icon2"))
         ' Index 0 relies on the icon being the first image added to ToolImages.
         MainToolBar.Buttons.Item(0).ImageIndex = 0
@@ -88,7 +88,7 @@ Public Class MainForm2
             Me.Close()
         End If
     End Sub
-    Private Sub MainForm2_Closing(ByVal sender As System.Object, ByVal e As CancelEventArgs) Handles MyBase.Closing
+    Private Sub FunctionalGroupsForm_Closing(ByVal sender As System.Object, ByVal e As CancelEventArgs) Handles MyBase.Closing
         ReleaseResources()
         ' Closing fires however the form is closed, so the main screen always comes back.
         StartupModule._mainForm.Visible = True

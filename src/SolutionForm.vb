@@ -1,4 +1,4 @@
-Partial Public Class MainForm4
+Partial Public Class SolutionForm
 
 #Region " Global Vars "
 
@@ -148,11 +148,11 @@ Partial Public Class MainForm4
         ' Set corresp. icons to buttons of the toolbar
         MainToolBar.Buttons(0).ImageIndex = 0
         ' Load settings for options menu
-        If RegistrationModule.ParsedValueOne = 0 Then SignificantDigitsItem.Checked = False
+        If RegistrationModule.UseSignificantDigits = 0 Then SignificantDigitsItem.Checked = False
         ' A stored value other than 0 or 1 leaves the item as the designer created it.
-        If RegistrationModule.ParsedValueOne = 1 Then SignificantDigitsItem.Checked = True
-        If RegistrationModule.ParsedValueTwo = 0 Then CaseInsensitiveItem.Checked = False
-        If RegistrationModule.ParsedValueTwo = 1 Then CaseInsensitiveItem.Checked = True
+        If RegistrationModule.UseSignificantDigits = 1 Then SignificantDigitsItem.Checked = True
+        If RegistrationModule.CaseInsensitive = 0 Then CaseInsensitiveItem.Checked = False
+        If RegistrationModule.CaseInsensitive = 1 Then CaseInsensitiveItem.Checked = True
         ' populate drop down list box with solution measurements
         VolumeUnitsBox.Items.Add("m3")
         VolumeUnitsBox.Items.Add("cc")
@@ -208,18 +208,18 @@ Partial Public Class MainForm4
         ' are kept and the rest is rebuilt from the Parsed values.
         If SignificantDigitsItem.Checked Then
             SignificantDigitsItem.Checked = False
-            If Not SignificantDigitsItem.Checked Then RegistrationModule.ParsedValueOne = 0
-            If SignificantDigitsItem.Checked Then RegistrationModule.ParsedValueOne = 1
-            If Not CaseInsensitiveItem.Checked Then RegistrationModule.ParsedValueTwo = 0
-            If CaseInsensitiveItem.Checked Then RegistrationModule.ParsedValueTwo = 1
-            RegistrationModule.WriteLicenseFile(RegistrationModule.ReadLicenseFile().Substring(0, 5) & "," & RegistrationModule.ParsedValueOne.ToString & "," & RegistrationModule.ParsedValueTwo.ToString & "," & RegistrationModule.ParsedValueThree.ToString & "," & RegistrationModule.ParsedText)
+            If Not SignificantDigitsItem.Checked Then RegistrationModule.UseSignificantDigits = 0
+            If SignificantDigitsItem.Checked Then RegistrationModule.UseSignificantDigits = 1
+            If Not CaseInsensitiveItem.Checked Then RegistrationModule.CaseInsensitive = 0
+            If CaseInsensitiveItem.Checked Then RegistrationModule.CaseInsensitive = 1
+            RegistrationModule.WriteLicenseFile(RegistrationModule.ReadLicenseFile().Substring(0, 5) & "," & RegistrationModule.UseSignificantDigits.ToString & "," & RegistrationModule.CaseInsensitive.ToString & "," & RegistrationModule.ShowTrendLabels.ToString & "," & RegistrationModule.ImagePath)
         ElseIf SignificantDigitsItem.Checked = False Then
             SignificantDigitsItem.Checked = True
-            If Not SignificantDigitsItem.Checked Then RegistrationModule.ParsedValueOne = 0
-            If SignificantDigitsItem.Checked Then RegistrationModule.ParsedValueOne = 1
-            If Not CaseInsensitiveItem.Checked Then RegistrationModule.ParsedValueTwo = 0
-            If CaseInsensitiveItem.Checked Then RegistrationModule.ParsedValueTwo = 1
-            RegistrationModule.WriteLicenseFile(RegistrationModule.ReadLicenseFile().Substring(0, 5) & "," & RegistrationModule.ParsedValueOne.ToString & "," & RegistrationModule.ParsedValueTwo.ToString & "," & RegistrationModule.ParsedValueThree.ToString & "," & RegistrationModule.ParsedText)
+            If Not SignificantDigitsItem.Checked Then RegistrationModule.UseSignificantDigits = 0
+            If SignificantDigitsItem.Checked Then RegistrationModule.UseSignificantDigits = 1
+            If Not CaseInsensitiveItem.Checked Then RegistrationModule.CaseInsensitive = 0
+            If CaseInsensitiveItem.Checked Then RegistrationModule.CaseInsensitive = 1
+            RegistrationModule.WriteLicenseFile(RegistrationModule.ReadLicenseFile().Substring(0, 5) & "," & RegistrationModule.UseSignificantDigits.ToString & "," & RegistrationModule.CaseInsensitive.ToString & "," & RegistrationModule.ShowTrendLabels.ToString & "," & RegistrationModule.ImagePath)
         End If
     End Sub
 
@@ -227,18 +227,18 @@ Partial Public Class MainForm4
         ' Same as SignificantDigitsItem_Click, with this item toggled instead.
         If CaseInsensitiveItem.Checked Then
             CaseInsensitiveItem.Checked = False
-            If Not SignificantDigitsItem.Checked Then RegistrationModule.ParsedValueOne = 0
-            If SignificantDigitsItem.Checked Then RegistrationModule.ParsedValueOne = 1
-            If Not CaseInsensitiveItem.Checked Then RegistrationModule.ParsedValueTwo = 0
-            If CaseInsensitiveItem.Checked Then RegistrationModule.ParsedValueTwo = 1
-            RegistrationModule.WriteLicenseFile(RegistrationModule.ReadLicenseFile().Substring(0, 5) & "," & RegistrationModule.ParsedValueOne.ToString & "," & RegistrationModule.ParsedValueTwo.ToString & "," & RegistrationModule.ParsedValueThree.ToString & "," & RegistrationModule.ParsedText)
+            If Not SignificantDigitsItem.Checked Then RegistrationModule.UseSignificantDigits = 0
+            If SignificantDigitsItem.Checked Then RegistrationModule.UseSignificantDigits = 1
+            If Not CaseInsensitiveItem.Checked Then RegistrationModule.CaseInsensitive = 0
+            If CaseInsensitiveItem.Checked Then RegistrationModule.CaseInsensitive = 1
+            RegistrationModule.WriteLicenseFile(RegistrationModule.ReadLicenseFile().Substring(0, 5) & "," & RegistrationModule.UseSignificantDigits.ToString & "," & RegistrationModule.CaseInsensitive.ToString & "," & RegistrationModule.ShowTrendLabels.ToString & "," & RegistrationModule.ImagePath)
         ElseIf CaseInsensitiveItem.Checked = False Then
             CaseInsensitiveItem.Checked = True
-            If Not SignificantDigitsItem.Checked Then RegistrationModule.ParsedValueOne = 0
-            If SignificantDigitsItem.Checked Then RegistrationModule.ParsedValueOne = 1
-            If Not CaseInsensitiveItem.Checked Then RegistrationModule.ParsedValueTwo = 0
-            If CaseInsensitiveItem.Checked Then RegistrationModule.ParsedValueTwo = 1
-            RegistrationModule.WriteLicenseFile(RegistrationModule.ReadLicenseFile().Substring(0, 5) & "," & RegistrationModule.ParsedValueOne.ToString & "," & RegistrationModule.ParsedValueTwo.ToString & "," & RegistrationModule.ParsedValueThree.ToString & "," & RegistrationModule.ParsedText)
+            If Not SignificantDigitsItem.Checked Then RegistrationModule.UseSignificantDigits = 0
+            If SignificantDigitsItem.Checked Then RegistrationModule.UseSignificantDigits = 1
+            If Not CaseInsensitiveItem.Checked Then RegistrationModule.CaseInsensitive = 0
+            If CaseInsensitiveItem.Checked Then RegistrationModule.CaseInsensitive = 1
+            RegistrationModule.WriteLicenseFile(RegistrationModule.ReadLicenseFile().Substring(0, 5) & "," & RegistrationModule.UseSignificantDigits.ToString & "," & RegistrationModule.CaseInsensitive.ToString & "," & RegistrationModule.ShowTrendLabels.ToString & "," & RegistrationModule.ImagePath)
         End If
     End Sub
 

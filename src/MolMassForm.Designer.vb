@@ -1,4 +1,4 @@
-Partial Public Class MainForm6
+Partial Public Class MolMassForm
 	Inherits System.Windows.Forms.Form
 
 #Region " Windows Form Designer generated code "
@@ -84,7 +84,7 @@ Partial Public Class MainForm6
         Me.MolarMassTextBox.Size = New System.Drawing.Size(232, 23)
         Me.MolarMassTextBox.Text = ""
         '
-        'MainForm6
+        'MolMassForm
         '
         Me.ClientSize = New System.Drawing.Size(274, 312)
         Me.Controls.Add(Me.MoleculeComboBox)

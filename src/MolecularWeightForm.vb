@@ -1,7 +1,7 @@
 Option Explicit On 
 
 Imports System.Drawing.Imaging
-Partial Public Class MainForm5
+Partial Public Class MolecularWeightForm
 
     Private aTransformedAttributes As ImageAttributes
     Private aTargetGraphics, aTargetGraphicsDoubleBuffer As Graphics
@@ -137,7 +137,7 @@ Partial Public Class MainForm5
 
     End Function
 
-    Private Sub MainForm5_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub MolecularWeightForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         ' Unless StatusCode is 17, the input is capped at six characters.
         If RegistrationModule.StatusCode <> 17 Then
@@ -160,16 +160,16 @@ Partial Public Class MainForm5
         MainPicture.Image = ComposeImage(False, False)
 
         'menu
-        If RegistrationModule.ParsedValueOne = 0 Then
+        If RegistrationModule.UseSignificantDigits = 0 Then
             SignificantDigitsItem.Checked = False
         End If
-        If RegistrationModule.ParsedValueOne = 1 Then
+        If RegistrationModule.UseSignificantDigits = 1 Then
             SignificantDigitsItem.Checked = True
         End If
-        If RegistrationModule.ParsedValueTwo = 0 Then
+        If RegistrationModule.CaseInsensitive = 0 Then
             CaseInsensitiveItem.Checked = False
         End If
-        If RegistrationModule.ParsedValueTwo = 1 Then
+        If RegistrationModule.CaseInsensitive = 1 Then
             CaseInsensitiveItem.Checked = True
         End If
 
@@ -180,7 +180,7 @@ Partial Public Class MainForm5
             Me.Close()
         End If
     End Sub
-    Private Sub MainForm5_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
+    Private Sub MolecularWeightForm_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         'show the main screen again
         ReleaseImages()
         ' The main form is shown again on every close, including a close from the toolbar exit
@@ -642,10 +642,10 @@ Partial Public Class MainForm5
                 ' used. If the coarsest had two decimals, the total is shown to two places.
                 MassOutput.Text = CStr(Math.Round(totalMass, reallygropress))
                 ' The unrounded mass is stored in both branches.
-                RegistrationModule.AngleValue = totalMass
+                RegistrationModule.LastMolarMass = totalMass
             Else
                 MassOutput.Text = CStr(totalMass)
-                RegistrationModule.AngleValue = totalMass
+                RegistrationModule.LastMolarMass = totalMass
             End If
         End If
 
@@ -665,39 +665,39 @@ Partial Public Class MainForm5
             SignificantDigitsItem.Checked = False
 
             If SignificantDigitsItem.Checked = False Then
-                RegistrationModule.ParsedValueOne = 0
+                RegistrationModule.UseSignificantDigits = 0
             End If
             If SignificantDigitsItem.Checked = True Then
-                RegistrationModule.ParsedValueOne = 1
+                RegistrationModule.UseSignificantDigits = 1
             End If
             If CaseInsensitiveItem.Checked = False Then
-                RegistrationModule.ParsedValueTwo = 0
+                RegistrationModule.CaseInsensitive = 0
             End If
             If CaseInsensitiveItem.Checked = True Then
-                RegistrationModule.ParsedValueTwo = 1
+                RegistrationModule.CaseInsensitive = 1
             End If
 
             ' The record is rewritten as the first five characters of the current file, then
-            ' ParsedValueOne, ParsedValueTwo, ParsedValueThree and ParsedText, all separated by
+            ' UseSignificantDigits, CaseInsensitive, ShowTrendLabels and ImagePath, all separated by
             ' commas.
-            RegistrationModule.WriteLicenseFile(RegistrationModule.ReadLicenseFile().Substring(0, 5) & "," & RegistrationModule.ParsedValueOne.ToString & "," & RegistrationModule.ParsedValueTwo.ToString & "," & RegistrationModule.ParsedValueThree.ToString & "," & RegistrationModule.ParsedText)
+            RegistrationModule.WriteLicenseFile(RegistrationModule.ReadLicenseFile().Substring(0, 5) & "," & RegistrationModule.UseSignificantDigits.ToString & "," & RegistrationModule.CaseInsensitive.ToString & "," & RegistrationModule.ShowTrendLabels.ToString & "," & RegistrationModule.ImagePath)
         Else
             If SignificantDigitsItem.Checked = False Then
                 SignificantDigitsItem.Checked = True
 
                 If SignificantDigitsItem.Checked = False Then
-                    RegistrationModule.ParsedValueOne = 0
+                    RegistrationModule.UseSignificantDigits = 0
                 End If
                 If SignificantDigitsItem.Checked = True Then
-                    RegistrationModule.ParsedValueOne = 1
+                    RegistrationModule.UseSignificantDigits = 1
                 End If
                 If CaseInsensitiveItem.Checked = False Then
-                    RegistrationModule.ParsedValueTwo = 0
+                    RegistrationModule.CaseInsensitive = 0
                 End If
                 If CaseInsensitiveItem.Checked = True Then
-                    RegistrationModule.ParsedValueTwo = 1
+                    RegistrationModule.CaseInsensitive = 1
                 End If
-                RegistrationModule.WriteLicenseFile(RegistrationModule.ReadLicenseFile().Substring(0, 5) & "," & RegistrationModule.ParsedValueOne.ToString & "," & RegistrationModule.ParsedValueTwo.ToString & "," & RegistrationModule.ParsedValueThree.ToString & "," & RegistrationModule.ParsedText)
+                RegistrationModule.WriteLicenseFile(RegistrationModule.ReadLicenseFile().Substring(0, 5) & "," & RegistrationModule.UseSignificantDigits.ToString & "," & RegistrationModule.CaseInsensitive.ToString & "," & RegistrationModule.ShowTrendLabels.ToString & "," & RegistrationModule.ImagePath)
             End If
         End If
     End Sub
@@ -710,36 +710,36 @@ Partial Public Class MainForm5
             CaseInsensitiveItem.Checked = False
 
             If SignificantDigitsItem.Checked = False Then
-                RegistrationModule.ParsedValueOne = 0
+                RegistrationModule.UseSignificantDigits = 0
             End If
             If SignificantDigitsItem.Checked = True Then
-                RegistrationModule.ParsedValueOne = 1
+                RegistrationModule.UseSignificantDigits = 1
             End If
             If CaseInsensitiveItem.Checked = False Then
-                RegistrationModule.ParsedValueTwo = 0
+                RegistrationModule.CaseInsensitive = 0
             End If
             If CaseInsensitiveItem.Checked = True Then
-                RegistrationModule.ParsedValueTwo = 1
+                RegistrationModule.CaseInsensitive = 1
             End If
-            RegistrationModule.WriteLicenseFile(RegistrationModule.ReadLicenseFile().Substring(0, 5) & "," & RegistrationModule.ParsedValueOne.ToString & "," & RegistrationModule.ParsedValueTwo.ToString & "," & RegistrationModule.ParsedValueThree.ToString & "," & RegistrationModule.ParsedText)
+            RegistrationModule.WriteLicenseFile(RegistrationModule.ReadLicenseFile().Substring(0, 5) & "," & RegistrationModule.UseSignificantDigits.ToString & "," & RegistrationModule.CaseInsensitive.ToString & "," & RegistrationModule.ShowTrendLabels.ToString & "," & RegistrationModule.ImagePath)
 
         Else
             If CaseInsensitiveItem.Checked = False Then
                 CaseInsensitiveItem.Checked = True
 
                 If SignificantDigitsItem.Checked = False Then
-                    RegistrationModule.ParsedValueOne = 0
+                    RegistrationModule.UseSignificantDigits = 0
                 End If
                 If SignificantDigitsItem.Checked = True Then
-                    RegistrationModule.ParsedValueOne = 1
+                    RegistrationModule.UseSignificantDigits = 1
                 End If
                 If CaseInsensitiveItem.Checked = False Then
-                    RegistrationModule.ParsedValueTwo = 0
+                    RegistrationModule.CaseInsensitive = 0
                 End If
                 If CaseInsensitiveItem.Checked = True Then
-                    RegistrationModule.ParsedValueTwo = 1
+                    RegistrationModule.CaseInsensitive = 1
                 End If
-                RegistrationModule.WriteLicenseFile(RegistrationModule.ReadLicenseFile().Substring(0, 5) & "," & RegistrationModule.ParsedValueOne.ToString & "," & RegistrationModule.ParsedValueTwo.ToString & "," & RegistrationModule.ParsedValueThree.ToString & "," & RegistrationModule.ParsedText)
+                RegistrationModule.WriteLicenseFile(RegistrationModule.ReadLicenseFile().Substring(0, 5) & "," & RegistrationModule.UseSignificantDigits.ToString & "," & RegistrationModule.CaseInsensitive.ToString & "," & RegistrationModule.ShowTrendLabels.ToString & "," & RegistrationModule.ImagePath)
             End If
         End If
 

@@ -1,4 +1,4 @@
-Partial Public Class MainForm4
+Partial Public Class SolutionForm
     Inherits System.Windows.Forms.Form
 
     'Form overrides dispose to clean up the component list.
@@ -150,7 +150,7 @@ Partial Public Class MainForm4
         Me.MainToolBar.ImageList = Me.ToolImages
         Me.MainToolBar.Dock = System.Windows.Forms.DockStyle.Bottom
         '
-        'MainForm4
+        'SolutionForm
         '
         Me.ClientSize = New System.Drawing.Size(258, 305)
         Me.Controls.Add(Me.VolumeUnitsBox)

@@ -1,4 +1,4 @@
-Partial Class MainForm
+Partial Class WeightFractionForm
     Inherits System.Windows.Forms.Form
 
     Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
@@ -113,7 +113,7 @@ Partial Class MainForm
         Me.InputBox.Size = New System.Drawing.Size(238, 20)
         Me.InputBox.Text = ""
         '
-        'MainForm
+        'WeightFractionForm
         '
         Me.ClientSize = New System.Drawing.Size(258, 296)
         Me.Controls.Add(Me.ProgressIndicator)

@@ -1,4 +1,4 @@
-Partial Public Class MainForm5
+Partial Public Class MolecularWeightForm
     Inherits System.Windows.Forms.Form
 
     'Form overrides dispose to clean up the component list.
@@ -126,7 +126,7 @@ Partial Public Class MainForm5
         Me.MassOutput.Size = New System.Drawing.Size(138, 22)
         Me.MassOutput.Text = ""
         '
-        'MainForm5
+        'MolecularWeightForm
         '
         Me.ClientSize = New System.Drawing.Size(258, 296)
         Me.Controls.Add(Me.StatusProgress)

@@ -1,7 +1,7 @@
 Imports System.Windows.Forms.Application
 Imports System.Drawing.Imaging
 
-Public Class MainForm
+Public Class WeightFractionForm
 
     Public Sub New()
         MyBase.New()
@@ -127,7 +127,7 @@ Public Class MainForm
         GC.Collect()
     End Function
 
-    Private Sub MainForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub WeightFractionForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         If StatusCode = 17 Then
         Else
             ' Input is limited to 6 characters unless StatusCode is 17.
@@ -143,8 +143,8 @@ Public Class MainForm
         End If
         DisplayPicture.Image = RenderDisplay(False, False)
         ' Any value other than 0 or 1 leaves the designer default, which is unchecked.
-        If ParsedValueTwo = 0 Then CaseInsensitiveItem.Checked = False
-        If ParsedValueTwo = 1 Then CaseInsensitiveItem.Checked = True
+        If CaseInsensitive = 0 Then CaseInsensitiveItem.Checked = False
+        If CaseInsensitive = 1 Then CaseInsensitiveItem.Checked = True
         ValidateRegistration()
     End Sub
 
@@ -154,7 +154,7 @@ Public Class MainForm
         End If
     End Sub
 
-    Private Sub MainForm_Closing(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
+    Private Sub WeightFractionForm_Closing(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         ReleaseImages()
         _mainForm.Visible = True
     End Sub
@@ -827,7 +827,7 @@ Public Class MainForm
     End Sub
 
     ''' <summary>
-    ''' Toggles case-insensitive matching and saves it at once. ParsedValueTwo holds the state: 1
+    ''' Toggles case-insensitive matching and saves it at once. CaseInsensitive holds the state: 1
     ''' checked, 0 unchecked.
     ''' </summary>
     Private Sub CaseInsensitiveItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CaseInsensitiveItem.Click
@@ -836,25 +836,25 @@ Public Class MainForm
             If CaseInsensitiveItem.Checked Then
 
             Else
-                ParsedValueTwo = 0
+                CaseInsensitive = 0
             End If
             If CaseInsensitiveItem.Checked Then
-                ParsedValueTwo = 1
+                CaseInsensitive = 1
             End If
             ' The first 5 characters of the stored record are kept and the rest is rewritten, with
-            ' ParsedValueTwo as the third field. The record must be at least 5 characters long.
-            WriteLicenseFile(ReadLicenseFile().Substring(0, 5) & "," & ParsedValueOne.ToString & "," & ParsedValueTwo.ToString & "," & ParsedValueThree.ToString & "," & ParsedText)
+            ' CaseInsensitive as the third field. The record must be at least 5 characters long.
+            WriteLicenseFile(ReadLicenseFile().Substring(0, 5) & "," & UseSignificantDigits.ToString & "," & CaseInsensitive.ToString & "," & ShowTrendLabels.ToString & "," & ImagePath)
         ElseIf CaseInsensitiveItem.Checked = False Then
             CaseInsensitiveItem.Checked = True
             If CaseInsensitiveItem.Checked Then
 
             Else
-                ParsedValueTwo = 0
+                CaseInsensitive = 0
             End If
             If CaseInsensitiveItem.Checked Then
-                ParsedValueTwo = 1
+                CaseInsensitive = 1
             End If
-            WriteLicenseFile(ReadLicenseFile().Substring(0, 5) & "," & ParsedValueOne.ToString & "," & ParsedValueTwo.ToString & "," & ParsedValueThree.ToString & "," & ParsedText)
+            WriteLicenseFile(ReadLicenseFile().Substring(0, 5) & "," & UseSignificantDigits.ToString & "," & CaseInsensitive.ToString & "," & ShowTrendLabels.ToString & "," & ImagePath)
         End If
     End Sub
 

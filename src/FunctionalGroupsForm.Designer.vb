@@ -1,4 +1,4 @@
-Partial Class MainForm2
+Partial Class FunctionalGroupsForm
 
 #Region " Windows Form Designer generated code "
 
@@ -74,7 +74,7 @@ Partial Class MainForm2
         Me.PageScrollBar.Size = New System.Drawing.Size(13, 268)
         Me.PageScrollBar.SmallChange = 10
     '
-    'MainForm2
+    'FunctionalGroupsForm
     '
         Me.ClientSize = New System.Drawing.Size(258, 305)
         Me.Controls.Add(Me.PageScrollBar)

@@ -2,7 +2,7 @@ Option Strict Off
 Option Explicit On 
 Imports System.Drawing.Imaging
 
-Partial Public Class MainForm6
+Partial Public Class MolMassForm
 
     Public Sub New()
         MyBase.New()
@@ -217,8 +217,8 @@ Partial Public Class MainForm6
         If pressState = 3 Then
             Application.DoEvents()
             MainPictureBox.Image = RenderMolecule(False, False, False, convert_To_Mols)
-            ' Overwrites any typed molar mass with RegistrationModule.AngleValue.
-            MolarMassTextBox.Text = RegistrationModule.AngleValue.ToString
+            ' Overwrites any typed molar mass with RegistrationModule.LastMolarMass.
+            MolarMassTextBox.Text = RegistrationModule.LastMolarMass.ToString
             pressState = 0
         End If
     End Sub
