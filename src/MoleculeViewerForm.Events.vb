@@ -681,7 +681,7 @@ Partial Public Class MoleculeViewerForm
 	End Sub
 
 	' Used for edit atom position
-	Private Sub OnMouseDown(ByVal sender As Object, ByVal ee As System.Windows.Forms.MouseEventArgs) Handles MainPicture.MouseDown
+	Private Sub OnPictureMouseDown(ByVal sender As Object, ByVal ee As System.Windows.Forms.MouseEventArgs) Handles MainPicture.MouseDown
 
 		If RotateTimer.Enabled Then RotateTimer.Enabled = False
 		If ToolBarButtonFive.Pushed Then ToolBarButtonFive.Pushed = False
@@ -689,7 +689,7 @@ Partial Public Class MoleculeViewerForm
 		' Used for changing View
 		If ee.X > 101 And ee.X < 122 And ee.Y > 245 And ee.Y < 265 Then ' -x
 			' The press only records which arrow was hit, from 1 to 6; the move itself happens in
-			' OnMouseUp.
+			' OnPictureMouseUp.
 			_currentIndex = 1
 			ClearSelection()
 
@@ -787,7 +787,7 @@ Partial Public Class MoleculeViewerForm
 	End Sub
 
 
-	Private Sub OnMouseUp(ByVal sender As Object, ByVal ee As System.Windows.Forms.MouseEventArgs) Handles MainPicture.MouseUp
+	Private Sub OnPictureMouseUp(ByVal sender As Object, ByVal ee As System.Windows.Forms.MouseEventArgs) Handles MainPicture.MouseUp
 
 		' Arrow moves are skipped entirely while atom selection mode is on.
 		If _isMouseDown Then
@@ -871,7 +871,7 @@ Partial Public Class MoleculeViewerForm
 
 			ElseIf _currentIndex = 5 Then
 				_currentIndex = 0
-				' The z arrows only rotate; OnMouseDown never sets 5 or 6 in shift mode.
+				' The z arrows only rotate; OnPictureMouseDown never sets 5 or 6 in shift mode.
 				Dim fb As Integer
 				For fb = 0 To _lastAtomIndex
 					_atoms(fb) = RotateZReverse(_atoms(fb), 10)

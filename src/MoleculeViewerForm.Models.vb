@@ -413,7 +413,7 @@ Partial Public Class MoleculeViewerForm
     ''' <summary>
     ''' This handler stops rotation and clears the selection, then opens the help file.
     ''' </summary>
-    Private Sub OnClearClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles HelpMenuItem.Click
+    Private Sub OnHelpClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles HelpMenuItem.Click
         ' Every handler here starts the same way: stop auto-rotation and release the pushed
         ' toolbar button before the view changes. This keeps the timer and the button state in
         ' step.
@@ -425,17 +425,17 @@ Partial Public Class MoleculeViewerForm
     ''' <summary>
     ''' This handler stops rotation and clears the selection, then shows the about box modally.
     ''' </summary>
-    Private Sub OnHelpClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles AboutMenuItem.Click
+    Private Sub OnAboutClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles AboutMenuItem.Click
         If Me.RotateTimer.Enabled = True Then Me.RotateTimer.Enabled = False
         If Me.ToolBarButtonFive.Pushed = True Then Me.ToolBarButtonFive.Pushed = False
         ClearSelection()
 
-        Dim new_moldata As New AboutForm
-        new_moldata.ShowDialog()
+        Dim aboutBox As New AboutForm
+        aboutBox.ShowDialog()
 
         ' A form shown with ShowDialog is hidden, not disposed, when it closes, so it is disposed
         ' here explicitly after the dialog returns.
-        new_moldata.Dispose()
+        aboutBox.Dispose()
     End Sub
     ''' <summary>
     ''' Loads a molecule from a user-chosen file, then resets the view the same way the built-in
