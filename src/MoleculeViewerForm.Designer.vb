@@ -423,7 +423,7 @@ Partial Public Class MoleculeViewerForm
         ' Only exact pure white becomes transparent when a bitmap is drawn with these
         ' attributes, so button art needs a pure white background to show through.
         _imageAttributes.SetColorKey(Color.White, Color.White)
-        _buttonImageOne = StartupModule._mainForm.objDisplayBitmap
+        _displayBitmap = StartupModule._mainForm.objDisplayBitmap
         _baseBitmap = StartupModule._mainForm.objScreenBackBitmap
         _backgroundBitmap = StartupModule._mainForm.objStaticBackground
         ' The manifest name is the assembly name, a dot, then the file name. Renaming the PNG

@@ -506,11 +506,11 @@ Partial Public Class MoleculeViewerForm
 
 			' Image 1 is the pushed state and 2 the released state, matching the 2 set at load.
 			If ThirdToolButton.Pushed = True Then
-				_isAnimating = True
+				_showLabels = True
 				MainToolBar.Buttons(2).ImageIndex = 1
 				MainPicture.Image = RenderMolecule()
 			Else
-				_isAnimating = False
+				_showLabels = False
 				MainToolBar.Buttons(2).ImageIndex = 2
 				MainPicture.Image = RenderMolecule()
 			End If
@@ -561,9 +561,8 @@ Partial Public Class MoleculeViewerForm
 				If RotateTimer.Enabled Then RotateTimer.Enabled = False
 				If ToolBarButtonFive.Pushed Then ToolBarButtonFive.Pushed = False
 
-				' Despite the name, _isMouseDown marks atom selection mode here, not a pressed
-				' mouse button.
-				_isMouseDown = True
+				' _isSelecting marks atom selection mode.
+				_isSelecting = True
 
 				' Both entering and leaving selection mode start from no picked atoms.
 				_selectedAtom = 0
@@ -573,7 +572,7 @@ Partial Public Class MoleculeViewerForm
 
 			Else
 
-				_isMouseDown = False
+				_isSelecting = False
 
 				_selectedAtom = 0
 				For fb = 0 To _lastAtomIndex
@@ -595,7 +594,7 @@ Partial Public Class MoleculeViewerForm
 	Private Sub ClearSelection()
 		If ToolBarButtonSix.Pushed Then
 			ToolBarButtonSix.Pushed = False
-			_isMouseDown = False
+			_isSelecting = False
 
 			_selectedAtom = 0
 			For fb As Integer = 0 To _lastAtomIndex
@@ -662,7 +661,7 @@ Partial Public Class MoleculeViewerForm
 		FitSitesToView()
 		RotationTrackBar.Value = 10
 		MainPicture.Image = RenderMolecule()
-		_isDragging = True
+		_isFormLoaded = True
 		' Registration is checked after the first model is on screen.
 		RegistrationModule.ValidateRegistration()
 	End Sub
@@ -721,7 +720,7 @@ Partial Public Class MoleculeViewerForm
 			MainPicture.Image = RenderMolecule()
 
 
-		ElseIf _isMouseDown Then
+		ElseIf _isSelecting Then
 
 			Dim i As Integer
 			' Only the lowest-index loaded atom under the pointer is picked, because each hit ends
@@ -779,9 +778,9 @@ Partial Public Class MoleculeViewerForm
 
 		Else 'Start edit atom mode
 			' Outside the arrows and outside selection mode, the press point is kept in
-			' _centerX/_centerY.
-			_centerX = ee.X
-			_centerY = ee.Y
+			' _dragX/_dragY.
+			_dragX = ee.X
+			_dragY = ee.Y
 		End If
 
 	End Sub
@@ -790,7 +789,7 @@ Partial Public Class MoleculeViewerForm
 	Private Sub OnPictureMouseUp(ByVal sender As Object, ByVal ee As System.Windows.Forms.MouseEventArgs) Handles MainPicture.MouseUp
 
 		' Arrow moves are skipped entirely while atom selection mode is on.
-		If _isMouseDown Then
+		If _isSelecting Then
 
 
 		Else

@@ -14,14 +14,14 @@ Partial Public Class MoleculeViewerForm
         If e.X > 100 And e.Y > 245 Then
             Exit Sub
         End If
-        ' Drag handling is skipped while _isMouseDown is set, and for a move with no button down.
-        If _isMouseDown Or e.Button = MouseButtons.None Then Exit Sub
+        ' Drag handling is skipped while _isSelecting is set, and for a move with no button down.
+        If _isSelecting Or e.Button = MouseButtons.None Then Exit Sub
         ' Each axis reacts only after the pointer has moved more than 10 pixels from the stored
         ' point. It then applies one fixed step of 10 however far the pointer moved, and only then
         ' updates the stored point. Both axes can step in one event.
-        If Abs(_centerX - e.X) > 10 Then
+        If Abs(_dragX - e.X) > 10 Then
             moved = True
-            If e.X > _centerX Then
+            If e.X > _dragX Then
                 ' Translation shifts X and BondedX of every entry, so bonds follow their atoms.
                 ' Otherwise dragging right rotates with RotateYReverse, the same step the timer
                 ' applies.
@@ -47,12 +47,12 @@ Partial Public Class MoleculeViewerForm
                     Next
                 End If
             End If
-            _centerX = e.X
+            _dragX = e.X
         End If
-        If Abs(_centerY - e.Y) > 10 Then
+        If Abs(_dragY - e.Y) > 10 Then
             moved = True
             ' Dragging up lowers Y.
-            If e.Y < _centerY Then
+            If e.Y < _dragY Then
                 If _moveAllAtoms Then
                     For i = 0 To _lastAtomIndex
                         _atoms(i).Y = _atoms(i).Y - 10
@@ -75,7 +75,7 @@ Partial Public Class MoleculeViewerForm
                     Next
                 End If
             End If
-            _centerY = e.Y
+            _dragY = e.Y
         End If
         ' Redraw only when a step was applied.
         If moved Then
@@ -89,8 +89,8 @@ Partial Public Class MoleculeViewerForm
 Handles RotationTrackBar.ValueChanged
         'the dimmensions of the 3d objects, resize them
         Dim i As Integer
-        ' Rescaling runs only while _isDragging is set.
-        If _isDragging Then
+        ' Rescaling runs only while _isFormLoaded is set.
+        If _isFormLoaded Then
             For i = 0 To _lastAtomIndex
                 ' Coordinates are first divided by the factor last applied, then multiplied by the
                 ' new one, so Magnification must always equal the factor currently in the
@@ -261,7 +261,7 @@ Handles RotationTrackBar.ValueChanged
 
     End Function
 
-    Public Function LoadMoleculeFromLines(ByVal input_filename As String)
+    Public Function LoadMoleculeFromLines(ByVal molecule_name As String)
         'reading of atom lines delivered by LoadMoleculeAtoms
         Dim n As Integer
         Dim elements() As String
@@ -278,9 +278,9 @@ Handles RotationTrackBar.ValueChanged
 
         ' Each returned line must have the same "serial,element,x,y,z[,bonded...]" layout the CSV
         ' reader expects.
-        total = LoadMoleculeAtoms(input_filename).GetUpperBound(0) + 1
-        ReDim transferarray(LoadMoleculeAtoms(input_filename).GetUpperBound(0))
-        transferarray = LoadMoleculeAtoms(input_filename)
+        total = LoadMoleculeAtoms(molecule_name).GetUpperBound(0) + 1
+        ReDim transferarray(LoadMoleculeAtoms(molecule_name).GetUpperBound(0))
+        transferarray = LoadMoleculeAtoms(molecule_name)
 
         For n = 0 To total - 1
             cubeblock = transferarray(n)

@@ -9,7 +9,7 @@ Partial Public Class MoleculeViewerForm
 		_lastMouseX = CInt(MainPicture.Width / 2 - _atomRadius)
 		_lastMouseY = CInt(MainPicture.Height / 2 - _atomRadius - 14)
 		_overlayGraphics = Graphics.FromImage(_baseBitmap)
-		_backBufferGraphics = Graphics.FromImage(_buttonImageOne)
+		_displayGraphics = Graphics.FromImage(_displayBitmap)
 		_overlayGraphics.DrawImage(_backgroundBitmap, 0, 0)
 		Dim angle As Double
 		Dim outer, inner As Integer
@@ -57,8 +57,8 @@ Partial Public Class MoleculeViewerForm
 					Else
 						_overlayGraphics.FillEllipse(_otherAtomBrush, CInt(_atoms(entries(i).Count).X + _lastMouseX), CInt(_atoms(entries(i).Count).Y + _lastMouseY), CInt(2 * _atomRadius), CInt(2 * _atomRadius))
 					End If
-					If _isAnimating Then
-						' Labels are drawn only while animating, offset half a radius into the
+					If _showLabels Then
+						' Labels are drawn only while _showLabels is set, offset half a radius into the
 						' ball.
 						_overlayGraphics.DrawString(_atoms(entries(i).Count).Element, _boldLabelFont, _blackBrush, CSng(_atoms(entries(i).Count).X + _lastMouseX + _atomRadius / 2), CSng(_atoms(entries(i).Count).Y + _lastMouseY + _atomRadius / 2))
 					End If
@@ -73,10 +73,10 @@ Partial Public Class MoleculeViewerForm
 			End If
 		Next
 		' Highlights are drawn in a second pass so they sit on top of every atom, whatever its
-		' depth. They appear only while the mouse is down.
+		' depth. They appear only in selection mode.
 		If DisplayMode = "STICK" Then
 			For i = 0 To _lastAtomIndex
-				If _atoms(entries(i).Count).IsLoaded And _isMouseDown Then
+				If _atoms(entries(i).Count).IsLoaded And _isSelecting Then
 					If _atoms(entries(i).Count).SerialNumber = 1 Then
 						_overlayGraphics.FillEllipse(_highlightBrush, CInt(_atoms(entries(i).Count).X + _lastMouseX), CInt(_atoms(entries(i).Count).Y + _lastMouseY), CInt(2 * _atomRadius), CInt(2 * _atomRadius))
 					End If
@@ -148,10 +148,10 @@ Partial Public Class MoleculeViewerForm
 		End If
 		' The frame is composed on _baseBitmap first and copied to the returned bitmap in one
 		' call.
-		_backBufferGraphics.DrawImage(_baseBitmap, 0, 0)
+		_displayGraphics.DrawImage(_baseBitmap, 0, 0)
 		_overlayGraphics.Dispose()
-		_backBufferGraphics.Dispose()
-		Return _buttonImageOne
+		_displayGraphics.Dispose()
+		Return _displayBitmap
 	End Function
 
 	''' <summary>
@@ -165,7 +165,7 @@ Partial Public Class MoleculeViewerForm
 		_drawBounds = Nothing
 		_crystalButtonsNormal.Dispose()
 		_crystalButtonsTranslate.Dispose()
-		_backBufferGraphics = Nothing
+		_displayGraphics = Nothing
 		_overlayGraphics = Nothing
 		_titleFont.Dispose()
 		_boldLabelFont.Dispose()

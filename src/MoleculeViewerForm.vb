@@ -83,17 +83,17 @@ Partial Public Class MoleculeViewerForm
 
 
     Private _imageAttributes As System.Drawing.Imaging.ImageAttributes
-    Private _backBufferGraphics As Graphics
+    Private _displayGraphics As Graphics
     Private _overlayGraphics As Graphics
-    Private _buttonImageOne As Bitmap
+    Private _displayBitmap As Bitmap
     Private _baseBitmap As Bitmap
     Private _backgroundBitmap As Bitmap
     Private _crystalButtonsNormal As Bitmap
     Private _crystalButtonsTranslate As Bitmap
     Private _drawBounds As Rectangle
     Private _atomRadius As Double
-    Private _centerX As Double
-    Private _centerY As Double
+    Private _dragX As Double
+    Private _dragY As Double
     Private _currentIndex As Integer = 0
     ''' <summary>
     ''' Declared without bounds, so the array is Nothing until a model fills it. Any code reading it
@@ -103,13 +103,13 @@ Partial Public Class MoleculeViewerForm
     Private _lastAtomIndex As Integer
     Private Zoom As Double = 1
     Private Magnification As Double = 1
-    Private _isDragging As Boolean
+    Private _isFormLoaded As Boolean
     Private DisplayMode As String
-    Private _isAnimating As Boolean = False
+    Private _showLabels As Boolean = False
     Private _moveAllAtoms As Boolean = False
     Private _lastMouseX As Integer
     Private _lastMouseY As Integer
-    Private _isMouseDown As Boolean
+    Private _isSelecting As Boolean
     Private _selectedAtom As Integer
     Private _firstPoint As Point3D
     Private _secondPoint As Point3D

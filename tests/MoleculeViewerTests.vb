@@ -201,7 +201,7 @@ Public Class MoleculeViewerTests
             Press(v, v.ThirdToolButton)
             Assert.True(Pixels(v)(Color.Black.ToArgb()) > black + 20)
             Press(v, v.ThirdToolButton)
-            Assert.False(GetField(v, "_isAnimating"))
+            Assert.False(GetField(v, "_showLabels"))
             Assert.False(v.ThirdToolButton.Pushed)
             Assert.Equal(black, Pixels(v)(Color.Black.ToArgb()))
 
