@@ -12,8 +12,8 @@ Partial Public Class MoleculeViewerForm
     ''' A ToolBarButton raises no click event of its own. Presses arrive through the owning
     ''' ToolBar's ButtonClick event, which identifies the button pressed.
     ''' </summary>
-    Friend WithEvents ToolBarButtonFour As ToolBarButton
-    Friend WithEvents ToolBarButtonFive As ToolBarButton
+    Friend WithEvents TranslateToolButton As ToolBarButton
+    Friend WithEvents AutoRotateToolButton As ToolBarButton
     Friend WithEvents MenuSectionTen As MenuItem
     Friend WithEvents AlkynesMenuItem As MenuItem
     Friend WithEvents MenuSectionTwelve As MenuItem
@@ -25,7 +25,7 @@ Partial Public Class MoleculeViewerForm
     Friend WithEvents VseprSquarePyramidalMenuItem As MenuItem
     Friend WithEvents VseprBentTwoLonePairMenuItem As MenuItem
     Friend WithEvents VseprSquarePlanarMenuItem As MenuItem
-    Friend WithEvents ToolBarButtonSix As ToolBarButton
+    Friend WithEvents SelectToolButton As ToolBarButton
     Friend WithEvents MenuSectionFourteen As MenuItem
     Friend WithEvents CarboxylicAcidsMenuItem As MenuItem
     Friend WithEvents MenuSectionSixteen As MenuItem

@@ -67,11 +67,11 @@ Partial Public Class MoleculeViewerForm
         Me.ToolImages = New System.Windows.Forms.ImageList()
         Me.MainToolBar = New System.Windows.Forms.ToolBar()
         Me.CloseToolButton = New System.Windows.Forms.ToolBarButton()
-        Me.DropDownToolBarButton = New System.Windows.Forms.ToolBarButton()
-        Me.ThirdToolButton = New System.Windows.Forms.ToolBarButton()
-        Me.ToolBarButtonFour = New System.Windows.Forms.ToolBarButton()
-        Me.ToolBarButtonFive = New System.Windows.Forms.ToolBarButton()
-        Me.ToolBarButtonSix = New System.Windows.Forms.ToolBarButton()
+        Me.SeparatorToolButton = New System.Windows.Forms.ToolBarButton()
+        Me.LabelsToolButton = New System.Windows.Forms.ToolBarButton()
+        Me.TranslateToolButton = New System.Windows.Forms.ToolBarButton()
+        Me.AutoRotateToolButton = New System.Windows.Forms.ToolBarButton()
+        Me.SelectToolButton = New System.Windows.Forms.ToolBarButton()
         Me.RotationTrackBar = New System.Windows.Forms.TrackBar()
         Me.OpenFileDialog = New System.Windows.Forms.OpenFileDialog()
         Me.RotateTimer = New System.Windows.Forms.Timer()
@@ -365,33 +365,33 @@ Partial Public Class MoleculeViewerForm
         'MainToolBar
         '
         Me.MainToolBar.Buttons.Add(Me.CloseToolButton)
-        Me.MainToolBar.Buttons.Add(Me.DropDownToolBarButton)
-        Me.MainToolBar.Buttons.Add(Me.ThirdToolButton)
-        Me.MainToolBar.Buttons.Add(Me.ToolBarButtonFour)
-        Me.MainToolBar.Buttons.Add(Me.ToolBarButtonFive)
-        Me.MainToolBar.Buttons.Add(Me.ToolBarButtonSix)
+        Me.MainToolBar.Buttons.Add(Me.SeparatorToolButton)
+        Me.MainToolBar.Buttons.Add(Me.LabelsToolButton)
+        Me.MainToolBar.Buttons.Add(Me.TranslateToolButton)
+        Me.MainToolBar.Buttons.Add(Me.AutoRotateToolButton)
+        Me.MainToolBar.Buttons.Add(Me.SelectToolButton)
         Me.MainToolBar.ImageList = Me.ToolImages
         Me.MainToolBar.Dock = System.Windows.Forms.DockStyle.Bottom
         '
-        'DropDownToolBarButton
+        'SeparatorToolButton
         '
-        Me.DropDownToolBarButton.Style = System.Windows.Forms.ToolBarButtonStyle.Separator
+        Me.SeparatorToolButton.Style = System.Windows.Forms.ToolBarButtonStyle.Separator
         '
-        'ThirdToolButton
+        'LabelsToolButton
         '
-        Me.ThirdToolButton.Style = System.Windows.Forms.ToolBarButtonStyle.ToggleButton
+        Me.LabelsToolButton.Style = System.Windows.Forms.ToolBarButtonStyle.ToggleButton
         '
-        'ToolBarButtonFour
+        'TranslateToolButton
         '
-        Me.ToolBarButtonFour.Style = System.Windows.Forms.ToolBarButtonStyle.ToggleButton
+        Me.TranslateToolButton.Style = System.Windows.Forms.ToolBarButtonStyle.ToggleButton
         '
-        'ToolBarButtonFive
+        'AutoRotateToolButton
         '
-        Me.ToolBarButtonFive.Style = System.Windows.Forms.ToolBarButtonStyle.ToggleButton
+        Me.AutoRotateToolButton.Style = System.Windows.Forms.ToolBarButtonStyle.ToggleButton
         '
-        'ToolBarButtonSix
+        'SelectToolButton
         '
-        Me.ToolBarButtonSix.Style = System.Windows.Forms.ToolBarButtonStyle.ToggleButton
+        Me.SelectToolButton.Style = System.Windows.Forms.ToolBarButtonStyle.ToggleButton
         '
         'RotationTrackBar
         '

@@ -17,7 +17,7 @@ Partial Public Class MoleculeViewerForm
 		' leave selection mode. This keeps the timer from acting on the newly loaded model and
 		' drops picks that referred to the old atoms.
 		If RotateTimer.Enabled Then RotateTimer.Enabled = False
-		If ToolBarButtonFive.Pushed Then ToolBarButtonFive.Pushed = False
+		If AutoRotateToolButton.Pushed Then AutoRotateToolButton.Pushed = False
 
 		ClearSelection()
 
@@ -37,7 +37,7 @@ Partial Public Class MoleculeViewerForm
 
 	Private Sub OnEthanolClick(ByVal sender As Object, ByVal ee As System.EventArgs) Handles EthanolMenuItem.Click
 		If RotateTimer.Enabled Then RotateTimer.Enabled = False
-		If ToolBarButtonFive.Pushed Then ToolBarButtonFive.Pushed = False
+		If AutoRotateToolButton.Pushed Then AutoRotateToolButton.Pushed = False
 
 		ClearSelection()
 
@@ -54,7 +54,7 @@ Partial Public Class MoleculeViewerForm
 
 	Private Sub OnAx2Click(ByVal sender As Object, ByVal ee As System.EventArgs) Handles VseprLinearMenuItem.Click
 		If RotateTimer.Enabled Then RotateTimer.Enabled = False
-		If ToolBarButtonFive.Pushed Then ToolBarButtonFive.Pushed = False
+		If AutoRotateToolButton.Pushed Then AutoRotateToolButton.Pushed = False
 
 		ClearSelection()
 
@@ -71,7 +71,7 @@ Partial Public Class MoleculeViewerForm
 
 	Private Sub OnAx3Click(ByVal sender As Object, ByVal ee As System.EventArgs) Handles Ax3MenuItem.Click
 		If RotateTimer.Enabled Then RotateTimer.Enabled = False
-		If ToolBarButtonFive.Pushed Then ToolBarButtonFive.Pushed = False
+		If AutoRotateToolButton.Pushed Then AutoRotateToolButton.Pushed = False
 
 		ClearSelection()
 
@@ -100,7 +100,7 @@ Partial Public Class MoleculeViewerForm
 
 	Private Sub OnAx4Click(ByVal sender As Object, ByVal ee As System.EventArgs) Handles VseprTetrahedralMenuItem.Click
 		If RotateTimer.Enabled Then RotateTimer.Enabled = False
-		If ToolBarButtonFive.Pushed Then ToolBarButtonFive.Pushed = False
+		If AutoRotateToolButton.Pushed Then AutoRotateToolButton.Pushed = False
 
 		ClearSelection()
 
@@ -117,7 +117,7 @@ Partial Public Class MoleculeViewerForm
 
 	Private Sub OnAx5Click(ByVal sender As Object, ByVal ee As System.EventArgs) Handles VseprTrigonalBipyramidalMenuItem.Click
 		If RotateTimer.Enabled Then RotateTimer.Enabled = False
-		If ToolBarButtonFive.Pushed Then ToolBarButtonFive.Pushed = False
+		If AutoRotateToolButton.Pushed Then AutoRotateToolButton.Pushed = False
 
 		ClearSelection()
 
@@ -134,7 +134,7 @@ Partial Public Class MoleculeViewerForm
 
 	Private Sub OnAx6Click(ByVal sender As Object, ByVal ee As System.EventArgs) Handles VseprOctahedralMenuItem.Click
 		If RotateTimer.Enabled Then RotateTimer.Enabled = False
-		If ToolBarButtonFive.Pushed Then ToolBarButtonFive.Pushed = False
+		If AutoRotateToolButton.Pushed Then AutoRotateToolButton.Pushed = False
 
 		ClearSelection()
 
@@ -166,7 +166,7 @@ Partial Public Class MoleculeViewerForm
 
 	Private Sub OnAx2eClick(ByVal sender As Object, ByVal ee As System.EventArgs) Handles Ax2eMenuItem.Click
 		If RotateTimer.Enabled Then RotateTimer.Enabled = False
-		If ToolBarButtonFive.Pushed Then ToolBarButtonFive.Pushed = False
+		If AutoRotateToolButton.Pushed Then AutoRotateToolButton.Pushed = False
 
 		ClearSelection()
 
@@ -183,7 +183,7 @@ Partial Public Class MoleculeViewerForm
 
 	Private Sub OnAx3eClick(ByVal sender As Object, ByVal ee As System.EventArgs) Handles Ax3eMenuItem.Click
 		If RotateTimer.Enabled Then RotateTimer.Enabled = False
-		If ToolBarButtonFive.Pushed Then ToolBarButtonFive.Pushed = False
+		If AutoRotateToolButton.Pushed Then AutoRotateToolButton.Pushed = False
 
 		ClearSelection()
 		DisplayMode = ("STICK")
@@ -210,7 +210,7 @@ Partial Public Class MoleculeViewerForm
 
 	Private Sub OnAx4eClick(ByVal sender As Object, ByVal ee As System.EventArgs) Handles Ax4eMenuItem.Click
 		If RotateTimer.Enabled Then RotateTimer.Enabled = False
-		If ToolBarButtonFive.Pushed Then ToolBarButtonFive.Pushed = False
+		If AutoRotateToolButton.Pushed Then AutoRotateToolButton.Pushed = False
 
 		ClearSelection()
 
@@ -227,7 +227,7 @@ Partial Public Class MoleculeViewerForm
 
 	Private Sub OnAx5eClick(ByVal sender As Object, ByVal ee As System.EventArgs) Handles VseprSquarePyramidalMenuItem.Click
 		If RotateTimer.Enabled Then RotateTimer.Enabled = False
-		If ToolBarButtonFive.Pushed Then ToolBarButtonFive.Pushed = False
+		If AutoRotateToolButton.Pushed Then AutoRotateToolButton.Pushed = False
 
 		ClearSelection()
 
@@ -255,7 +255,7 @@ Partial Public Class MoleculeViewerForm
 
 	Private Sub OnAx2e2Click(ByVal sender As Object, ByVal ee As System.EventArgs) Handles VseprBentTwoLonePairMenuItem.Click
 		If RotateTimer.Enabled Then RotateTimer.Enabled = False
-		If ToolBarButtonFive.Pushed Then ToolBarButtonFive.Pushed = False
+		If AutoRotateToolButton.Pushed Then AutoRotateToolButton.Pushed = False
 
 		ClearSelection()
 
@@ -283,7 +283,7 @@ Partial Public Class MoleculeViewerForm
 
 	Private Sub OnAx3e2Click(ByVal sender As Object, ByVal ee As System.EventArgs) Handles Ax3e2MenuItem.Click
 		If RotateTimer.Enabled Then RotateTimer.Enabled = False
-		If ToolBarButtonFive.Pushed Then ToolBarButtonFive.Pushed = False
+		If AutoRotateToolButton.Pushed Then AutoRotateToolButton.Pushed = False
 
 		ClearSelection()
 
@@ -311,7 +311,7 @@ Partial Public Class MoleculeViewerForm
 
 	Private Sub OnAx4e2Click(ByVal sender As Object, ByVal ee As System.EventArgs) Handles VseprSquarePlanarMenuItem.Click
 		If RotateTimer.Enabled Then RotateTimer.Enabled = False
-		If ToolBarButtonFive.Pushed Then ToolBarButtonFive.Pushed = False
+		If AutoRotateToolButton.Pushed Then AutoRotateToolButton.Pushed = False
 
 		ClearSelection()
 
@@ -339,7 +339,7 @@ Partial Public Class MoleculeViewerForm
 
 	Private Sub OnFormaldehydeClick(ByVal sender As Object, ByVal ee As System.EventArgs) Handles FormaldehydeMenuItem.Click
 		If RotateTimer.Enabled Then RotateTimer.Enabled = False
-		If ToolBarButtonFive.Pushed Then ToolBarButtonFive.Pushed = False
+		If AutoRotateToolButton.Pushed Then AutoRotateToolButton.Pushed = False
 
 		ClearSelection()
 
@@ -356,7 +356,7 @@ Partial Public Class MoleculeViewerForm
 
 	Private Sub OnAcetaldehydeClick(ByVal sender As Object, ByVal ee As System.EventArgs) Handles AcetaldehydeMenuItem.Click
 		If RotateTimer.Enabled Then RotateTimer.Enabled = False
-		If ToolBarButtonFive.Pushed Then ToolBarButtonFive.Pushed = False
+		If AutoRotateToolButton.Pushed Then AutoRotateToolButton.Pushed = False
 
 		ClearSelection()
 
@@ -373,7 +373,7 @@ Partial Public Class MoleculeViewerForm
 
 	Private Sub OnBenzaldehydeClick(ByVal sender As Object, ByVal ee As System.EventArgs) Handles BenzaldehydeMenuItem.Click
 		If RotateTimer.Enabled Then RotateTimer.Enabled = False
-		If ToolBarButtonFive.Pushed Then ToolBarButtonFive.Pushed = False
+		If AutoRotateToolButton.Pushed Then AutoRotateToolButton.Pushed = False
 
 		ClearSelection()
 
@@ -390,7 +390,7 @@ Partial Public Class MoleculeViewerForm
 
 	Private Sub OnAcetoneClick(ByVal sender As Object, ByVal ee As System.EventArgs) Handles AcetoneMenuItem.Click
 		If RotateTimer.Enabled Then RotateTimer.Enabled = False
-		If ToolBarButtonFive.Pushed Then ToolBarButtonFive.Pushed = False
+		If AutoRotateToolButton.Pushed Then AutoRotateToolButton.Pushed = False
 
 		ClearSelection()
 
@@ -407,7 +407,7 @@ Partial Public Class MoleculeViewerForm
 
 	Private Sub OnButanoneClick(ByVal sender As Object, ByVal ee As System.EventArgs) Handles TwoButanoneMenuItem.Click
 		If RotateTimer.Enabled Then RotateTimer.Enabled = False
-		If ToolBarButtonFive.Pushed Then ToolBarButtonFive.Pushed = False
+		If AutoRotateToolButton.Pushed Then AutoRotateToolButton.Pushed = False
 
 		ClearSelection()
 
@@ -424,7 +424,7 @@ Partial Public Class MoleculeViewerForm
 
 	Private Sub OnFormicAcidClick(ByVal sender As Object, ByVal ee As System.EventArgs) Handles FormicAcidMenuItem.Click
 		If RotateTimer.Enabled Then RotateTimer.Enabled = False
-		If ToolBarButtonFive.Pushed Then ToolBarButtonFive.Pushed = False
+		If AutoRotateToolButton.Pushed Then AutoRotateToolButton.Pushed = False
 
 		ClearSelection()
 
@@ -441,7 +441,7 @@ Partial Public Class MoleculeViewerForm
 
 	Private Sub OnAceticAcidClick(ByVal sender As Object, ByVal ee As System.EventArgs) Handles AceticAcidMenuItem.Click
 		If RotateTimer.Enabled Then RotateTimer.Enabled = False
-		If ToolBarButtonFive.Pushed Then ToolBarButtonFive.Pushed = False
+		If AutoRotateToolButton.Pushed Then AutoRotateToolButton.Pushed = False
 
 		ClearSelection()
 
@@ -458,7 +458,7 @@ Partial Public Class MoleculeViewerForm
 
     Private Sub OnBenzoicAcidClick(ByVal sender As Object, ByVal ee As System.EventArgs) Handles BenzoicAcidMenuItem.Click
         If RotateTimer.Enabled Then RotateTimer.Enabled = False
-        If ToolBarButtonFive.Pushed Then ToolBarButtonFive.Pushed = False
+        If AutoRotateToolButton.Pushed Then AutoRotateToolButton.Pushed = False
 
         ClearSelection()
 
@@ -475,7 +475,7 @@ Partial Public Class MoleculeViewerForm
 
     Private Sub OnCaffeineClick(ByVal sender As Object, ByVal ee As System.EventArgs) Handles CaffeineMenuItem.Click
         If RotateTimer.Enabled Then RotateTimer.Enabled = False
-        If ToolBarButtonFive.Pushed Then ToolBarButtonFive.Pushed = False
+        If AutoRotateToolButton.Pushed Then AutoRotateToolButton.Pushed = False
 
         ClearSelection()
 
@@ -501,11 +501,11 @@ Partial Public Class MoleculeViewerForm
 
 
 		'Set Trans Modes
-		If ee.Button Is ThirdToolButton Then
+		If ee.Button Is LabelsToolButton Then
 			ClearSelection()
 
 			' Image 1 is the pushed state and 2 the released state, matching the 2 set at load.
-			If ThirdToolButton.Pushed = True Then
+			If LabelsToolButton.Pushed = True Then
 				_showLabels = True
 				MainToolBar.Buttons(2).ImageIndex = 1
 				MainPicture.Image = RenderMolecule()
@@ -518,15 +518,15 @@ Partial Public Class MoleculeViewerForm
 
 
 		' Show Axis
-		If ee.Button Is ToolBarButtonFour Then
+		If ee.Button Is TranslateToolButton Then
 			ClearSelection()
 			If RotateTimer.Enabled Then RotateTimer.Enabled = False
-			If ToolBarButtonFive.Pushed Then ToolBarButtonFive.Pushed = False
+			If AutoRotateToolButton.Pushed Then AutoRotateToolButton.Pushed = False
 
 
 			' Pushed means the arrows shift the whole model instead of rotating it. Image 3 shows
 			' the pushed state and 4 the released state, matching the 4 set at load.
-			If ToolBarButtonFour.Pushed = True Then
+			If TranslateToolButton.Pushed = True Then
 				_moveAllAtoms = True
 				MainToolBar.Buttons(3).ImageIndex = 3
 				MainPicture.Image = RenderMolecule()
@@ -539,10 +539,10 @@ Partial Public Class MoleculeViewerForm
 
 
 		' Rotation Button
-		If ee.Button Is ToolBarButtonFive Then
+		If ee.Button Is AutoRotateToolButton Then
 			ClearSelection()
 
-			If ToolBarButtonFive.Pushed = True Then
+			If AutoRotateToolButton.Pushed = True Then
 
 				RotateTimer.Enabled = True
 			Else
@@ -552,14 +552,14 @@ Partial Public Class MoleculeViewerForm
 
 
 		' Edit Items Button
-		If ee.Button Is ToolBarButtonSix Then
+		If ee.Button Is SelectToolButton Then
 
-			If ToolBarButtonSix.Pushed Then
+			If SelectToolButton.Pushed Then
 
 
 				' Selection and auto-rotation are exclusive, so the timer is stopped on entry.
 				If RotateTimer.Enabled Then RotateTimer.Enabled = False
-				If ToolBarButtonFive.Pushed Then ToolBarButtonFive.Pushed = False
+				If AutoRotateToolButton.Pushed Then AutoRotateToolButton.Pushed = False
 
 				' _isSelecting marks atom selection mode.
 				_isSelecting = True
@@ -592,8 +592,8 @@ Partial Public Class MoleculeViewerForm
 	''' would no longer match the moved atoms.
 	''' </summary>
 	Private Sub ClearSelection()
-		If ToolBarButtonSix.Pushed Then
-			ToolBarButtonSix.Pushed = False
+		If SelectToolButton.Pushed Then
+			SelectToolButton.Pushed = False
 			_isSelecting = False
 
 			_selectedAtom = 0
@@ -683,7 +683,7 @@ Partial Public Class MoleculeViewerForm
 	Private Sub OnPictureMouseDown(ByVal sender As Object, ByVal ee As System.Windows.Forms.MouseEventArgs) Handles MainPicture.MouseDown
 
 		If RotateTimer.Enabled Then RotateTimer.Enabled = False
-		If ToolBarButtonFive.Pushed Then ToolBarButtonFive.Pushed = False
+		If AutoRotateToolButton.Pushed Then AutoRotateToolButton.Pushed = False
 
 		' Used for changing View
 		If ee.X > 101 And ee.X < 122 And ee.Y > 245 And ee.Y < 265 Then ' -x

@@ -175,8 +175,8 @@ Handles RotationTrackBar.ValueChanged
 
         ' The buttons are enabled before the file is opened, so they stay enabled if reading
         ' throws.
-        If Not (ThirdToolButton.Enabled) Then ThirdToolButton.Enabled = True
-        If Not ToolBarButtonSix.Enabled Then ToolBarButtonSix.Enabled = True
+        If Not (LabelsToolButton.Enabled) Then LabelsToolButton.Enabled = True
+        If Not SelectToolButton.Enabled Then SelectToolButton.Enabled = True
 
         filehandle = New StreamReader(input_filename)
         ' ReadLine returns Nothing at end of file, and Nothing = "" is True in VB, so counting
@@ -273,8 +273,8 @@ Handles RotationTrackBar.ValueChanged
 
         total = -1
 
-        If Not (ThirdToolButton.Enabled) Then ThirdToolButton.Enabled = True
-        If Not ToolBarButtonSix.Enabled Then ToolBarButtonSix.Enabled = True
+        If Not (LabelsToolButton.Enabled) Then LabelsToolButton.Enabled = True
+        If Not SelectToolButton.Enabled Then SelectToolButton.Enabled = True
 
         ' Each returned line must have the same "serial,element,x,y,z[,bonded...]" layout the CSV
         ' reader expects.
@@ -348,8 +348,8 @@ Handles RotationTrackBar.ValueChanged
 
         total = -1
 
-        If Not (ThirdToolButton.Enabled) Then ThirdToolButton.Enabled = True
-        If Not ToolBarButtonSix.Enabled Then ToolBarButtonSix.Enabled = True
+        If Not (LabelsToolButton.Enabled) Then LabelsToolButton.Enabled = True
+        If Not SelectToolButton.Enabled Then SelectToolButton.Enabled = True
 
         Dim n, natoms, serial, commaPos, atomCount, conectCount As Integer
         Dim atomLines(), conectLines() As String

@@ -5,11 +5,11 @@ Partial Public Class MoleculeViewerForm
 	
 	
 	Private Function BuildLattice(ByVal latticeType As String)
-        If ThirdToolButton.Enabled = True Then
-            ThirdToolButton.Enabled = False
+        If LabelsToolButton.Enabled = True Then
+            LabelsToolButton.Enabled = False
         End If
-        If ToolBarButtonSix.Enabled = True Then
-            ToolBarButtonSix.Enabled = False
+        If SelectToolButton.Enabled = True Then
+            SelectToolButton.Enabled = False
         End If
 		
 		Dim cell(8) As Atom 'Coordinates of atoms in unit cell

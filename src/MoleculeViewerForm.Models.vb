@@ -418,7 +418,7 @@ Partial Public Class MoleculeViewerForm
         ' toolbar button before the view changes. This keeps the timer and the button state in
         ' step.
         If Me.RotateTimer.Enabled = True Then Me.RotateTimer.Enabled = False
-        If Me.ToolBarButtonFive.Pushed = True Then Me.ToolBarButtonFive.Pushed = False
+        If Me.AutoRotateToolButton.Pushed = True Then Me.AutoRotateToolButton.Pushed = False
         ClearSelection()
         RegistrationModule.OpenHelpFile()
     End Sub
@@ -427,7 +427,7 @@ Partial Public Class MoleculeViewerForm
     ''' </summary>
     Private Sub OnAboutClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles AboutMenuItem.Click
         If Me.RotateTimer.Enabled = True Then Me.RotateTimer.Enabled = False
-        If Me.ToolBarButtonFive.Pushed = True Then Me.ToolBarButtonFive.Pushed = False
+        If Me.AutoRotateToolButton.Pushed = True Then Me.AutoRotateToolButton.Pushed = False
         ClearSelection()
 
         Dim aboutBox As New AboutForm
@@ -443,8 +443,8 @@ Partial Public Class MoleculeViewerForm
     ''' </summary>
     Private Sub OnOpenFileClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles OpenMenuItem.Click
         If Me.RotateTimer.Enabled = True Then Me.RotateTimer.Enabled = False
-        If Me.ToolBarButtonFive.Pushed = True Then Me.ToolBarButtonFive.Pushed = False
-        If Me.ToolBarButtonSix.Pushed = True Then Me.ToolBarButtonSix.Pushed = False
+        If Me.AutoRotateToolButton.Pushed = True Then Me.AutoRotateToolButton.Pushed = False
+        If Me.SelectToolButton.Pushed = True Then Me.SelectToolButton.Pushed = False
         ClearSelection()
 
         OpenFileDialog.Filter = "Molecule Files|*.txt;*.pdb"
@@ -488,7 +488,7 @@ Partial Public Class MoleculeViewerForm
     ''' </summary>
     Private Sub OnFccClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles FccMenuItem.Click
         If Me.RotateTimer.Enabled = True Then Me.RotateTimer.Enabled = False
-        If Me.ToolBarButtonFive.Pushed = True Then Me.ToolBarButtonFive.Pushed = False
+        If Me.AutoRotateToolButton.Pushed = True Then Me.AutoRotateToolButton.Pushed = False
         ClearSelection()
         ' The code set as DisplayMode is the same string passed to BuildLattice below. When adding
         ' a lattice type, keep the two in step.
@@ -503,7 +503,7 @@ Partial Public Class MoleculeViewerForm
     End Sub
     Private Sub OnBccClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles BccMenuItem.Click
         If Me.RotateTimer.Enabled = True Then Me.RotateTimer.Enabled = False
-        If Me.ToolBarButtonFive.Pushed = True Then Me.ToolBarButtonFive.Pushed = False
+        If Me.AutoRotateToolButton.Pushed = True Then Me.AutoRotateToolButton.Pushed = False
         ClearSelection()
         DisplayMode = "BCC"
         RotationTrackBar.Value = 10
@@ -514,7 +514,7 @@ Partial Public Class MoleculeViewerForm
     End Sub
     Private Sub OnHcpClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles HcpMenuItem.Click
         If Me.RotateTimer.Enabled = True Then Me.RotateTimer.Enabled = False
-        If Me.ToolBarButtonFive.Pushed = True Then Me.ToolBarButtonFive.Pushed = False
+        If Me.AutoRotateToolButton.Pushed = True Then Me.AutoRotateToolButton.Pushed = False
         ClearSelection()
         DisplayMode = "HCP"
         RotationTrackBar.Value = 10
@@ -525,7 +525,7 @@ Partial Public Class MoleculeViewerForm
     End Sub
     Private Sub OnScClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles ScMenuItem.Click
         If Me.RotateTimer.Enabled = True Then Me.RotateTimer.Enabled = False
-        If Me.ToolBarButtonFive.Pushed = True Then Me.ToolBarButtonFive.Pushed = False
+        If Me.AutoRotateToolButton.Pushed = True Then Me.AutoRotateToolButton.Pushed = False
         ClearSelection()
         DisplayMode = "SC"
         RotationTrackBar.Value = 10
@@ -541,7 +541,7 @@ Partial Public Class MoleculeViewerForm
     ''' </summary>
     Private Sub OnMethaneClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles MethaneMenuItem.Click
         If Me.RotateTimer.Enabled = True Then Me.RotateTimer.Enabled = False
-        If Me.ToolBarButtonFive.Pushed = True Then Me.ToolBarButtonFive.Pushed = False
+        If Me.AutoRotateToolButton.Pushed = True Then Me.AutoRotateToolButton.Pushed = False
         ClearSelection()
         ' DisplayMode is set before the molecule is loaded here, while the file handler sets it
         ' after loading. Both set it before rendering.
@@ -557,7 +557,7 @@ Partial Public Class MoleculeViewerForm
     End Sub
     Private Sub OnEthaneClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles EthaneMenuItem.Click
         If Me.RotateTimer.Enabled = True Then Me.RotateTimer.Enabled = False
-        If Me.ToolBarButtonFive.Pushed = True Then Me.ToolBarButtonFive.Pushed = False
+        If Me.AutoRotateToolButton.Pushed = True Then Me.AutoRotateToolButton.Pushed = False
         ClearSelection()
         DisplayMode = "STICK"
         LoadMoleculeFromLines("ETHANE")
@@ -569,7 +569,7 @@ Partial Public Class MoleculeViewerForm
     End Sub
     Private Sub OnPropaneClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles PropaneMenuItem.Click
         If Me.RotateTimer.Enabled = True Then Me.RotateTimer.Enabled = False
-        If Me.ToolBarButtonFive.Pushed = True Then Me.ToolBarButtonFive.Pushed = False
+        If Me.AutoRotateToolButton.Pushed = True Then Me.AutoRotateToolButton.Pushed = False
         ClearSelection()
         DisplayMode = "STICK"
         LoadMoleculeFromLines("PROPANE")
@@ -581,7 +581,7 @@ Partial Public Class MoleculeViewerForm
     End Sub
     Private Sub OnButaneClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles ButaneMenuItem.Click
         If Me.RotateTimer.Enabled = True Then Me.RotateTimer.Enabled = False
-        If Me.ToolBarButtonFive.Pushed = True Then Me.ToolBarButtonFive.Pushed = False
+        If Me.AutoRotateToolButton.Pushed = True Then Me.AutoRotateToolButton.Pushed = False
         ClearSelection()
         DisplayMode = "STICK"
         LoadMoleculeFromLines("BUTANE")
@@ -593,7 +593,7 @@ Partial Public Class MoleculeViewerForm
     End Sub
     Private Sub OnPentaneClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles PentaneMenuItem.Click
         If Me.RotateTimer.Enabled = True Then Me.RotateTimer.Enabled = False
-        If Me.ToolBarButtonFive.Pushed = True Then Me.ToolBarButtonFive.Pushed = False
+        If Me.AutoRotateToolButton.Pushed = True Then Me.AutoRotateToolButton.Pushed = False
         ClearSelection()
         DisplayMode = "STICK"
         LoadMoleculeFromLines("PENTANE")
@@ -605,7 +605,7 @@ Partial Public Class MoleculeViewerForm
     End Sub
     Private Sub OnEtheneClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles EtheneMenuItem.Click
         If Me.RotateTimer.Enabled = True Then Me.RotateTimer.Enabled = False
-        If Me.ToolBarButtonFive.Pushed = True Then Me.ToolBarButtonFive.Pushed = False
+        If Me.AutoRotateToolButton.Pushed = True Then Me.AutoRotateToolButton.Pushed = False
         ClearSelection()
         DisplayMode = "STICK"
         LoadMoleculeFromLines("ETHENE")
@@ -617,7 +617,7 @@ Partial Public Class MoleculeViewerForm
     End Sub
     Private Sub OnPropeneClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles PropeneMenuItem.Click
         If Me.RotateTimer.Enabled = True Then Me.RotateTimer.Enabled = False
-        If Me.ToolBarButtonFive.Pushed = True Then Me.ToolBarButtonFive.Pushed = False
+        If Me.AutoRotateToolButton.Pushed = True Then Me.AutoRotateToolButton.Pushed = False
         ClearSelection()
         DisplayMode = "STICK"
         LoadMoleculeFromLines("PROPENE")
@@ -629,7 +629,7 @@ Partial Public Class MoleculeViewerForm
     End Sub
     Private Sub OnEthyneClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles EthyneMenuItem.Click
         If Me.RotateTimer.Enabled = True Then Me.RotateTimer.Enabled = False
-        If Me.ToolBarButtonFive.Pushed = True Then Me.ToolBarButtonFive.Pushed = False
+        If Me.AutoRotateToolButton.Pushed = True Then Me.AutoRotateToolButton.Pushed = False
         ClearSelection()
         DisplayMode = "STICK"
         LoadMoleculeFromLines("ETHYNE")
@@ -641,7 +641,7 @@ Partial Public Class MoleculeViewerForm
     End Sub
     Private Sub OnPropyneClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles PropyneMenuItem.Click
         If Me.RotateTimer.Enabled = True Then Me.RotateTimer.Enabled = False
-        If Me.ToolBarButtonFive.Pushed = True Then Me.ToolBarButtonFive.Pushed = False
+        If Me.AutoRotateToolButton.Pushed = True Then Me.AutoRotateToolButton.Pushed = False
         ClearSelection()
         DisplayMode = "STICK"
         LoadMoleculeFromLines("PROPYNE")

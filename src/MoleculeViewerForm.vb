@@ -43,9 +43,7 @@ Partial Public Class MoleculeViewerForm
     Friend WithEvents RotateTimer As System.Windows.Forms.Timer
     Friend WithEvents ToolImages As System.Windows.Forms.ImageList
     Friend WithEvents MainToolBar As System.Windows.Forms.ToolBar
-    Friend WithEvents ToolBarButton5 As System.Windows.Forms.ToolBarButton
     Friend WithEvents CloseToolButton As System.Windows.Forms.ToolBarButton
-    Friend WithEvents ToolBarButton4 As System.Windows.Forms.ToolBarButton
     Friend WithEvents ThirdMenuItem As System.Windows.Forms.MenuItem
     Friend WithEvents MainPicture As System.Windows.Forms.PictureBox
     Friend WithEvents AcetaldehydeMenuItem As System.Windows.Forms.MenuItem
@@ -63,15 +61,14 @@ Partial Public Class MoleculeViewerForm
     Friend WithEvents MethaneMenuItem As System.Windows.Forms.MenuItem
     Friend WithEvents PropyneMenuItem As System.Windows.Forms.MenuItem
     Friend WithEvents ButaneMenuItem As System.Windows.Forms.MenuItem
-    Friend WithEvents ToolBarButton6 As System.Windows.Forms.ToolBarButton
     Friend WithEvents FifthMenuItem As System.Windows.Forms.MenuItem
     Friend WithEvents OpenMenuItem As System.Windows.Forms.MenuItem
     Friend WithEvents PropaneMenuItem As System.Windows.Forms.MenuItem
     Friend WithEvents OpenFileDialog As System.Windows.Forms.OpenFileDialog
-    Friend WithEvents DropDownToolBarButton As System.Windows.Forms.ToolBarButton
+    Friend WithEvents SeparatorToolButton As System.Windows.Forms.ToolBarButton
     Friend WithEvents MenuItem12 As System.Windows.Forms.MenuItem
     Friend WithEvents EthaneMenuItem As System.Windows.Forms.MenuItem
-    Friend WithEvents ThirdToolButton As System.Windows.Forms.ToolBarButton
+    Friend WithEvents LabelsToolButton As System.Windows.Forms.ToolBarButton
     Friend WithEvents PentaneMenuItem As System.Windows.Forms.MenuItem
     Friend WithEvents Ax4E2MenuItem As System.Windows.Forms.MenuItem
     Friend WithEvents CrystalStructuresMenuItem As System.Windows.Forms.MenuItem

@@ -129,8 +129,8 @@ Public Class MoleculeViewerTests
                 Next
                 Assert.Equal(65.0, nearest, 2)
                 Assert.Equal(32.5, Radius(v), 6)
-                Assert.False(v.ThirdToolButton.Enabled)
-                Assert.False(v.ToolBarButtonSix.Enabled)
+                Assert.False(v.LabelsToolButton.Enabled)
+                Assert.False(v.SelectToolButton.Enabled)
                 Assert.Same(v.MainPicture.Image, StartupModule._mainForm.objDisplayBitmap)
                 Assert.Contains(Color.FromArgb(255, 40, 40).ToArgb(), Pixels(v).Keys)
             Next
@@ -198,22 +198,22 @@ Public Class MoleculeViewerTests
         Dim v As MoleculeViewerForm = OpenViewer()
         Try
             Dim black As Integer = Pixels(v)(Color.Black.ToArgb())
-            Press(v, v.ThirdToolButton)
+            Press(v, v.LabelsToolButton)
             Assert.True(Pixels(v)(Color.Black.ToArgb()) > black + 20)
-            Press(v, v.ThirdToolButton)
+            Press(v, v.LabelsToolButton)
             Assert.False(GetField(v, "_showLabels"))
-            Assert.False(v.ThirdToolButton.Pushed)
+            Assert.False(v.LabelsToolButton.Pushed)
             Assert.Equal(black, Pixels(v)(Color.Black.ToArgb()))
 
-            Press(v, v.ToolBarButtonFour)
+            Press(v, v.TranslateToolButton)
             Dim before() As Atom = Atoms(v)
             Tap(v.MainPicture, 135, 255)
             Assert.Equal(before(0).X + 10, Atoms(v)(0).X, 6)
             Assert.Equal(before(0).Z, Atoms(v)(0).Z, 6)
-            Press(v, v.ToolBarButtonFour)
+            Press(v, v.TranslateToolButton)
             Assert.False(GetField(v, "_moveAllAtoms"))
 
-            Press(v, v.ToolBarButtonFive)
+            Press(v, v.AutoRotateToolButton)
             Assert.True(v.RotateTimer.Enabled)
             Assert.Equal(500, v.RotateTimer.Interval)
             before = Atoms(v)
@@ -226,7 +226,7 @@ Public Class MoleculeViewerTests
             For i As Integer = 0 To before.Length - 1
                 AssertAt(Turn(before(i), "y"c, -10), turned(i))
             Next
-            Press(v, v.ToolBarButtonFive)
+            Press(v, v.AutoRotateToolButton)
             Assert.False(v.RotateTimer.Enabled)
 
             Press(v, v.CloseToolButton)
@@ -244,11 +244,11 @@ Public Class MoleculeViewerTests
         Try
             v.MethaneMenuItem.PerformClick()
             ' Moved off the origin first (translate mode, +x and -y arrows).
-            Press(v, v.ToolBarButtonFour)
+            Press(v, v.TranslateToolButton)
             Tap(v.MainPicture, 135, 255)
             Tap(v.MainPicture, 181, 255)
-            Press(v, v.ToolBarButtonFour)
-            Press(v, v.ToolBarButtonSix)
+            Press(v, v.TranslateToolButton)
+            Press(v, v.SelectToolButton)
             Dim order() As Integer = {2, 0, 3}
             For k As Integer = 0 To 2
                 Dim p As Point = Centre(v, order(k))
@@ -284,7 +284,7 @@ Public Class MoleculeViewerTests
             Dim degrees() As Integer = {10, -10, -10, 10, -10, 10}
             Dim shifts(,) As Integer = {{-10, 0}, {10, 0}, {0, 10}, {0, -10}, {0, 0}, {0, 0}}
             For Each translate As Boolean In {False, True}
-                If translate Then Press(v, v.ToolBarButtonFour)
+                If translate Then Press(v, v.TranslateToolButton)
                 For k As Integer = 0 To 5
                     Dim before() As Atom = Atoms(v)
                     Mouse(v.MainPicture, "OnMouseDown", 112 + 23 * k, 255)
@@ -334,7 +334,7 @@ Public Class MoleculeViewerTests
             AssertAt({a(1).X, a(1).Y, a(1).Z}, Atoms(v)(1))
             AssertBondsAttached(v)
 
-            Press(v, v.ToolBarButtonFour)
+            Press(v, v.TranslateToolButton)
             Mouse(v.MainPicture, "OnMouseDown", 50, 100)
             Mouse(v.MainPicture, "OnMouseMove", 35, 115)
             AssertAt({a(1).X - 10, a(1).Y + 10, a(1).Z}, Atoms(v)(1))
@@ -361,10 +361,10 @@ Public Class MoleculeViewerTests
         Dim shown As Form = Nothing
         Dim ticker As Timer = Nothing
         Try
-            Press(v, v.ToolBarButtonFive)
+            Press(v, v.AutoRotateToolButton)
             v.HelpMenuItem.PerformClick()
             Assert.False(v.RotateTimer.Enabled)
-            Assert.False(v.ToolBarButtonFive.Pushed)
+            Assert.False(v.AutoRotateToolButton.Pushed)
             ticker = OnModal(Sub(f)
                                  shown = f
                                  f.Close()
