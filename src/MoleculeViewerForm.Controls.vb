@@ -7,16 +7,16 @@ Partial Public Class MoleculeViewerForm
     ''' control reachable from anywhere in the assembly.
     ''' </summary>
     Friend WithEvents MenuSectionEight As MenuItem
-    Friend WithEvents MenuSectionNine As MenuItem
+    Friend WithEvents AlcoholsMenuItem As MenuItem
     ''' <summary>
     ''' A ToolBarButton raises no click event of its own. Presses arrive through the owning
     ''' ToolBar's ButtonClick event, which identifies the button pressed.
     ''' </summary>
     Friend WithEvents TranslateToolButton As ToolBarButton
     Friend WithEvents AutoRotateToolButton As ToolBarButton
-    Friend WithEvents MenuSectionTen As MenuItem
+    Friend WithEvents AlkenesMenuItem As MenuItem
     Friend WithEvents AlkynesMenuItem As MenuItem
-    Friend WithEvents MenuSectionTwelve As MenuItem
+    Friend WithEvents VseprModelsMenuItem As MenuItem
     Friend WithEvents VseprLinearMenuItem As MenuItem
     Friend WithEvents MenuSectionThirteen As MenuItem
     Friend WithEvents VseprTetrahedralMenuItem As MenuItem
@@ -26,9 +26,9 @@ Partial Public Class MoleculeViewerForm
     Friend WithEvents VseprBentTwoLonePairMenuItem As MenuItem
     Friend WithEvents VseprSquarePlanarMenuItem As MenuItem
     Friend WithEvents SelectToolButton As ToolBarButton
-    Friend WithEvents MenuSectionFourteen As MenuItem
+    Friend WithEvents AldehydesMenuItem As MenuItem
     Friend WithEvents CarboxylicAcidsMenuItem As MenuItem
-    Friend WithEvents MenuSectionSixteen As MenuItem
+    Friend WithEvents KetonesMenuItem As MenuItem
     Friend WithEvents TwoButanoneMenuItem As MenuItem
 
 End Class

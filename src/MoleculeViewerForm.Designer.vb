@@ -9,14 +9,14 @@ Partial Public Class MoleculeViewerForm
     Private Sub InitializeComponent()
         Me.MainPicture = New System.Windows.Forms.PictureBox()
         Me.MainMenuBar = New System.Windows.Forms.MainMenu()
-        Me.SecondMenuItem = New System.Windows.Forms.MenuItem()
+        Me.ViewMenuItem = New System.Windows.Forms.MenuItem()
         Me.CrystalStructuresMenuItem = New System.Windows.Forms.MenuItem()
         Me.ScMenuItem = New System.Windows.Forms.MenuItem()
         Me.BccMenuItem = New System.Windows.Forms.MenuItem()
         Me.FccMenuItem = New System.Windows.Forms.MenuItem()
         Me.HcpMenuItem = New System.Windows.Forms.MenuItem()
         Me.FourthMenuItem = New System.Windows.Forms.MenuItem()
-        Me.MenuSectionTwelve = New System.Windows.Forms.MenuItem()
+        Me.VseprModelsMenuItem = New System.Windows.Forms.MenuItem()
         Me.VseprLinearMenuItem = New System.Windows.Forms.MenuItem()
         Me.Ax3MenuItem = New System.Windows.Forms.MenuItem()
         Me.VseprTetrahedralMenuItem = New System.Windows.Forms.MenuItem()
@@ -30,26 +30,26 @@ Partial Public Class MoleculeViewerForm
         Me.Ax3e2MenuItem = New System.Windows.Forms.MenuItem()
         Me.VseprSquarePlanarMenuItem = New System.Windows.Forms.MenuItem()
         Me.MenuSectionThirteen = New System.Windows.Forms.MenuItem()
-        Me.SeventhMenuItem = New System.Windows.Forms.MenuItem()
+        Me.AlkanesMenuItem = New System.Windows.Forms.MenuItem()
         Me.MethaneMenuItem = New System.Windows.Forms.MenuItem()
         Me.EthaneMenuItem = New System.Windows.Forms.MenuItem()
         Me.PropaneMenuItem = New System.Windows.Forms.MenuItem()
         Me.ButaneMenuItem = New System.Windows.Forms.MenuItem()
         Me.PentaneMenuItem = New System.Windows.Forms.MenuItem()
-        Me.MenuSectionTen = New System.Windows.Forms.MenuItem()
+        Me.AlkenesMenuItem = New System.Windows.Forms.MenuItem()
         Me.EtheneMenuItem = New System.Windows.Forms.MenuItem()
         Me.PropeneMenuItem = New System.Windows.Forms.MenuItem()
         Me.AlkynesMenuItem = New System.Windows.Forms.MenuItem()
         Me.EthyneMenuItem = New System.Windows.Forms.MenuItem()
         Me.PropyneMenuItem = New System.Windows.Forms.MenuItem()
-        Me.MenuSectionNine = New System.Windows.Forms.MenuItem()
+        Me.AlcoholsMenuItem = New System.Windows.Forms.MenuItem()
         Me.MethanolMenuItem = New System.Windows.Forms.MenuItem()
         Me.EthanolMenuItem = New System.Windows.Forms.MenuItem()
-        Me.MenuSectionFourteen = New System.Windows.Forms.MenuItem()
+        Me.AldehydesMenuItem = New System.Windows.Forms.MenuItem()
         Me.FormaldehydeMenuItem = New System.Windows.Forms.MenuItem()
         Me.AcetaldehydeMenuItem = New System.Windows.Forms.MenuItem()
         Me.BenzaldehydeMenuItem = New System.Windows.Forms.MenuItem()
-        Me.MenuSectionSixteen = New System.Windows.Forms.MenuItem()
+        Me.KetonesMenuItem = New System.Windows.Forms.MenuItem()
         Me.AcetoneMenuItem = New System.Windows.Forms.MenuItem()
         Me.TwoButanoneMenuItem = New System.Windows.Forms.MenuItem()
         Me.CarboxylicAcidsMenuItem = New System.Windows.Forms.MenuItem()
@@ -58,9 +58,9 @@ Partial Public Class MoleculeViewerForm
         Me.BenzoicAcidMenuItem = New System.Windows.Forms.MenuItem()
         Me.MenuSectionEight = New System.Windows.Forms.MenuItem()
         Me.CaffeineMenuItem = New System.Windows.Forms.MenuItem()
-        Me.FifthMenuItem = New System.Windows.Forms.MenuItem()
+        Me.FileMenuItem = New System.Windows.Forms.MenuItem()
         Me.OpenMenuItem = New System.Windows.Forms.MenuItem()
-        Me.FirstMenuItem = New System.Windows.Forms.MenuItem()
+        Me.HelpRootMenuItem = New System.Windows.Forms.MenuItem()
         Me.HelpMenuItem = New System.Windows.Forms.MenuItem()
         Me.ThirdMenuItem = New System.Windows.Forms.MenuItem()
         Me.AboutMenuItem = New System.Windows.Forms.MenuItem()
@@ -82,26 +82,26 @@ Partial Public Class MoleculeViewerForm
         '
         'MainMenuBar
         '
-        Me.MainMenuBar.MenuItems.Add(Me.SecondMenuItem)
-        Me.MainMenuBar.MenuItems.Add(Me.FifthMenuItem)
-        Me.MainMenuBar.MenuItems.Add(Me.FirstMenuItem)
+        Me.MainMenuBar.MenuItems.Add(Me.ViewMenuItem)
+        Me.MainMenuBar.MenuItems.Add(Me.FileMenuItem)
+        Me.MainMenuBar.MenuItems.Add(Me.HelpRootMenuItem)
         '
-        'SecondMenuItem
+        'ViewMenuItem
         '
-        Me.SecondMenuItem.MenuItems.Add(Me.CrystalStructuresMenuItem)
-        Me.SecondMenuItem.MenuItems.Add(Me.FourthMenuItem)
-        Me.SecondMenuItem.MenuItems.Add(Me.MenuSectionTwelve)
-        Me.SecondMenuItem.MenuItems.Add(Me.MenuSectionThirteen)
-        Me.SecondMenuItem.MenuItems.Add(Me.SeventhMenuItem)
-        Me.SecondMenuItem.MenuItems.Add(Me.MenuSectionTen)
-        Me.SecondMenuItem.MenuItems.Add(Me.AlkynesMenuItem)
-        Me.SecondMenuItem.MenuItems.Add(Me.MenuSectionNine)
-        Me.SecondMenuItem.MenuItems.Add(Me.MenuSectionFourteen)
-        Me.SecondMenuItem.MenuItems.Add(Me.MenuSectionSixteen)
-        Me.SecondMenuItem.MenuItems.Add(Me.CarboxylicAcidsMenuItem)
-        Me.SecondMenuItem.MenuItems.Add(Me.MenuSectionEight)
-        Me.SecondMenuItem.MenuItems.Add(Me.CaffeineMenuItem)
-        Me.SecondMenuItem.Text = "View"
+        Me.ViewMenuItem.MenuItems.Add(Me.CrystalStructuresMenuItem)
+        Me.ViewMenuItem.MenuItems.Add(Me.FourthMenuItem)
+        Me.ViewMenuItem.MenuItems.Add(Me.VseprModelsMenuItem)
+        Me.ViewMenuItem.MenuItems.Add(Me.MenuSectionThirteen)
+        Me.ViewMenuItem.MenuItems.Add(Me.AlkanesMenuItem)
+        Me.ViewMenuItem.MenuItems.Add(Me.AlkenesMenuItem)
+        Me.ViewMenuItem.MenuItems.Add(Me.AlkynesMenuItem)
+        Me.ViewMenuItem.MenuItems.Add(Me.AlcoholsMenuItem)
+        Me.ViewMenuItem.MenuItems.Add(Me.AldehydesMenuItem)
+        Me.ViewMenuItem.MenuItems.Add(Me.KetonesMenuItem)
+        Me.ViewMenuItem.MenuItems.Add(Me.CarboxylicAcidsMenuItem)
+        Me.ViewMenuItem.MenuItems.Add(Me.MenuSectionEight)
+        Me.ViewMenuItem.MenuItems.Add(Me.CaffeineMenuItem)
+        Me.ViewMenuItem.Text = "View"
         '
         'CrystalStructuresMenuItem
         '
@@ -131,21 +131,21 @@ Partial Public Class MoleculeViewerForm
         '
         Me.FourthMenuItem.Text = "-"
         '
-        'MenuSectionTwelve
+        'VseprModelsMenuItem
         '
-        Me.MenuSectionTwelve.MenuItems.Add(Me.VseprLinearMenuItem)
-        Me.MenuSectionTwelve.MenuItems.Add(Me.Ax3MenuItem)
-        Me.MenuSectionTwelve.MenuItems.Add(Me.VseprTetrahedralMenuItem)
-        Me.MenuSectionTwelve.MenuItems.Add(Me.VseprTrigonalBipyramidalMenuItem)
-        Me.MenuSectionTwelve.MenuItems.Add(Me.VseprOctahedralMenuItem)
-        Me.MenuSectionTwelve.MenuItems.Add(Me.Ax2eMenuItem)
-        Me.MenuSectionTwelve.MenuItems.Add(Me.Ax3eMenuItem)
-        Me.MenuSectionTwelve.MenuItems.Add(Me.Ax4eMenuItem)
-        Me.MenuSectionTwelve.MenuItems.Add(Me.VseprSquarePyramidalMenuItem)
-        Me.MenuSectionTwelve.MenuItems.Add(Me.VseprBentTwoLonePairMenuItem)
-        Me.MenuSectionTwelve.MenuItems.Add(Me.Ax3e2MenuItem)
-        Me.MenuSectionTwelve.MenuItems.Add(Me.VseprSquarePlanarMenuItem)
-        Me.MenuSectionTwelve.Text = "VSEPR Models"
+        Me.VseprModelsMenuItem.MenuItems.Add(Me.VseprLinearMenuItem)
+        Me.VseprModelsMenuItem.MenuItems.Add(Me.Ax3MenuItem)
+        Me.VseprModelsMenuItem.MenuItems.Add(Me.VseprTetrahedralMenuItem)
+        Me.VseprModelsMenuItem.MenuItems.Add(Me.VseprTrigonalBipyramidalMenuItem)
+        Me.VseprModelsMenuItem.MenuItems.Add(Me.VseprOctahedralMenuItem)
+        Me.VseprModelsMenuItem.MenuItems.Add(Me.Ax2eMenuItem)
+        Me.VseprModelsMenuItem.MenuItems.Add(Me.Ax3eMenuItem)
+        Me.VseprModelsMenuItem.MenuItems.Add(Me.Ax4eMenuItem)
+        Me.VseprModelsMenuItem.MenuItems.Add(Me.VseprSquarePyramidalMenuItem)
+        Me.VseprModelsMenuItem.MenuItems.Add(Me.VseprBentTwoLonePairMenuItem)
+        Me.VseprModelsMenuItem.MenuItems.Add(Me.Ax3e2MenuItem)
+        Me.VseprModelsMenuItem.MenuItems.Add(Me.VseprSquarePlanarMenuItem)
+        Me.VseprModelsMenuItem.Text = "VSEPR Models"
         '
         'VseprLinearMenuItem
         '
@@ -199,14 +199,14 @@ Partial Public Class MoleculeViewerForm
         '
         Me.MenuSectionThirteen.Text = "-"
         '
-        'SeventhMenuItem
+        'AlkanesMenuItem
         '
-        Me.SeventhMenuItem.MenuItems.Add(Me.MethaneMenuItem)
-        Me.SeventhMenuItem.MenuItems.Add(Me.EthaneMenuItem)
-        Me.SeventhMenuItem.MenuItems.Add(Me.PropaneMenuItem)
-        Me.SeventhMenuItem.MenuItems.Add(Me.ButaneMenuItem)
-        Me.SeventhMenuItem.MenuItems.Add(Me.PentaneMenuItem)
-        Me.SeventhMenuItem.Text = "Alkanes"
+        Me.AlkanesMenuItem.MenuItems.Add(Me.MethaneMenuItem)
+        Me.AlkanesMenuItem.MenuItems.Add(Me.EthaneMenuItem)
+        Me.AlkanesMenuItem.MenuItems.Add(Me.PropaneMenuItem)
+        Me.AlkanesMenuItem.MenuItems.Add(Me.ButaneMenuItem)
+        Me.AlkanesMenuItem.MenuItems.Add(Me.PentaneMenuItem)
+        Me.AlkanesMenuItem.Text = "Alkanes"
         '
         'MethaneMenuItem
         '
@@ -228,11 +228,11 @@ Partial Public Class MoleculeViewerForm
         '
         Me.PentaneMenuItem.Text = "Pentane"
         '
-        'MenuSectionTen
+        'AlkenesMenuItem
         '
-        Me.MenuSectionTen.MenuItems.Add(Me.EtheneMenuItem)
-        Me.MenuSectionTen.MenuItems.Add(Me.PropeneMenuItem)
-        Me.MenuSectionTen.Text = "Alkenes"
+        Me.AlkenesMenuItem.MenuItems.Add(Me.EtheneMenuItem)
+        Me.AlkenesMenuItem.MenuItems.Add(Me.PropeneMenuItem)
+        Me.AlkenesMenuItem.Text = "Alkenes"
         '
         'EtheneMenuItem
         '
@@ -256,11 +256,11 @@ Partial Public Class MoleculeViewerForm
         '
         Me.PropyneMenuItem.Text = "Propyne"
         '
-        'MenuSectionNine
+        'AlcoholsMenuItem
         '
-        Me.MenuSectionNine.MenuItems.Add(Me.MethanolMenuItem)
-        Me.MenuSectionNine.MenuItems.Add(Me.EthanolMenuItem)
-        Me.MenuSectionNine.Text = "Alcohols"
+        Me.AlcoholsMenuItem.MenuItems.Add(Me.MethanolMenuItem)
+        Me.AlcoholsMenuItem.MenuItems.Add(Me.EthanolMenuItem)
+        Me.AlcoholsMenuItem.Text = "Alcohols"
         '
         'MethanolMenuItem
         '
@@ -270,12 +270,12 @@ Partial Public Class MoleculeViewerForm
         '
         Me.EthanolMenuItem.Text = "Ethanol"
         '
-        'MenuSectionFourteen
+        'AldehydesMenuItem
         '
-        Me.MenuSectionFourteen.MenuItems.Add(Me.FormaldehydeMenuItem)
-        Me.MenuSectionFourteen.MenuItems.Add(Me.AcetaldehydeMenuItem)
-        Me.MenuSectionFourteen.MenuItems.Add(Me.BenzaldehydeMenuItem)
-        Me.MenuSectionFourteen.Text = "Aldehydes"
+        Me.AldehydesMenuItem.MenuItems.Add(Me.FormaldehydeMenuItem)
+        Me.AldehydesMenuItem.MenuItems.Add(Me.AcetaldehydeMenuItem)
+        Me.AldehydesMenuItem.MenuItems.Add(Me.BenzaldehydeMenuItem)
+        Me.AldehydesMenuItem.Text = "Aldehydes"
         '
         'FormaldehydeMenuItem
         '
@@ -289,11 +289,11 @@ Partial Public Class MoleculeViewerForm
         '
         Me.BenzaldehydeMenuItem.Text = "Benzaldehyde"
         '
-        'MenuSectionSixteen
+        'KetonesMenuItem
         '
-        Me.MenuSectionSixteen.MenuItems.Add(Me.AcetoneMenuItem)
-        Me.MenuSectionSixteen.MenuItems.Add(Me.TwoButanoneMenuItem)
-        Me.MenuSectionSixteen.Text = "Ketones"
+        Me.KetonesMenuItem.MenuItems.Add(Me.AcetoneMenuItem)
+        Me.KetonesMenuItem.MenuItems.Add(Me.TwoButanoneMenuItem)
+        Me.KetonesMenuItem.Text = "Ketones"
         '
         'AcetoneMenuItem
         '
@@ -330,21 +330,21 @@ Partial Public Class MoleculeViewerForm
         '
         Me.CaffeineMenuItem.Text = "Caffeine"
         '
-        'FifthMenuItem
+        'FileMenuItem
         '
-        Me.FifthMenuItem.MenuItems.Add(Me.OpenMenuItem)
-        Me.FifthMenuItem.Text = "File"
+        Me.FileMenuItem.MenuItems.Add(Me.OpenMenuItem)
+        Me.FileMenuItem.Text = "File"
         '
         'OpenMenuItem
         '
         Me.OpenMenuItem.Text = "Open..."
         '
-        'FirstMenuItem
+        'HelpRootMenuItem
         '
-        Me.FirstMenuItem.MenuItems.Add(Me.HelpMenuItem)
-        Me.FirstMenuItem.MenuItems.Add(Me.ThirdMenuItem)
-        Me.FirstMenuItem.MenuItems.Add(Me.AboutMenuItem)
-        Me.FirstMenuItem.Text = "Help"
+        Me.HelpRootMenuItem.MenuItems.Add(Me.HelpMenuItem)
+        Me.HelpRootMenuItem.MenuItems.Add(Me.ThirdMenuItem)
+        Me.HelpRootMenuItem.MenuItems.Add(Me.AboutMenuItem)
+        Me.HelpRootMenuItem.Text = "Help"
         '
         'HelpMenuItem
         '

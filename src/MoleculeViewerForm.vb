@@ -19,14 +19,14 @@ Partial Public Class MoleculeViewerForm
     Friend WithEvents PropeneMenuItem As System.Windows.Forms.MenuItem
     Friend WithEvents Ax2E2MenuItem As System.Windows.Forms.MenuItem
     Friend WithEvents Ax3MenuItem As System.Windows.Forms.MenuItem
-    Friend WithEvents SeventhMenuItem As System.Windows.Forms.MenuItem
+    Friend WithEvents AlkanesMenuItem As System.Windows.Forms.MenuItem
     Friend WithEvents CaffeineMenuItem As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem8 As System.Windows.Forms.MenuItem
     Friend WithEvents Ax4MenuItem As System.Windows.Forms.MenuItem
     Friend WithEvents ButanoneMenuItem As System.Windows.Forms.MenuItem
     Friend WithEvents AcetoneMenuItem As System.Windows.Forms.MenuItem
     Friend WithEvents Ax2MenuItem As System.Windows.Forms.MenuItem
-    Friend WithEvents FirstMenuItem As System.Windows.Forms.MenuItem
+    Friend WithEvents HelpRootMenuItem As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem16 As System.Windows.Forms.MenuItem
     Friend WithEvents EtheneMenuItem As System.Windows.Forms.MenuItem
     Friend WithEvents EthyneMenuItem As System.Windows.Forms.MenuItem
@@ -48,7 +48,7 @@ Partial Public Class MoleculeViewerForm
     Friend WithEvents MainPicture As System.Windows.Forms.PictureBox
     Friend WithEvents AcetaldehydeMenuItem As System.Windows.Forms.MenuItem
     Friend WithEvents EthanolMenuItem As System.Windows.Forms.MenuItem
-    Friend WithEvents SecondMenuItem As System.Windows.Forms.MenuItem
+    Friend WithEvents ViewMenuItem As System.Windows.Forms.MenuItem
     Friend WithEvents FormaldehydeMenuItem As System.Windows.Forms.MenuItem
     Friend WithEvents FccMenuItem As System.Windows.Forms.MenuItem
     Friend WithEvents MethanolMenuItem As System.Windows.Forms.MenuItem
@@ -61,7 +61,7 @@ Partial Public Class MoleculeViewerForm
     Friend WithEvents MethaneMenuItem As System.Windows.Forms.MenuItem
     Friend WithEvents PropyneMenuItem As System.Windows.Forms.MenuItem
     Friend WithEvents ButaneMenuItem As System.Windows.Forms.MenuItem
-    Friend WithEvents FifthMenuItem As System.Windows.Forms.MenuItem
+    Friend WithEvents FileMenuItem As System.Windows.Forms.MenuItem
     Friend WithEvents OpenMenuItem As System.Windows.Forms.MenuItem
     Friend WithEvents PropaneMenuItem As System.Windows.Forms.MenuItem
     Friend WithEvents OpenFileDialog As System.Windows.Forms.OpenFileDialog

@@ -145,7 +145,7 @@ Public Class MoleculeViewerTests
         Try
             ' The first five items; the others are disabled in demo mode.
             Dim ligands() As Integer = {2, 3, 4, 5, 6}
-            Dim items As Menu.MenuItemCollection = v.MenuSectionTwelve.MenuItems
+            Dim items As Menu.MenuItemCollection = v.VseprModelsMenuItem.MenuItems
             Assert.Equal(12, items.Count)
             For k As Integer = 0 To 4
                 items(k).PerformClick()
