@@ -22,7 +22,7 @@ Partial Public Class MolMassForm
     Dim pressState As Integer
 
     ''' <summary>
-    ''' Must run before any RenderMolecule call. The first three bitmaps are taken from
+    ''' Must run before any RenderDisplay call. The first three bitmaps are taken from
     ''' StartupModule._mainForm, and the rest are loaded from embedded PNG resources by name.
     ''' </summary>
     Public Function LoadImages() As Object
@@ -42,7 +42,7 @@ Partial Public Class MolMassForm
         gramsToMols = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name & ".z6_MolMassGrams.PNG"))
     End Function
 
-    Public Function RenderMolecule(ByVal display_text_clear As Boolean, ByVal display_state_calculate As Boolean, ByVal display_state_clear As Boolean, ByVal display_text_switch As Boolean) As Image
+    Public Function RenderDisplay(ByVal display_text_clear As Boolean, ByVal display_state_calculate As Boolean, ByVal display_state_clear As Boolean, ByVal display_text_switch As Boolean) As Image
         'Purpose: Construct the main image from bitmap parts  
         'Create graphics
         g = Graphics.FromImage(no_blank)
@@ -107,7 +107,7 @@ Partial Public Class MolMassForm
 
     ''' <summary>
     ''' Only disposes the bitmaps that LoadImages created from resources. The three taken from
-    ''' StartupModule._mainForm are not disposed here. RenderMolecule cannot be used after this.
+    ''' StartupModule._mainForm are not disposed here. RenderDisplay cannot be used after this.
     ''' </summary>
     Public Function ReleaseImages() As Object
         'Purpose: Released images from memory
@@ -126,14 +126,14 @@ Partial Public Class MolMassForm
     End Function
 
 #Region " Form Load Code "
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub MolMassForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         'PURPOSE: Perform initialization tasks such as loading, clearing and hiding controls
         ToolImages.Images.Add(RegistrationModule.LoadIcon("icon2"))
         MainToolBar.Buttons.Item(0).ImageIndex = 0
         MoleculeComboBox.Items.Add("mol")
         MoleculeComboBox.Items.Add(" g")
         LoadImages()
-        MainPictureBox.Image = RenderMolecule(False, False, False, convert_To_Mols)
+        MainPictureBox.Image = RenderDisplay(False, False, False, convert_To_Mols)
         If SoftKeyboard.Enabled = False Then
             SoftKeyboard.Enabled = True
         End If
@@ -149,27 +149,27 @@ Partial Public Class MolMassForm
     Private Sub cboMol_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MoleculeComboBox.SelectedIndexChanged
         'PURPOSE - Switch the conversion between mols and grams
         If load_check = True Then
-            ' These strings must match the items added in Form1_Load exactly, including the
+            ' These strings must match the items added in MolMassForm_Load exactly, including the
             ' leading space in " g".
             If MoleculeComboBox.SelectedItem = "mol" Then
                 convert_To_Mols = True
-                MainPictureBox.Image = RenderMolecule(False, False, False, convert_To_Mols)
+                MainPictureBox.Image = RenderDisplay(False, False, False, convert_To_Mols)
             ElseIf MoleculeComboBox.SelectedItem = " g" Then
                 convert_To_Mols = False
-                MainPictureBox.Image = RenderMolecule(False, False, False, convert_To_Mols)
+                MainPictureBox.Image = RenderDisplay(False, False, False, convert_To_Mols)
             End If
         End If
     End Sub
 #End Region
 
 #Region " ToolBar Click Event "
-    Private Sub ToolBar1_ButtonClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles MainToolBar.ButtonClick
+    Private Sub MainToolBar_ButtonClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles MainToolBar.ButtonClick
         If e.Button Is ExitToolBarButton Then Me.Close()
     End Sub
 #End Region
 
 #Region " Form Closing Code "
-    Private Sub frmReactionDescription_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
+    Private Sub MolMassForm_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         ' Runs last for this form, since the bitmaps it disposes are needed by every redraw.
         Me.ReleaseImages()
         StartupModule._mainForm.Visible = True
@@ -177,46 +177,46 @@ Partial Public Class MolMassForm
 #End Region
 
 #Region " Push Button Code "
-    Private Sub picMain_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MainPictureBox.MouseDown
+    Private Sub MainPictureBox_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MainPictureBox.MouseDown
         ' The hit areas do not overlap, so at most one press state is set. The drawn buttons sit
         ' at (4,162), (122,162) and (121,66).
         If e.X >= 3 And e.X <= 116 And e.Y >= 162 And e.Y <= 182 Then 'text clear
             pressState = 1
-            MainPictureBox.Image = RenderMolecule(True, False, False, convert_To_Mols)
+            MainPictureBox.Image = RenderDisplay(True, False, False, convert_To_Mols)
             ' Lets the pressed image paint before the finger is lifted.
             Application.DoEvents()
         End If
         If e.X >= 121 And e.X <= 234 And e.Y >= 162 And e.Y <= 182 Then 'state switch
             pressState = 2
-            MainPictureBox.Image = RenderMolecule(False, True, False, convert_To_Mols)
+            MainPictureBox.Image = RenderDisplay(False, True, False, convert_To_Mols)
             Application.DoEvents()
         End If
         If e.X >= 121 And e.X <= 234 And e.Y >= 65 And e.Y <= 85 Then 'state clear
             pressState = 3
-            MainPictureBox.Image = RenderMolecule(False, False, True, convert_To_Mols)
+            MainPictureBox.Image = RenderDisplay(False, False, True, convert_To_Mols)
             Application.DoEvents()
         End If
     End Sub
 
-    Private Sub ssMain_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MainPictureBox.MouseUp
+    Private Sub MainPictureBox_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MainPictureBox.MouseUp
         ' The action fires on release wherever the pointer is, and pressState is reset so only one
         ' branch runs.
         If pressState = 1 Then
             Application.DoEvents()
-            MainPictureBox.Image = RenderMolecule(False, False, False, convert_To_Mols)
+            MainPictureBox.Image = RenderDisplay(False, False, False, convert_To_Mols)
             AmountTextBox.Text = ""
             ResultTextBox.Text = ""
             pressState = 0
         End If
         If pressState = 2 Then
             Application.DoEvents()
-            MainPictureBox.Image = RenderMolecule(False, False, False, convert_To_Mols)
+            MainPictureBox.Image = RenderDisplay(False, False, False, convert_To_Mols)
             convertMols()
             pressState = 0
         End If
         If pressState = 3 Then
             Application.DoEvents()
-            MainPictureBox.Image = RenderMolecule(False, False, False, convert_To_Mols)
+            MainPictureBox.Image = RenderDisplay(False, False, False, convert_To_Mols)
             ' Overwrites any typed molar mass with RegistrationModule.LastMolarMass.
             MolarMassTextBox.Text = RegistrationModule.LastMolarMass.ToString
             pressState = 0
@@ -250,7 +250,7 @@ Partial Public Class MolMassForm
         End If
     End Sub
     
-    Private Sub mnuHome_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles HelpMenuItem.Click
+    Private Sub mnuHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles HelpMenuItem.Click
         'PURPOSE - Open the help file
         RegistrationModule.OpenHelpFile()
     End Sub
