@@ -11,12 +11,12 @@ Partial Public Class MolMassForm
 
     'Declare Global Variables
     Dim myImageAttributes As ImageAttributes
-    Dim blank, no_blank, black_blank, black_no_blank As Bitmap
-    Dim text_clear_pressed, text_calculate_pressed As Bitmap
-    Dim state_clear_pressed, state_calculate_pressed As Bitmap
-    Dim gramsToMols As Bitmap
+    Dim display_image, work_image, blank_image, back_image As Bitmap
+    Dim text_clear_pressed, mol_label As Bitmap
+    Dim retrieve_pressed, state_calculate_pressed As Bitmap
+    Dim grams_label As Bitmap
     Dim target_rect As Rectangle
-    Dim g, g0 As Graphics
+    Dim work_graphics, display_graphics As Graphics
     Dim convert_To_Mols As Boolean
     Dim load_check As Boolean
     Dim pressState As Integer
@@ -31,37 +31,37 @@ Partial Public Class MolMassForm
         ' White pixels become transparent in every overlay drawn with these attributes, so each
         ' button image only covers its own shape.
         myImageAttributes.SetColorKey(Color.White, Color.White)
-        blank = StartupModule._mainForm.objDisplayBitmap
-        no_blank = StartupModule._mainForm.objScreenBackBitmap
-        black_blank = StartupModule._mainForm.objStaticBackground
+        display_image = StartupModule._mainForm.objDisplayBitmap
+        work_image = StartupModule._mainForm.objScreenBackBitmap
+        blank_image = StartupModule._mainForm.objStaticBackground
         text_clear_pressed = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name & ".z5_Solution_Clear_Press.PNG"))
         state_calculate_pressed = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name & ".z5_Solution_Calc_Press.PNG"))
-        black_no_blank = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name & ".z6_MolMassBack.PNG"))
-        state_clear_pressed = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name & ".z6_MolMassRetrievePress.PNG"))
-        text_calculate_pressed = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name & ".z6_MolMassMol.PNG"))
-        gramsToMols = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name & ".z6_MolMassGrams.PNG"))
+        back_image = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name & ".z6_MolMassBack.PNG"))
+        retrieve_pressed = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name & ".z6_MolMassRetrievePress.PNG"))
+        mol_label = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name & ".z6_MolMassMol.PNG"))
+        grams_label = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name & ".z6_MolMassGrams.PNG"))
     End Function
 
-    Public Function RenderDisplay(ByVal display_text_clear As Boolean, ByVal display_state_calculate As Boolean, ByVal display_state_clear As Boolean, ByVal display_text_switch As Boolean) As Image
+    Public Function RenderDisplay(ByVal display_text_clear As Boolean, ByVal display_state_calculate As Boolean, ByVal display_retrieve As Boolean, ByVal display_text_switch As Boolean) As Image
         'Purpose: Construct the main image from bitmap parts  
         'Create graphics
-        g = Graphics.FromImage(no_blank)
-        g0 = Graphics.FromImage(blank)
+        work_graphics = Graphics.FromImage(work_image)
+        display_graphics = Graphics.FromImage(display_image)
         ' The background is drawn without the color key and covers the whole frame. Each render
         ' therefore starts clean, and a pressed button from the last frame does not persist.
-        g.DrawImage(black_blank, 0, 0)  'write black part of background
+        work_graphics.DrawImage(blank_image, 0, 0)  'write background
         target_rect.X = 0
         target_rect.Y = 0
-        target_rect.Width = black_no_blank.Width
-        target_rect.Height = black_no_blank.Height
-        g.DrawImage(black_no_blank, target_rect, 0, 0, target_rect.Width, target_rect.Height, GraphicsUnit.Pixel, Me.myImageAttributes)
+        target_rect.Width = back_image.Width
+        target_rect.Height = back_image.Height
+        work_graphics.DrawImage(back_image, target_rect, 0, 0, target_rect.Width, target_rect.Height, GraphicsUnit.Pixel, Me.myImageAttributes)
         'Display text clear push button
         If display_text_clear Then
             target_rect.X = 4
             target_rect.Y = 162
             target_rect.Width = text_clear_pressed.Width
             target_rect.Height = text_clear_pressed.Height
-            g.DrawImage(text_clear_pressed, target_rect, 0, 0, target_rect.Width, target_rect.Height, GraphicsUnit.Pixel, Me.myImageAttributes)
+            work_graphics.DrawImage(text_clear_pressed, target_rect, 0, 0, target_rect.Width, target_rect.Height, GraphicsUnit.Pixel, Me.myImageAttributes)
         End If
         'Display State Calculate push button
         If display_state_calculate Then
@@ -69,15 +69,15 @@ Partial Public Class MolMassForm
             target_rect.Y = 162
             target_rect.Width = state_calculate_pressed.Width
             target_rect.Height = state_calculate_pressed.Height
-            g.DrawImage(state_calculate_pressed, target_rect, 0, 0, target_rect.Width, target_rect.Height, GraphicsUnit.Pixel, Me.myImageAttributes)
+            work_graphics.DrawImage(state_calculate_pressed, target_rect, 0, 0, target_rect.Width, target_rect.Height, GraphicsUnit.Pixel, Me.myImageAttributes)
         End If
-        'Display state clear push button
-        If display_state_clear Then
+        'Display retrieve push button
+        If display_retrieve Then
             target_rect.X = 121
             target_rect.Y = 66
-            target_rect.Width = state_clear_pressed.Width
-            target_rect.Height = state_clear_pressed.Height
-            g.DrawImage(state_clear_pressed, target_rect, 0, 0, target_rect.Width, target_rect.Height, GraphicsUnit.Pixel, Me.myImageAttributes)
+            target_rect.Width = retrieve_pressed.Width
+            target_rect.Height = retrieve_pressed.Height
+            work_graphics.DrawImage(retrieve_pressed, target_rect, 0, 0, target_rect.Width, target_rect.Height, GraphicsUnit.Pixel, Me.myImageAttributes)
         End If
         'Display text switch
         If display_text_switch Then
@@ -85,24 +85,24 @@ Partial Public Class MolMassForm
             ' draws z6_MolMassMol at X 192.
             target_rect.X = 196
             target_rect.Y = 136
-            target_rect.Width = gramsToMols.Width
-            target_rect.Height = gramsToMols.Height
-            g.DrawImage(gramsToMols, target_rect, 0, 0, target_rect.Width, target_rect.Height, GraphicsUnit.Pixel, Me.myImageAttributes)
+            target_rect.Width = grams_label.Width
+            target_rect.Height = grams_label.Height
+            work_graphics.DrawImage(grams_label, target_rect, 0, 0, target_rect.Width, target_rect.Height, GraphicsUnit.Pixel, Me.myImageAttributes)
         Else
 
             target_rect.X = 192
             target_rect.Y = 136
-            target_rect.Width = text_calculate_pressed.Width
-            target_rect.Height = text_calculate_pressed.Height
-            g.DrawImage(text_calculate_pressed, target_rect, 0, 0, target_rect.Width, target_rect.Height, GraphicsUnit.Pixel, Me.myImageAttributes)
+            target_rect.Width = mol_label.Width
+            target_rect.Height = mol_label.Height
+            work_graphics.DrawImage(mol_label, target_rect, 0, 0, target_rect.Width, target_rect.Height, GraphicsUnit.Pixel, Me.myImageAttributes)
 
         End If
-        ' The finished frame is copied into blank. The same Bitmap is returned on every call, so
+        ' The finished frame is copied into display_image. The same Bitmap is returned on every call, so
         ' the picture box always holds that one instance.
-        g0.DrawImage(no_blank, 0, 0)
-        g.Dispose()
-        g0.Dispose()
-        Return blank
+        display_graphics.DrawImage(work_image, 0, 0)
+        work_graphics.Dispose()
+        display_graphics.Dispose()
+        Return display_image
     End Function
 
     ''' <summary>
@@ -113,15 +113,15 @@ Partial Public Class MolMassForm
         'Purpose: Released images from memory
         Me.myImageAttributes.Dispose()
         Me.myImageAttributes = Nothing
-        Me.black_no_blank.Dispose()
-        Me.state_clear_pressed.Dispose()
+        Me.back_image.Dispose()
+        Me.retrieve_pressed.Dispose()
         Me.state_calculate_pressed.Dispose()
         Me.text_clear_pressed.Dispose()
-        Me.text_calculate_pressed.Dispose()
-        Me.gramsToMols.Dispose()
+        Me.mol_label.Dispose()
+        Me.grams_label.Dispose()
         target_rect = Nothing
-        Me.g0 = Nothing
-        Me.g = Nothing
+        Me.display_graphics = Nothing
+        Me.work_graphics = Nothing
         GC.Collect()
     End Function
 
@@ -191,7 +191,7 @@ Partial Public Class MolMassForm
             MainPictureBox.Image = RenderDisplay(False, True, False, convert_To_Mols)
             Application.DoEvents()
         End If
-        If e.X >= 121 And e.X <= 234 And e.Y >= 65 And e.Y <= 85 Then 'state clear
+        If e.X >= 121 And e.X <= 234 And e.Y >= 65 And e.Y <= 85 Then 'retrieve
             pressState = 3
             MainPictureBox.Image = RenderDisplay(False, False, True, convert_To_Mols)
             Application.DoEvents()
