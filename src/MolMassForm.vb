@@ -17,7 +17,7 @@ Partial Public Class MolMassForm
     Dim grams_label As Bitmap
     Dim target_rect As Rectangle
     Dim work_graphics, display_graphics As Graphics
-    Dim convert_To_Mols As Boolean
+    Dim convert_To_Grams As Boolean
     Dim load_check As Boolean
     Dim pressState As Integer
 
@@ -133,12 +133,12 @@ Partial Public Class MolMassForm
         MoleculeComboBox.Items.Add("mol")
         MoleculeComboBox.Items.Add(" g")
         LoadImages()
-        MainPictureBox.Image = RenderDisplay(False, False, False, convert_To_Mols)
+        MainPictureBox.Image = RenderDisplay(False, False, False, convert_To_Grams)
         If SoftKeyboard.Enabled = False Then
             SoftKeyboard.Enabled = True
         End If
         ' The dropdown handler ignores changes until this flag is set. Setting it before
-        ' SelectedIndex = 0 makes that assignment set convert_To_Mols to True and redraw.
+        ' SelectedIndex = 0 makes that assignment set convert_To_Grams to True and redraw.
         load_check = True
         MoleculeComboBox.SelectedIndex = 0
         RegistrationModule.ValidateRegistration()
@@ -152,11 +152,11 @@ Partial Public Class MolMassForm
             ' These strings must match the items added in MolMassForm_Load exactly, including the
             ' leading space in " g".
             If MoleculeComboBox.SelectedItem = "mol" Then
-                convert_To_Mols = True
-                MainPictureBox.Image = RenderDisplay(False, False, False, convert_To_Mols)
+                convert_To_Grams = True
+                MainPictureBox.Image = RenderDisplay(False, False, False, convert_To_Grams)
             ElseIf MoleculeComboBox.SelectedItem = " g" Then
-                convert_To_Mols = False
-                MainPictureBox.Image = RenderDisplay(False, False, False, convert_To_Mols)
+                convert_To_Grams = False
+                MainPictureBox.Image = RenderDisplay(False, False, False, convert_To_Grams)
             End If
         End If
     End Sub
@@ -182,18 +182,18 @@ Partial Public Class MolMassForm
         ' at (4,162), (122,162) and (121,66).
         If e.X >= 3 And e.X <= 116 And e.Y >= 162 And e.Y <= 182 Then 'text clear
             pressState = 1
-            MainPictureBox.Image = RenderDisplay(True, False, False, convert_To_Mols)
+            MainPictureBox.Image = RenderDisplay(True, False, False, convert_To_Grams)
             ' Lets the pressed image paint before the finger is lifted.
             Application.DoEvents()
         End If
         If e.X >= 121 And e.X <= 234 And e.Y >= 162 And e.Y <= 182 Then 'state switch
             pressState = 2
-            MainPictureBox.Image = RenderDisplay(False, True, False, convert_To_Mols)
+            MainPictureBox.Image = RenderDisplay(False, True, False, convert_To_Grams)
             Application.DoEvents()
         End If
         If e.X >= 121 And e.X <= 234 And e.Y >= 65 And e.Y <= 85 Then 'retrieve
             pressState = 3
-            MainPictureBox.Image = RenderDisplay(False, False, True, convert_To_Mols)
+            MainPictureBox.Image = RenderDisplay(False, False, True, convert_To_Grams)
             Application.DoEvents()
         End If
     End Sub
@@ -203,20 +203,20 @@ Partial Public Class MolMassForm
         ' branch runs.
         If pressState = 1 Then
             Application.DoEvents()
-            MainPictureBox.Image = RenderDisplay(False, False, False, convert_To_Mols)
+            MainPictureBox.Image = RenderDisplay(False, False, False, convert_To_Grams)
             AmountTextBox.Text = ""
             ResultTextBox.Text = ""
             pressState = 0
         End If
         If pressState = 2 Then
             Application.DoEvents()
-            MainPictureBox.Image = RenderDisplay(False, False, False, convert_To_Mols)
+            MainPictureBox.Image = RenderDisplay(False, False, False, convert_To_Grams)
             convertMols()
             pressState = 0
         End If
         If pressState = 3 Then
             Application.DoEvents()
-            MainPictureBox.Image = RenderDisplay(False, False, False, convert_To_Mols)
+            MainPictureBox.Image = RenderDisplay(False, False, False, convert_To_Grams)
             ' Overwrites any typed molar mass with RegistrationModule.LastMolarMass.
             MolarMassTextBox.Text = RegistrationModule.LastMolarMass.ToString
             pressState = 0
