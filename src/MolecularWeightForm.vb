@@ -12,7 +12,7 @@ Partial Public Class MolecularWeightForm
     ''' This holds the fewest decimal places seen in any element mass used by the current
     ''' calculation. It starts at 50 and only ever shrinks.
     ''' </summary>
-    Private reallygropress As Integer
+    Private minDecimals As Integer
 
     ''' <summary>
     ''' This is the running total over every segment. CalculateFormula resets it before each run.
@@ -22,7 +22,7 @@ Partial Public Class MolecularWeightForm
     ''' <summary>
     ''' 0 means nothing is pressed, 1 means clear is down and 2 means equals is down.
     ''' </summary>
-    Private gropress As Integer
+    Private pressedButton As Integer
 
     Public Sub New()
         MyBase.New()
@@ -192,7 +192,7 @@ Partial Public Class MolecularWeightForm
         'make the press picture show
         If e.X >= 64 And e.X <= 145 And e.Y >= 160 And e.Y <= 180 Then
             'this is what you use to keep track of when something is really pressed.
-            gropress = 1
+            pressedButton = 1
             'show the pressed down buttons on the calc
             MainPicture.Image = ComposeImage(True, False)
             ' This lets the pressed key repaint before the handler returns.
@@ -202,7 +202,7 @@ Partial Public Class MolecularWeightForm
         ' The two hit areas do not overlap, so at most one press is recorded.
         If e.X >= 156 And e.X <= 230 And e.Y >= 160 And e.Y <= 180 Then
             'this is what you use to keep track of when something is really pressed.
-            gropress = 2
+            pressedButton = 2
             'show the pressed down buttons on the calc
             MainPicture.Image = ComposeImage(False, True)
             System.Windows.Forms.Application.DoEvents()
@@ -212,7 +212,7 @@ Partial Public Class MolecularWeightForm
 
         ' The action fires on release wherever the stylus is lifted, as long as the press began on
         ' a key.
-        If gropress = 1 Then
+        If pressedButton = 1 Then
             'show the button all the way up again
             System.Windows.Forms.Application.DoEvents()
             MainPicture.Image = ComposeImage(False, False)
@@ -220,11 +220,11 @@ Partial Public Class MolecularWeightForm
             'put your code for clear press here
             FormulaInput.Text = ""
 
-            'set the gropress back to zero to show there is nothing pressed now
-            gropress = 0
+            'set the pressedButton back to zero to show there is nothing pressed now
+            pressedButton = 0
         End If
 
-        If gropress = 2 Then
+        If pressedButton = 2 Then
             'show the button all the way up again
             System.Windows.Forms.Application.DoEvents()
             MainPicture.Image = ComposeImage(False, False)
@@ -232,8 +232,8 @@ Partial Public Class MolecularWeightForm
             'put your code for equals press here
             CalculateFormula()
 
-            'set the gropress back to zero to show there is nothing pressed now
-            gropress = 0
+            'set the pressedButton back to zero to show there is nothing pressed now
+            pressedButton = 0
         End If
 
     End Sub
@@ -251,8 +251,8 @@ Partial Public Class MolecularWeightForm
         If StatusProgress.Visible = False Then StatusProgress.Visible = True
 
         Dim vh As Object
-        Dim delimpos As String = RegistrationModule.GetLocaleSeparator()
-        Dim izo3, izo1 As Integer
+        Dim separator As String = RegistrationModule.GetLocaleSeparator()
+        Dim seppos, decimals As Integer
         Dim recognized As Boolean
         Dim elementpos As Integer
         Dim theelength As Integer
@@ -310,11 +310,11 @@ Partial Public Class MolecularWeightForm
                         recognized = True
 
                         'update maximum allowable significant digits
-                        izo3 = InStr(1, ElementData.AtomicMass(tofrom), delimpos, CompareMethod.Text)
-                        If izo3 > 0 Then
-                            izo1 = Len(ElementData.AtomicMass(tofrom)) - izo3
-                            If izo1 < reallygropress Then
-                                reallygropress = izo1
+                        seppos = InStr(1, ElementData.AtomicMass(tofrom), separator, CompareMethod.Text)
+                        If seppos > 0 Then
+                            decimals = Len(ElementData.AtomicMass(tofrom)) - seppos
+                            If decimals < minDecimals Then
+                                minDecimals = decimals
                             End If
                         End If
 
@@ -364,11 +364,11 @@ Partial Public Class MolecularWeightForm
                             recognized = True
 
                             'update maximum allowable significant digits
-                            izo3 = InStr(1, ElementData.AtomicMass(tofrom), delimpos, CompareMethod.Text)
-                            If izo3 > 0 Then
-                                izo1 = Len(ElementData.AtomicMass(tofrom)) - izo3
-                                If izo1 < reallygropress Then
-                                    reallygropress = izo1
+                            seppos = InStr(1, ElementData.AtomicMass(tofrom), separator, CompareMethod.Text)
+                            If seppos > 0 Then
+                                decimals = Len(ElementData.AtomicMass(tofrom)) - seppos
+                                If decimals < minDecimals Then
+                                    minDecimals = decimals
                                 End If
                             End If
 
@@ -427,11 +427,11 @@ Partial Public Class MolecularWeightForm
                         recognized = True
 
                         'update maximum allowable significant digits
-                        izo3 = InStr(1, ElementData.AtomicMass(tofrom), delimpos, CompareMethod.Text)
-                        If izo3 > 0 Then
-                            izo1 = Len(ElementData.AtomicMass(tofrom)) - izo3
-                            If izo1 < reallygropress Then
-                                reallygropress = izo1
+                        seppos = InStr(1, ElementData.AtomicMass(tofrom), separator, CompareMethod.Text)
+                        If seppos > 0 Then
+                            decimals = Len(ElementData.AtomicMass(tofrom)) - seppos
+                            If decimals < minDecimals Then
+                                minDecimals = decimals
                             End If
                         End If
 
@@ -480,11 +480,11 @@ Partial Public Class MolecularWeightForm
                             recognized = True
 
                             'update maximum allowable significant digits
-                            izo3 = InStr(1, ElementData.AtomicMass(tofrom), delimpos, CompareMethod.Text)
-                            If izo3 > 0 Then
-                                izo1 = Len(ElementData.AtomicMass(tofrom)) - izo3
-                                If izo1 < reallygropress Then
-                                    reallygropress = izo1
+                            seppos = InStr(1, ElementData.AtomicMass(tofrom), separator, CompareMethod.Text)
+                            If seppos > 0 Then
+                                decimals = Len(ElementData.AtomicMass(tofrom)) - seppos
+                                If decimals < minDecimals Then
+                                    minDecimals = decimals
                                 End If
                             End If
 
@@ -521,7 +521,7 @@ Partial Public Class MolecularWeightForm
     Private Function CalculateFormula()
         'this is the main subroutine for reading the formula
         Dim izocount As Integer
-        Dim bigstrlen, izo1, tempv, asoftwaredevelopmentproject As Integer
+        Dim bigstrlen, izo1, tempv, offset As Integer
         Dim izopos() As String
         Dim izoqty() As Integer
         ' izostart(d) is the last segment before the bracket open at depth d, so a closing
@@ -535,7 +535,7 @@ Partial Public Class MolecularWeightForm
         totalMass = 0
         ' Rounding later uses the smallest precision found, so the start value must be larger than
         ' any real one.
-        reallygropress = 50
+        minDecimals = 50
         Dim posbeg, seepos As String
 
         ' For Ca(OH)2 this stores "Ca" with multiplier 1 and "OH" with multiplier 2.
@@ -628,8 +628,8 @@ Partial Public Class MolecularWeightForm
         For izo1 = 1 To izocount
             ' Each segment's start offset is passed in so the progress keeps rising across
             ' segments.
-            ParseSegment(izopos(izo1), izoqty(izo1), asoftwaredevelopmentproject, bigstrlen)
-            asoftwaredevelopmentproject = asoftwaredevelopmentproject + Len(izopos(izo1))
+            ParseSegment(izopos(izo1), izoqty(izo1), offset, bigstrlen)
+            offset = offset + Len(izopos(izo1))
         Next izo1
 
         ' A formula whose characters all went unrecognised ends here with no mass shown.
@@ -640,7 +640,7 @@ Partial Public Class MolecularWeightForm
             If SignificantDigitsItem.Checked = True Then
                 ' The result is rounded to the decimal places of the least precise mass string
                 ' used. If the coarsest had two decimals, the total is shown to two places.
-                MassOutput.Text = CStr(Math.Round(totalMass, reallygropress))
+                MassOutput.Text = CStr(Math.Round(totalMass, minDecimals))
                 ' The unrounded mass is stored in both branches.
                 RegistrationModule.LastMolarMass = totalMass
             Else
