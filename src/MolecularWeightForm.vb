@@ -250,7 +250,6 @@ Partial Public Class MolecularWeightForm
         StatusProgress.Value = 0
         If StatusProgress.Visible = False Then StatusProgress.Visible = True
 
-        Dim vh As Object
         Dim separator As String = RegistrationModule.GetLocaleSeparator()
         Dim seppos, decimals As Integer
         Dim recognized As Boolean
@@ -509,7 +508,6 @@ Partial Public Class MolecularWeightForm
         Else
             formulaText = formulaText & segformula
         End If
-        Return vh
 
     End Function
 
