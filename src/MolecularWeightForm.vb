@@ -5,7 +5,7 @@ Partial Public Class MolecularWeightForm
 
     Private aTransformedAttributes As ImageAttributes
     Private aTargetGraphics, aTargetGraphicsDoubleBuffer As Graphics
-    Private aBmpTarget, aBmpDoubleBuffer, aSource1, aSource2, aSource3, aSource4 As Bitmap
+    Private aBmpTarget, aBmpDoubleBuffer, aSourceBackground, aSourceCalculator, aSourceEqualsDown, aSourceClearDown As Bitmap
 
     Private bRectangleDest As Rectangle
     ''' <summary>
@@ -43,13 +43,13 @@ Partial Public Class MolecularWeightForm
         ' alone and disposes only the three loaded below.
         aBmpTarget = StartupModule._mainForm.objDisplayBitmap
         aBmpDoubleBuffer = StartupModule._mainForm.objScreenBackBitmap
-        aSource1 = StartupModule._mainForm.objStaticBackground
+        aSourceBackground = StartupModule._mainForm.objStaticBackground
 
         ' Embedded resource names are the assembly name plus the file name, so renaming either one
         ' breaks these loads.
-        aSource2 = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream(System.Reflection.Assembly.GetExecutingAssembly().GetName().Name & ".z3_CalcBack.PNG"))
-        aSource3 = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream(System.Reflection.Assembly.GetExecutingAssembly().GetName().Name & ".z3_Calc_Press.PNG"))
-        aSource4 = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream(System.Reflection.Assembly.GetExecutingAssembly().GetName().Name & ".z3_Clear_Press.PNG"))
+        aSourceCalculator = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream(System.Reflection.Assembly.GetExecutingAssembly().GetName().Name & ".z3_CalcBack.PNG"))
+        aSourceEqualsDown = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream(System.Reflection.Assembly.GetExecutingAssembly().GetName().Name & ".z3_Calc_Press.PNG"))
+        aSourceClearDown = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream(System.Reflection.Assembly.GetExecutingAssembly().GetName().Name & ".z3_Clear_Press.PNG"))
 
     End Function
 
@@ -67,15 +67,15 @@ Partial Public Class MolecularWeightForm
 
         ' Everything is drawn into the double buffer first and copied to the target in one step,
         ' so the picture never shows a half-drawn frame.
-        aTargetGraphicsDoubleBuffer.DrawImage(aSource1, 0, 0)
+        aTargetGraphicsDoubleBuffer.DrawImage(aSourceBackground, 0, 0)
 
         'caluclator background
         bRectangleDest.X = 0
         ' bRectangleDest is shared by every draw, so each one sets all four fields again.
         bRectangleDest.Y = 0
-        bRectangleDest.Width = aSource2.Width
-        bRectangleDest.Height = aSource2.Height
-        aTargetGraphicsDoubleBuffer.DrawImage(aSource2, _
+        bRectangleDest.Width = aSourceCalculator.Width
+        bRectangleDest.Height = aSourceCalculator.Height
+        aTargetGraphicsDoubleBuffer.DrawImage(aSourceCalculator, _
                bRectangleDest, _
                0, 0, _
                bRectangleDest.Width, bRectangleDest.Height, _
@@ -88,9 +88,9 @@ Partial Public Class MolecularWeightForm
             ' The overlay positions here and the hit areas in MainPicture_MouseDown describe the
             ' same keys; move both together.
             bRectangleDest.Y = 157
-            bRectangleDest.Width = aSource4.Width
-            bRectangleDest.Height = aSource4.Height
-            aTargetGraphicsDoubleBuffer.DrawImage(aSource4, _
+            bRectangleDest.Width = aSourceClearDown.Width
+            bRectangleDest.Height = aSourceClearDown.Height
+            aTargetGraphicsDoubleBuffer.DrawImage(aSourceClearDown, _
                    bRectangleDest, _
                    0, 0, _
                    bRectangleDest.Width, bRectangleDest.Height, _
@@ -102,9 +102,9 @@ Partial Public Class MolecularWeightForm
             'equals
             bRectangleDest.X = 153
             bRectangleDest.Y = 157
-            bRectangleDest.Width = aSource3.Width
-            bRectangleDest.Height = aSource3.Height
-            aTargetGraphicsDoubleBuffer.DrawImage(aSource3, _
+            bRectangleDest.Width = aSourceEqualsDown.Width
+            bRectangleDest.Height = aSourceEqualsDown.Height
+            aTargetGraphicsDoubleBuffer.DrawImage(aSourceEqualsDown, _
                    bRectangleDest, _
                    0, 0, _
                    bRectangleDest.Width, bRectangleDest.Height, _
@@ -126,9 +126,9 @@ Partial Public Class MolecularWeightForm
         aTransformedAttributes.Dispose()
         aTransformedAttributes = Nothing
         ' Only the bitmaps this form loaded from resources are disposed here.
-        aSource2.Dispose()
-        aSource4.Dispose()
-        aSource3.Dispose()
+        aSourceCalculator.Dispose()
+        aSourceClearDown.Dispose()
+        aSourceEqualsDown.Dispose()
         bRectangleDest = Nothing
 
         aTargetGraphics = Nothing
