@@ -253,9 +253,9 @@ Partial Public Class MolecularWeightForm
         Dim separator As String = RegistrationModule.GetLocaleSeparator()
         Dim seppos, decimals As Integer
         Dim recognized As Boolean
-        Dim elementpos As Integer
+        Dim atomcount As Integer
         Dim theelength As Integer
-        Dim comissipos, tofrom, abstdpos As Integer
+        Dim comissipos, elementindex, abstdpos As Integer
         Dim segformula, tempv As String
         Dim progress As Integer
 
@@ -274,9 +274,9 @@ Partial Public Class MolecularWeightForm
                 ' Two-letter symbols are tried before one-letter ones at each position. With case
                 ' folding, any two letters that spell a two-letter symbol are read as that symbol
                 ' rather than as two one-letter symbols.
-                For tofrom = 1 To 109
+                For elementindex = 1 To 109
                     'Start scanning for 2 character atomic symbols
-                    If Len(ElementData.AtomicSymbol(tofrom)) = 2 And UCase(Mid(estr, comissipos, 2)) = UCase(ElementData.AtomicSymbol(tofrom)) Then
+                    If Len(ElementData.AtomicSymbol(elementindex)) = 2 And UCase(Mid(estr, comissipos, 2)) = UCase(ElementData.AtomicSymbol(elementindex)) Then
                         'Now scan for a number just after the found atomic symbol
                         tempv = ""
                         For abstdpos = comissipos + 2 To theelength
@@ -291,27 +291,27 @@ Partial Public Class MolecularWeightForm
                         If tempv = "" Then tempv = "1"
 
                         ' A count too large for Integer makes CInt throw.
-                        elementpos = CInt(tempv)
+                        atomcount = CInt(tempv)
 
                         'Count the exponent times of this element from start
-                        totalMass = totalMass + (CDbl(ElementData.AtomicMass(tofrom)) * elementpos * qty)
+                        totalMass = totalMass + (CDbl(ElementData.AtomicMass(elementindex)) * atomcount * qty)
 
                         ' A count of 1 is never written out, so H1 normalises to H.
-                        If elementpos = 1 Then
+                        If atomcount = 1 Then
                             'update entire input combined formula string
-                            segformula = segformula & ElementData.AtomicSymbol(tofrom)
+                            segformula = segformula & ElementData.AtomicSymbol(elementindex)
                         Else
                             'update entire input combined formula string
-                            segformula = segformula & ElementData.AtomicSymbol(tofrom) & elementpos
+                            segformula = segformula & ElementData.AtomicSymbol(elementindex) & atomcount
                         End If
 
                         'take note of one species found
                         recognized = True
 
                         'update maximum allowable significant digits
-                        seppos = InStr(1, ElementData.AtomicMass(tofrom), separator, CompareMethod.Text)
+                        seppos = InStr(1, ElementData.AtomicMass(elementindex), separator, CompareMethod.Text)
                         If seppos > 0 Then
-                            decimals = Len(ElementData.AtomicMass(tofrom)) - seppos
+                            decimals = Len(ElementData.AtomicMass(elementindex)) - seppos
                             If decimals < minDecimals Then
                                 minDecimals = decimals
                             End If
@@ -322,7 +322,7 @@ Partial Public Class MolecularWeightForm
 
                         Exit For
                     End If
-                Next tofrom
+                Next elementindex
 
                 'If no big matches take only one character left as the element name.
                 'If double letter element can not be found take the single follow element
@@ -331,9 +331,9 @@ Partial Public Class MolecularWeightForm
                 If recognized = False Then
                     'Then recognize the small element which is either one character or a two letter element missing
                     'Scan only one letter in the bigger elements list
-                    For tofrom = 1 To 109
+                    For elementindex = 1 To 109
                         ' This is tried only when no two-letter symbol matched at this position.
-                        If Len(ElementData.AtomicSymbol(tofrom)) = 1 And UCase(Mid(estr, comissipos, 1)) = UCase(ElementData.AtomicSymbol(tofrom)) Then
+                        If Len(ElementData.AtomicSymbol(elementindex)) = 1 And UCase(Mid(estr, comissipos, 1)) = UCase(ElementData.AtomicSymbol(elementindex)) Then
                             'Now scan for a number just after the found  element
                             tempv = ""
                             For abstdpos = comissipos + 1 To theelength
@@ -347,25 +347,25 @@ Partial Public Class MolecularWeightForm
                             'Assume the exponent is 1 for no numbers found.
                             If tempv = "" Then tempv = "1"
 
-                            elementpos = CInt(tempv)
+                            atomcount = CInt(tempv)
 
                             'Count the exponent times of this element from start
-                            totalMass = totalMass + (CDbl(ElementData.AtomicMass(tofrom)) * elementpos * qty)
+                            totalMass = totalMass + (CDbl(ElementData.AtomicMass(elementindex)) * atomcount * qty)
 
-                            If elementpos = 1 Then
+                            If atomcount = 1 Then
                                 'update entire input combined formula string
-                                segformula = segformula & ElementData.AtomicSymbol(tofrom)
+                                segformula = segformula & ElementData.AtomicSymbol(elementindex)
                             Else
                                 'update entire input combined formula string
-                                segformula = segformula & ElementData.AtomicSymbol(tofrom) & elementpos
+                                segformula = segformula & ElementData.AtomicSymbol(elementindex) & atomcount
                             End If
 
                             recognized = True
 
                             'update maximum allowable significant digits
-                            seppos = InStr(1, ElementData.AtomicMass(tofrom), separator, CompareMethod.Text)
+                            seppos = InStr(1, ElementData.AtomicMass(elementindex), separator, CompareMethod.Text)
                             If seppos > 0 Then
-                                decimals = Len(ElementData.AtomicMass(tofrom)) - seppos
+                                decimals = Len(ElementData.AtomicMass(elementindex)) - seppos
                                 If decimals < minDecimals Then
                                     minDecimals = decimals
                                 End If
@@ -376,7 +376,7 @@ Partial Public Class MolecularWeightForm
 
                             Exit For
                         End If
-                    Next tofrom
+                    Next elementindex
                 End If
 
                 ' For segments H2O and SO4, bigstr is 6. At the second character of SO4, startpos
@@ -394,9 +394,9 @@ Partial Public Class MolecularWeightForm
                 recognized = False
                 ' This branch uses exact matching, so characters whose case differs from the
                 ' stored symbol are never recognised.
-                For tofrom = 1 To 109
+                For elementindex = 1 To 109
                     'Start scanning for 2 character atomic symbols
-                    If Len(ElementData.AtomicSymbol(tofrom)) = 2 And Mid(estr, comissipos, 2) = ElementData.AtomicSymbol(tofrom) Then
+                    If Len(ElementData.AtomicSymbol(elementindex)) = 2 And Mid(estr, comissipos, 2) = ElementData.AtomicSymbol(elementindex) Then
                         'Now scan for a number just after the found atomic symbol
                         tempv = ""
                         For abstdpos = comissipos + 2 To theelength
@@ -409,26 +409,26 @@ Partial Public Class MolecularWeightForm
                         'Assume the exponent is 1 for no numbers found.
                         If tempv = "" Then tempv = "1"
 
-                        elementpos = CInt(tempv)
+                        atomcount = CInt(tempv)
 
                         'Count the exponent times of this element from start
-                        totalMass = totalMass + (CDbl(ElementData.AtomicMass(tofrom)) * elementpos * qty)
+                        totalMass = totalMass + (CDbl(ElementData.AtomicMass(elementindex)) * atomcount * qty)
 
-                        If elementpos = 1 Then
+                        If atomcount = 1 Then
                             'update entire input combined formula string
-                            segformula = segformula & ElementData.AtomicSymbol(tofrom)
+                            segformula = segformula & ElementData.AtomicSymbol(elementindex)
                         Else
                             'update entire input combined formula string
-                            segformula = segformula & ElementData.AtomicSymbol(tofrom) & elementpos
+                            segformula = segformula & ElementData.AtomicSymbol(elementindex) & atomcount
                         End If
 
                         'take note of one species found
                         recognized = True
 
                         'update maximum allowable significant digits
-                        seppos = InStr(1, ElementData.AtomicMass(tofrom), separator, CompareMethod.Text)
+                        seppos = InStr(1, ElementData.AtomicMass(elementindex), separator, CompareMethod.Text)
                         If seppos > 0 Then
-                            decimals = Len(ElementData.AtomicMass(tofrom)) - seppos
+                            decimals = Len(ElementData.AtomicMass(elementindex)) - seppos
                             If decimals < minDecimals Then
                                 minDecimals = decimals
                             End If
@@ -439,7 +439,7 @@ Partial Public Class MolecularWeightForm
 
                         Exit For
                     End If
-                Next tofrom
+                Next elementindex
 
                 'If no big matches take only one character left as the element name.
                 'If double letter element can not be found take the single follow element
@@ -448,8 +448,8 @@ Partial Public Class MolecularWeightForm
                 If recognized = False Then
                     'Then recognize the small element which is either one character or a two letter element missing
                     'Scan only one letter in the bigger elements list
-                    For tofrom = 1 To 109
-                        If Len(ElementData.AtomicSymbol(tofrom)) = 1 And Mid(estr, comissipos, 1) = ElementData.AtomicSymbol(tofrom) Then
+                    For elementindex = 1 To 109
+                        If Len(ElementData.AtomicSymbol(elementindex)) = 1 And Mid(estr, comissipos, 1) = ElementData.AtomicSymbol(elementindex) Then
                             'Now scan for a number just after the found  element
                             tempv = ""
                             For abstdpos = comissipos + 1 To theelength
@@ -462,26 +462,26 @@ Partial Public Class MolecularWeightForm
                             'Assume the exponent is 1 for no numbers found.
                             If tempv = "" Then tempv = "1"
 
-                            elementpos = CInt(tempv)
+                            atomcount = CInt(tempv)
 
                             'Count the exponent times of this element from start
-                            totalMass = totalMass + (CDbl(ElementData.AtomicMass(tofrom)) * elementpos * qty)
+                            totalMass = totalMass + (CDbl(ElementData.AtomicMass(elementindex)) * atomcount * qty)
 
-                            If elementpos = 1 Then
+                            If atomcount = 1 Then
                                 'update entire input combined formula string
-                                segformula = segformula & ElementData.AtomicSymbol(tofrom)
+                                segformula = segformula & ElementData.AtomicSymbol(elementindex)
                             Else
                                 'update entire input combined formula string
-                                segformula = segformula & ElementData.AtomicSymbol(tofrom) & elementpos
+                                segformula = segformula & ElementData.AtomicSymbol(elementindex) & atomcount
                             End If
 
 
                             recognized = True
 
                             'update maximum allowable significant digits
-                            seppos = InStr(1, ElementData.AtomicMass(tofrom), separator, CompareMethod.Text)
+                            seppos = InStr(1, ElementData.AtomicMass(elementindex), separator, CompareMethod.Text)
                             If seppos > 0 Then
-                                decimals = Len(ElementData.AtomicMass(tofrom)) - seppos
+                                decimals = Len(ElementData.AtomicMass(elementindex)) - seppos
                                 If decimals < minDecimals Then
                                     minDecimals = decimals
                                 End If
@@ -492,7 +492,7 @@ Partial Public Class MolecularWeightForm
 
                             Exit For
                         End If
-                    Next tofrom
+                    Next elementindex
                 End If
 
 
