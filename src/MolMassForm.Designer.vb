@@ -13,7 +13,7 @@ Partial Public Class MolMassForm
         Me.ToolImages = New System.Windows.Forms.ImageList
         Me.MainToolBar = New System.Windows.Forms.ToolBar
         Me.ExitToolBarButton = New System.Windows.Forms.ToolBarButton
-        Me.MoleculeComboBox = New System.Windows.Forms.ComboBox
+        Me.UnitComboBox = New System.Windows.Forms.ComboBox
         Me.AmountTextBox = New System.Windows.Forms.TextBox
         Me.ResultTextBox = New System.Windows.Forms.TextBox
         Me.MolarMassTextBox = New System.Windows.Forms.TextBox
@@ -56,12 +56,12 @@ Partial Public Class MolMassForm
         Me.MainToolBar.ImageList = Me.ToolImages
         Me.MainToolBar.Dock = System.Windows.Forms.DockStyle.Bottom
         '
-        'MoleculeComboBox
+        'UnitComboBox
         '
-        Me.MoleculeComboBox.Font = New System.Drawing.Font("Book Antiqua", 12.0!, System.Drawing.FontStyle.Regular)
-        Me.MoleculeComboBox.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.MoleculeComboBox.Location = New System.Drawing.Point(188, 110)
-        Me.MoleculeComboBox.Size = New System.Drawing.Size(48, 28)
+        Me.UnitComboBox.Font = New System.Drawing.Font("Book Antiqua", 12.0!, System.Drawing.FontStyle.Regular)
+        Me.UnitComboBox.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.UnitComboBox.Location = New System.Drawing.Point(188, 110)
+        Me.UnitComboBox.Size = New System.Drawing.Size(48, 28)
         '
         'AmountTextBox
         '
@@ -87,7 +87,7 @@ Partial Public Class MolMassForm
         'MolMassForm
         '
         Me.ClientSize = New System.Drawing.Size(274, 312)
-        Me.Controls.Add(Me.MoleculeComboBox)
+        Me.Controls.Add(Me.UnitComboBox)
         Me.Controls.Add(Me.AmountTextBox)
         Me.Controls.Add(Me.ResultTextBox)
         Me.Controls.Add(Me.MolarMassTextBox)
@@ -106,7 +106,7 @@ Partial Public Class MolMassForm
     Friend WithEvents MenuBar As System.Windows.Forms.MainMenu
     Friend WithEvents RootMenuItem As System.Windows.Forms.MenuItem
     Friend WithEvents HelpMenuItem As System.Windows.Forms.MenuItem
-    Friend WithEvents MoleculeComboBox As System.Windows.Forms.ComboBox
+    Friend WithEvents UnitComboBox As System.Windows.Forms.ComboBox
     Friend WithEvents AmountTextBox As System.Windows.Forms.TextBox
     Friend WithEvents ResultTextBox As System.Windows.Forms.TextBox
     Friend WithEvents AboutMenuItem As System.Windows.Forms.MenuItem

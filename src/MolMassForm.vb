@@ -130,8 +130,8 @@ Partial Public Class MolMassForm
         'PURPOSE: Perform initialization tasks such as loading, clearing and hiding controls
         ToolImages.Images.Add(RegistrationModule.LoadIcon("icon2"))
         MainToolBar.Buttons.Item(0).ImageIndex = 0
-        MoleculeComboBox.Items.Add("mol")
-        MoleculeComboBox.Items.Add(" g")
+        UnitComboBox.Items.Add("mol")
+        UnitComboBox.Items.Add(" g")
         LoadImages()
         MainPictureBox.Image = RenderDisplay(False, False, False, convert_To_Grams)
         If SoftKeyboard.Enabled = False Then
@@ -140,21 +140,21 @@ Partial Public Class MolMassForm
         ' The dropdown handler ignores changes until this flag is set. Setting it before
         ' SelectedIndex = 0 makes that assignment set convert_To_Grams to True and redraw.
         load_check = True
-        MoleculeComboBox.SelectedIndex = 0
+        UnitComboBox.SelectedIndex = 0
         RegistrationModule.ValidateRegistration()
     End Sub
 #End Region
 
 #Region " Dropdown Change Code "
-    Private Sub cboMol_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MoleculeComboBox.SelectedIndexChanged
+    Private Sub UnitComboBox_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UnitComboBox.SelectedIndexChanged
         'PURPOSE - Switch the conversion between mols and grams
         If load_check = True Then
             ' These strings must match the items added in MolMassForm_Load exactly, including the
             ' leading space in " g".
-            If MoleculeComboBox.SelectedItem = "mol" Then
+            If UnitComboBox.SelectedItem = "mol" Then
                 convert_To_Grams = True
                 MainPictureBox.Image = RenderDisplay(False, False, False, convert_To_Grams)
-            ElseIf MoleculeComboBox.SelectedItem = " g" Then
+            ElseIf UnitComboBox.SelectedItem = " g" Then
                 convert_To_Grams = False
                 MainPictureBox.Image = RenderDisplay(False, False, False, convert_To_Grams)
             End If
@@ -232,14 +232,14 @@ Partial Public Class MolMassForm
         End If
         ' The dropdown names the unit of the amount typed. With "mol", 2 × 18.02 gives 36.04
         ' grams. With " g", 36.04 / 18.02 gives 2 mol.
-        If MoleculeComboBox.SelectedIndex = 0 Then
+        If UnitComboBox.SelectedIndex = 0 Then
             If IsNumeric(AmountTextBox.Text) Then
                 ResultTextBox.Text = CStr(CDbl(AmountTextBox.Text) * CDbl(MolarMassTextBox.Text))
             Else
                 MsgBox("A value entered is non-numeric", MsgBoxStyle.Exclamation, "Error!")
             End If
         End If
-        If MoleculeComboBox.SelectedIndex = 1 Then
+        If UnitComboBox.SelectedIndex = 1 Then
             If IsNumeric(AmountTextBox.Text) Then
                 ' Double division by a molar mass of 0 raises no error, and the result shows as
                 ' infinite or NaN.

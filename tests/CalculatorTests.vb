@@ -275,11 +275,11 @@ Public Class MolMassTests
             Next
             Tap(f.MainPictureBox, 180, 75)
             Assert.Equal("18.015", f.MolarMassTextBox.Text)
-            Assert.Equal("mol", f.MoleculeComboBox.Text)
+            Assert.Equal("mol", f.UnitComboBox.Text)
             f.AmountTextBox.Text = "2"
             Tap(f.MainPictureBox, 180, 170)
             Assert.Equal(36.03, CDbl(f.ResultTextBox.Text), 9)
-            f.MoleculeComboBox.SelectedIndex = 1
+            f.UnitComboBox.SelectedIndex = 1
             f.AmountTextBox.Text = "36.03"
             Tap(f.MainPictureBox, 180, 170)
             Assert.Equal(2, CDbl(f.ResultTextBox.Text), 9)
