@@ -40,7 +40,7 @@ Partial Public Class SolutionForm
 
 #End Region
 
-#Region " Code removed from Form_Load. "
+#Region " Image functions "
 
     Public Function LoadImages() As Object
         _imageAttributes = New Imaging.ImageAttributes
@@ -320,7 +320,7 @@ Partial Public Class SolutionForm
         ' The formula is split at "(" and ")" into segments in ls_frm, with multipliers in li_m,
         ' both indexed from 1 to li_j. Example: "Ca(OH)2" gives ls_frm = {"Ca", "OH"} and li_m =
         ' {1, 2}.
-        Dim lw_con As Double, li_j, li_d, li_temp_z As Integer, ls_temp_currnum As String, li_e, li_f As Integer, li_m(100) As Integer, ls_frm(100) As String
+        Dim lw_con As Double, li_j, li_total_len, li_offset As Integer, ls_curr_segment As String, li_e, li_f As Integer, li_m(100) As Integer, ls_frm(100) As String
         Dim ls_curr_mul As String
         ' li_start(d) is the last segment before the "(" open at depth d; a ")" multiplies every
         ' segment after it, nested groups included.
@@ -355,20 +355,20 @@ Partial Public Class SolutionForm
 
                     ' Text before "(" becomes its own segment with multiplier 1; the parenthesis
                     ' itself is not stored.
-                    If ls_temp_currnum <> "" Then
+                    If ls_curr_segment <> "" Then
                         li_j = li_j + 1
                     End If
 
-                    If ls_temp_currnum <> "" Then
-                        ls_frm(li_j) = ls_temp_currnum
+                    If ls_curr_segment <> "" Then
+                        ls_frm(li_j) = ls_curr_segment
                     End If
 
-                    If ls_temp_currnum <> "" Then
+                    If ls_curr_segment <> "" Then
                         li_m(li_j) = 1
                     End If
 
                     'clear for parenthesis
-                    ls_temp_currnum = ""
+                    ls_curr_segment = ""
                     li_depth = li_depth + 1
                     li_start(li_depth) = li_j
 
@@ -378,14 +378,14 @@ Partial Public Class SolutionForm
                 If Mid(Me.FormulaInputBox.Text, li_e, 1) = ")" Then
 
                     ' Text inside the parentheses becomes a segment; its multiplier is read below.
-                    If ls_temp_currnum <> "" Then
+                    If ls_curr_segment <> "" Then
                         li_j = li_j + 1
                     End If
-                    If ls_temp_currnum <> "" Then
-                        ls_frm(li_j) = ls_temp_currnum
+                    If ls_curr_segment <> "" Then
+                        ls_frm(li_j) = ls_curr_segment
                         li_m(li_j) = 1
                     End If
-                    ls_temp_currnum = ""
+                    ls_curr_segment = ""
                     ls_curr_mul = ""
 
                     ' A ")" in the last position has no digits after it, so the multiplier is 1
@@ -442,43 +442,43 @@ Partial Public Class SolutionForm
                 End If
             Else
 
-                ls_temp_currnum = ls_temp_currnum & Mid(Me.FormulaInputBox.Text, li_e, 1)
+                ls_curr_segment = ls_curr_segment & Mid(Me.FormulaInputBox.Text, li_e, 1)
             End If
 
             ' At the last character any pending text is flushed as a final segment with multiplier
             ' 1.
             If li_e = Len(Me.FormulaInputBox.Text) Then
 
-                If ls_temp_currnum <> "" Then
+                If ls_curr_segment <> "" Then
                     li_j = li_j + 1
                 End If
 
-                If ls_temp_currnum <> "" Then
-                    ls_frm(li_j) = ls_temp_currnum
+                If ls_curr_segment <> "" Then
+                    ls_frm(li_j) = ls_curr_segment
                 End If
 
-                If ls_temp_currnum <> "" Then
+                If ls_curr_segment <> "" Then
                     li_m(li_j) = 1
                 End If
 
-                ls_temp_currnum = ""
+                ls_curr_segment = ""
             End If
 
         Next
 
         ' find total length of formula
         For li_e = 1 To li_j
-            ' li_d counts segment characters only, without parentheses or multiplier digits, and
+            ' li_total_len counts segment characters only, without parentheses or multiplier digits, and
             ' is the 100% mark of the progress bar. For "Ca(OH)2" it is 4.
-            li_d = li_d + Len(ls_frm(li_e))
+            li_total_len = li_total_len + Len(ls_frm(li_e))
         Next
 
         'recalculate for parenthesis/bracket sets
         For li_e = 1 To li_j
-            ' li_temp_z is the number of segment characters already handled, passed as the
+            ' li_offset is the number of segment characters already handled, passed as the
             ' progress start of the next segment.
-            Molecular_Calc(ls_frm(li_e), li_m(li_e), li_temp_z, li_d)
-            li_temp_z = li_temp_z + Len(ls_frm(li_e))
+            Molecular_Calc(ls_frm(li_e), li_m(li_e), li_offset, li_total_len)
+            li_offset = li_offset + Len(ls_frm(li_e))
         Next
 
         'display results
