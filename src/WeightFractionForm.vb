@@ -268,7 +268,7 @@ Public Class WeightFractionForm
                             ' multiplier is shown once around the whole segment below.
                             segmentText += AtomicSymbol(elementIndex)
                         Else
-                            segmentText += AtomicSymbol(elementIndex) & CInt(atomCount)
+                            segmentText += AtomicSymbol(elementIndex) & atomCount
                         End If
 
 
@@ -329,7 +329,7 @@ Public Class WeightFractionForm
                             If atomCount = 1 Then
                                 segmentText += AtomicSymbol(elementIndex)
                             Else
-                                segmentText += AtomicSymbol(elementIndex) & CInt(atomCount)
+                                segmentText += AtomicSymbol(elementIndex) & atomCount
                             End If
 
 
@@ -364,7 +364,7 @@ Public Class WeightFractionForm
 
                 ' Progress spans all segments. With segments of lengths 4 and 3 (totalLength 7),
                 ' position 2 in the second gives (4+2)/7*100, about 86.
-                progress = CType(CType(offset + position, Double) / CType(totalLength, Double) * 100, Integer)
+                progress = CType((offset + position) / totalLength * 100, Integer)
                 ProgressIndicator.Value = progress
 
             Next position
@@ -405,7 +405,7 @@ Public Class WeightFractionForm
                         If atomCount = 1 Then
                             segmentText += AtomicSymbol(elementIndex)
                         Else
-                            segmentText += AtomicSymbol(elementIndex) & CInt(atomCount)
+                            segmentText += AtomicSymbol(elementIndex) & atomCount
                         End If
 
 
@@ -461,7 +461,7 @@ Public Class WeightFractionForm
                             If atomCount = 1 Then
                                 segmentText += AtomicSymbol(elementIndex)
                             Else
-                                segmentText += AtomicSymbol(elementIndex) & CInt(atomCount)
+                                segmentText += AtomicSymbol(elementIndex) & atomCount
                             End If
 
                             'Gotta send the brackets over here too :(
@@ -491,7 +491,7 @@ Public Class WeightFractionForm
 
                 End If
 
-                progress = CType(CType(offset + position, Double) / CType(totalLength, Double) * 100, Integer)
+                progress = CType((offset + position) / totalLength * 100, Integer)
                 ProgressIndicator.Value = progress
 
             Next position
