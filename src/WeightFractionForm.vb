@@ -686,7 +686,7 @@ Public Class WeightFractionForm
             SortElements()
 
 
-            'Sort through All results and add them to tbox: results.Text
+            'Sort through All results and add them to resultText
 
             resultText = "Input As: " & resultText & vbCr & vbLf
             resultText += "Elemental: "
