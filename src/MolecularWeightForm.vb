@@ -240,10 +240,10 @@ Partial Public Class MolecularWeightForm
 
     ''' <summary>
     ''' This adds qty times the mass of each symbol in estr to totalMass and appends the normalised
-    ''' segment to formulaText. startpos and bigstr only drive the progress bar. Characters that
+    ''' segment to formulaText. startpos and totallength only drive the progress bar. Characters that
     ''' match no symbol are passed over silently.
     ''' </summary>
-    Private Function ParseSegment(ByVal estr As String, ByVal qty As Integer, ByVal startpos As Integer, ByVal bigstr As Integer)
+    Private Function ParseSegment(ByVal estr As String, ByVal qty As Integer, ByVal startpos As Integer, ByVal totallength As Integer)
 
         ' The bar is reset and shown for every segment; CalculateFormula hides it once all
         ' segments are done.
@@ -254,13 +254,13 @@ Partial Public Class MolecularWeightForm
         Dim seppos, decimals As Integer
         Dim recognized As Boolean
         Dim atomcount As Integer
-        Dim theelength As Integer
+        Dim segmentlength As Integer
         Dim comissipos, elementindex, abstdpos As Integer
         Dim segformula, tempv As String
         Dim progress As Integer
 
 
-        theelength = Len(estr)
+        segmentlength = Len(estr)
         ' Only the matching step differs between the two branches. The counting, mass, formula and
         ' precision steps are the same in both.
         If CaseInsensitiveItem.Checked = True Then
@@ -268,7 +268,7 @@ Partial Public Class MolecularWeightForm
 
             'Greedy pattern matching.
             'This uses the maximum size element that it possibly can not the smaller.
-            For comissipos = 1 To theelength
+            For comissipos = 1 To segmentlength
                 'comissipos is the start position of the current  element in the string
                 recognized = False
                 ' Two-letter symbols are tried before one-letter ones at each position. With case
@@ -279,7 +279,7 @@ Partial Public Class MolecularWeightForm
                     If Len(ElementData.AtomicSymbol(elementindex)) = 2 And UCase(Mid(estr, comissipos, 2)) = UCase(ElementData.AtomicSymbol(elementindex)) Then
                         'Now scan for a number just after the found atomic symbol
                         tempv = ""
-                        For abstdpos = comissipos + 2 To theelength
+                        For abstdpos = comissipos + 2 To segmentlength
                             If IsNumeric(Mid(estr, abstdpos, 1)) = True Then
                                 tempv = tempv & Mid(estr, abstdpos, 1)
                             Else
@@ -336,7 +336,7 @@ Partial Public Class MolecularWeightForm
                         If Len(ElementData.AtomicSymbol(elementindex)) = 1 And UCase(Mid(estr, comissipos, 1)) = UCase(ElementData.AtomicSymbol(elementindex)) Then
                             'Now scan for a number just after the found  element
                             tempv = ""
-                            For abstdpos = comissipos + 1 To theelength
+                            For abstdpos = comissipos + 1 To segmentlength
                                 If IsNumeric(Mid(estr, abstdpos, 1)) = True Then
                                     tempv = tempv & Mid(estr, abstdpos, 1)
                                 Else
@@ -379,9 +379,9 @@ Partial Public Class MolecularWeightForm
                     Next elementindex
                 End If
 
-                ' For segments H2O and SO4, bigstr is 6. At the second character of SO4, startpos
+                ' For segments H2O and SO4, totallength is 6. At the second character of SO4, startpos
                 ' is 3, which gives 5 / 6 × 100 = 83.
-                progress = CInt(((startpos + comissipos) / bigstr) * 100)
+                progress = CInt(((startpos + comissipos) / totallength) * 100)
                 StatusProgress.Value = progress
             Next comissipos
         Else
@@ -389,7 +389,7 @@ Partial Public Class MolecularWeightForm
 
             'Greedy pattern matching.
             'This uses the maximum size element that it possibly can not the smaller.
-            For comissipos = 1 To theelength
+            For comissipos = 1 To segmentlength
                 'comissipos is the start position of the current  element in the string
                 recognized = False
                 ' This branch uses exact matching, so characters whose case differs from the
@@ -399,7 +399,7 @@ Partial Public Class MolecularWeightForm
                     If Len(ElementData.AtomicSymbol(elementindex)) = 2 And Mid(estr, comissipos, 2) = ElementData.AtomicSymbol(elementindex) Then
                         'Now scan for a number just after the found atomic symbol
                         tempv = ""
-                        For abstdpos = comissipos + 2 To theelength
+                        For abstdpos = comissipos + 2 To segmentlength
                             If IsNumeric(Mid(estr, abstdpos, 1)) = True Then
                                 tempv = tempv & Mid(estr, abstdpos, 1)
                             Else
@@ -452,7 +452,7 @@ Partial Public Class MolecularWeightForm
                         If Len(ElementData.AtomicSymbol(elementindex)) = 1 And Mid(estr, comissipos, 1) = ElementData.AtomicSymbol(elementindex) Then
                             'Now scan for a number just after the found  element
                             tempv = ""
-                            For abstdpos = comissipos + 1 To theelength
+                            For abstdpos = comissipos + 1 To segmentlength
                                 If IsNumeric(Mid(estr, abstdpos, 1)) = True Then
                                     tempv = tempv & Mid(estr, abstdpos, 1)
                                 Else
@@ -496,7 +496,7 @@ Partial Public Class MolecularWeightForm
                 End If
 
 
-                progress = CInt(((startpos + comissipos) / bigstr) * 100)
+                progress = CInt(((startpos + comissipos) / totallength) * 100)
                 StatusProgress.Value = progress
             Next comissipos
         End If
