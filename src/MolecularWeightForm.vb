@@ -5,14 +5,14 @@ Partial Public Class MolecularWeightForm
 
     Private aTransformedAttributes As ImageAttributes
     Private aTargetGraphics, aTargetGraphicsDoubleBuffer As Graphics
-    Private aBmpTarget, aBmpDoubleBuffer, aSource1, aSource2, aSource3, aSource4 As Bitmap
+    Private aBmpTarget, aBmpDoubleBuffer, aSourceBackground, aSourceCalculator, aSourceEqualsDown, aSourceClearDown As Bitmap
 
     Private bRectangleDest As Rectangle
     ''' <summary>
     ''' This holds the fewest decimal places seen in any element mass used by the current
     ''' calculation. It starts at 50 and only ever shrinks.
     ''' </summary>
-    Private reallygropress As Integer
+    Private minDecimals As Integer
 
     ''' <summary>
     ''' This is the running total over every segment. CalculateFormula resets it before each run.
@@ -22,7 +22,7 @@ Partial Public Class MolecularWeightForm
     ''' <summary>
     ''' 0 means nothing is pressed, 1 means clear is down and 2 means equals is down.
     ''' </summary>
-    Private gropress As Integer
+    Private pressedButton As Integer
 
     Public Sub New()
         MyBase.New()
@@ -43,13 +43,13 @@ Partial Public Class MolecularWeightForm
         ' alone and disposes only the three loaded below.
         aBmpTarget = StartupModule._mainForm.objDisplayBitmap
         aBmpDoubleBuffer = StartupModule._mainForm.objScreenBackBitmap
-        aSource1 = StartupModule._mainForm.objStaticBackground
+        aSourceBackground = StartupModule._mainForm.objStaticBackground
 
         ' Embedded resource names are the assembly name plus the file name, so renaming either one
         ' breaks these loads.
-        aSource2 = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream(System.Reflection.Assembly.GetExecutingAssembly().GetName().Name & ".z3_CalcBack.PNG"))
-        aSource3 = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream(System.Reflection.Assembly.GetExecutingAssembly().GetName().Name & ".z3_Calc_Press.PNG"))
-        aSource4 = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream(System.Reflection.Assembly.GetExecutingAssembly().GetName().Name & ".z3_Clear_Press.PNG"))
+        aSourceCalculator = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream(System.Reflection.Assembly.GetExecutingAssembly().GetName().Name & ".z3_CalcBack.PNG"))
+        aSourceEqualsDown = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream(System.Reflection.Assembly.GetExecutingAssembly().GetName().Name & ".z3_Calc_Press.PNG"))
+        aSourceClearDown = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream(System.Reflection.Assembly.GetExecutingAssembly().GetName().Name & ".z3_Clear_Press.PNG"))
 
     End Function
 
@@ -67,15 +67,15 @@ Partial Public Class MolecularWeightForm
 
         ' Everything is drawn into the double buffer first and copied to the target in one step,
         ' so the picture never shows a half-drawn frame.
-        aTargetGraphicsDoubleBuffer.DrawImage(aSource1, 0, 0)
+        aTargetGraphicsDoubleBuffer.DrawImage(aSourceBackground, 0, 0)
 
         'caluclator background
         bRectangleDest.X = 0
         ' bRectangleDest is shared by every draw, so each one sets all four fields again.
         bRectangleDest.Y = 0
-        bRectangleDest.Width = aSource2.Width
-        bRectangleDest.Height = aSource2.Height
-        aTargetGraphicsDoubleBuffer.DrawImage(aSource2, _
+        bRectangleDest.Width = aSourceCalculator.Width
+        bRectangleDest.Height = aSourceCalculator.Height
+        aTargetGraphicsDoubleBuffer.DrawImage(aSourceCalculator, _
                bRectangleDest, _
                0, 0, _
                bRectangleDest.Width, bRectangleDest.Height, _
@@ -88,9 +88,9 @@ Partial Public Class MolecularWeightForm
             ' The overlay positions here and the hit areas in MainPicture_MouseDown describe the
             ' same keys; move both together.
             bRectangleDest.Y = 157
-            bRectangleDest.Width = aSource4.Width
-            bRectangleDest.Height = aSource4.Height
-            aTargetGraphicsDoubleBuffer.DrawImage(aSource4, _
+            bRectangleDest.Width = aSourceClearDown.Width
+            bRectangleDest.Height = aSourceClearDown.Height
+            aTargetGraphicsDoubleBuffer.DrawImage(aSourceClearDown, _
                    bRectangleDest, _
                    0, 0, _
                    bRectangleDest.Width, bRectangleDest.Height, _
@@ -102,9 +102,9 @@ Partial Public Class MolecularWeightForm
             'equals
             bRectangleDest.X = 153
             bRectangleDest.Y = 157
-            bRectangleDest.Width = aSource3.Width
-            bRectangleDest.Height = aSource3.Height
-            aTargetGraphicsDoubleBuffer.DrawImage(aSource3, _
+            bRectangleDest.Width = aSourceEqualsDown.Width
+            bRectangleDest.Height = aSourceEqualsDown.Height
+            aTargetGraphicsDoubleBuffer.DrawImage(aSourceEqualsDown, _
                    bRectangleDest, _
                    0, 0, _
                    bRectangleDest.Width, bRectangleDest.Height, _
@@ -126,9 +126,9 @@ Partial Public Class MolecularWeightForm
         aTransformedAttributes.Dispose()
         aTransformedAttributes = Nothing
         ' Only the bitmaps this form loaded from resources are disposed here.
-        aSource2.Dispose()
-        aSource4.Dispose()
-        aSource3.Dispose()
+        aSourceCalculator.Dispose()
+        aSourceClearDown.Dispose()
+        aSourceEqualsDown.Dispose()
         bRectangleDest = Nothing
 
         aTargetGraphics = Nothing
@@ -192,7 +192,7 @@ Partial Public Class MolecularWeightForm
         'make the press picture show
         If e.X >= 64 And e.X <= 145 And e.Y >= 160 And e.Y <= 180 Then
             'this is what you use to keep track of when something is really pressed.
-            gropress = 1
+            pressedButton = 1
             'show the pressed down buttons on the calc
             MainPicture.Image = ComposeImage(True, False)
             ' This lets the pressed key repaint before the handler returns.
@@ -202,7 +202,7 @@ Partial Public Class MolecularWeightForm
         ' The two hit areas do not overlap, so at most one press is recorded.
         If e.X >= 156 And e.X <= 230 And e.Y >= 160 And e.Y <= 180 Then
             'this is what you use to keep track of when something is really pressed.
-            gropress = 2
+            pressedButton = 2
             'show the pressed down buttons on the calc
             MainPicture.Image = ComposeImage(False, True)
             System.Windows.Forms.Application.DoEvents()
@@ -212,7 +212,7 @@ Partial Public Class MolecularWeightForm
 
         ' The action fires on release wherever the stylus is lifted, as long as the press began on
         ' a key.
-        If gropress = 1 Then
+        If pressedButton = 1 Then
             'show the button all the way up again
             System.Windows.Forms.Application.DoEvents()
             MainPicture.Image = ComposeImage(False, False)
@@ -220,11 +220,11 @@ Partial Public Class MolecularWeightForm
             'put your code for clear press here
             FormulaInput.Text = ""
 
-            'set the gropress back to zero to show there is nothing pressed now
-            gropress = 0
+            'set the pressedButton back to zero to show there is nothing pressed now
+            pressedButton = 0
         End If
 
-        If gropress = 2 Then
+        If pressedButton = 2 Then
             'show the button all the way up again
             System.Windows.Forms.Application.DoEvents()
             MainPicture.Image = ComposeImage(False, False)
@@ -232,36 +232,35 @@ Partial Public Class MolecularWeightForm
             'put your code for equals press here
             CalculateFormula()
 
-            'set the gropress back to zero to show there is nothing pressed now
-            gropress = 0
+            'set the pressedButton back to zero to show there is nothing pressed now
+            pressedButton = 0
         End If
 
     End Sub
 
     ''' <summary>
     ''' This adds qty times the mass of each symbol in estr to totalMass and appends the normalised
-    ''' segment to formulaText. startpos and bigstr only drive the progress bar. Characters that
+    ''' segment to formulaText. startpos and totallength only drive the progress bar. Characters that
     ''' match no symbol are passed over silently.
     ''' </summary>
-    Private Function ParseSegment(ByVal estr As String, ByVal qty As Integer, ByVal startpos As Integer, ByVal bigstr As Integer)
+    Private Function ParseSegment(ByVal estr As String, ByVal qty As Integer, ByVal startpos As Integer, ByVal totallength As Integer)
 
         ' The bar is reset and shown for every segment; CalculateFormula hides it once all
         ' segments are done.
         StatusProgress.Value = 0
         If StatusProgress.Visible = False Then StatusProgress.Visible = True
 
-        Dim vh As Object
-        Dim delimpos As String = RegistrationModule.GetLocaleSeparator()
-        Dim izo3, izo1 As Integer
+        Dim separator As String = RegistrationModule.GetLocaleSeparator()
+        Dim seppos, decimals As Integer
         Dim recognized As Boolean
-        Dim elementpos As Integer
-        Dim theelength As Integer
-        Dim comissipos, tofrom, abstdpos As Integer
+        Dim atomcount As Integer
+        Dim segmentlength As Integer
+        Dim comissipos, elementindex, abstdpos As Integer
         Dim segformula, tempv As String
         Dim progress As Integer
 
 
-        theelength = Len(estr)
+        segmentlength = Len(estr)
         ' Only the matching step differs between the two branches. The counting, mass, formula and
         ' precision steps are the same in both.
         If CaseInsensitiveItem.Checked = True Then
@@ -269,18 +268,18 @@ Partial Public Class MolecularWeightForm
 
             'Greedy pattern matching.
             'This uses the maximum size element that it possibly can not the smaller.
-            For comissipos = 1 To theelength
+            For comissipos = 1 To segmentlength
                 'comissipos is the start position of the current  element in the string
                 recognized = False
                 ' Two-letter symbols are tried before one-letter ones at each position. With case
                 ' folding, any two letters that spell a two-letter symbol are read as that symbol
                 ' rather than as two one-letter symbols.
-                For tofrom = 1 To 109
+                For elementindex = 1 To 109
                     'Start scanning for 2 character atomic symbols
-                    If Len(ElementData.AtomicSymbol(tofrom)) = 2 And UCase(Mid(estr, comissipos, 2)) = UCase(ElementData.AtomicSymbol(tofrom)) Then
+                    If Len(ElementData.AtomicSymbol(elementindex)) = 2 And UCase(Mid(estr, comissipos, 2)) = UCase(ElementData.AtomicSymbol(elementindex)) Then
                         'Now scan for a number just after the found atomic symbol
                         tempv = ""
-                        For abstdpos = comissipos + 2 To theelength
+                        For abstdpos = comissipos + 2 To segmentlength
                             If IsNumeric(Mid(estr, abstdpos, 1)) = True Then
                                 tempv = tempv & Mid(estr, abstdpos, 1)
                             Else
@@ -292,29 +291,29 @@ Partial Public Class MolecularWeightForm
                         If tempv = "" Then tempv = "1"
 
                         ' A count too large for Integer makes CInt throw.
-                        elementpos = CInt(tempv)
+                        atomcount = CInt(tempv)
 
                         'Count the exponent times of this element from start
-                        totalMass = totalMass + (CDbl(ElementData.AtomicMass(tofrom)) * elementpos * qty)
+                        totalMass = totalMass + (CDbl(ElementData.AtomicMass(elementindex)) * atomcount * qty)
 
                         ' A count of 1 is never written out, so H1 normalises to H.
-                        If elementpos = 1 Then
+                        If atomcount = 1 Then
                             'update entire input combined formula string
-                            segformula = segformula & ElementData.AtomicSymbol(tofrom)
+                            segformula = segformula & ElementData.AtomicSymbol(elementindex)
                         Else
                             'update entire input combined formula string
-                            segformula = segformula & ElementData.AtomicSymbol(tofrom) & elementpos
+                            segformula = segformula & ElementData.AtomicSymbol(elementindex) & atomcount
                         End If
 
                         'take note of one species found
                         recognized = True
 
                         'update maximum allowable significant digits
-                        izo3 = InStr(1, ElementData.AtomicMass(tofrom), delimpos, CompareMethod.Text)
-                        If izo3 > 0 Then
-                            izo1 = Len(ElementData.AtomicMass(tofrom)) - izo3
-                            If izo1 < reallygropress Then
-                                reallygropress = izo1
+                        seppos = InStr(1, ElementData.AtomicMass(elementindex), separator, CompareMethod.Text)
+                        If seppos > 0 Then
+                            decimals = Len(ElementData.AtomicMass(elementindex)) - seppos
+                            If decimals < minDecimals Then
+                                minDecimals = decimals
                             End If
                         End If
 
@@ -323,7 +322,7 @@ Partial Public Class MolecularWeightForm
 
                         Exit For
                     End If
-                Next tofrom
+                Next elementindex
 
                 'If no big matches take only one character left as the element name.
                 'If double letter element can not be found take the single follow element
@@ -332,12 +331,12 @@ Partial Public Class MolecularWeightForm
                 If recognized = False Then
                     'Then recognize the small element which is either one character or a two letter element missing
                     'Scan only one letter in the bigger elements list
-                    For tofrom = 1 To 109
+                    For elementindex = 1 To 109
                         ' This is tried only when no two-letter symbol matched at this position.
-                        If Len(ElementData.AtomicSymbol(tofrom)) = 1 And UCase(Mid(estr, comissipos, 1)) = UCase(ElementData.AtomicSymbol(tofrom)) Then
+                        If Len(ElementData.AtomicSymbol(elementindex)) = 1 And UCase(Mid(estr, comissipos, 1)) = UCase(ElementData.AtomicSymbol(elementindex)) Then
                             'Now scan for a number just after the found  element
                             tempv = ""
-                            For abstdpos = comissipos + 1 To theelength
+                            For abstdpos = comissipos + 1 To segmentlength
                                 If IsNumeric(Mid(estr, abstdpos, 1)) = True Then
                                     tempv = tempv & Mid(estr, abstdpos, 1)
                                 Else
@@ -348,27 +347,27 @@ Partial Public Class MolecularWeightForm
                             'Assume the exponent is 1 for no numbers found.
                             If tempv = "" Then tempv = "1"
 
-                            elementpos = CInt(tempv)
+                            atomcount = CInt(tempv)
 
                             'Count the exponent times of this element from start
-                            totalMass = totalMass + (CDbl(ElementData.AtomicMass(tofrom)) * elementpos * qty)
+                            totalMass = totalMass + (CDbl(ElementData.AtomicMass(elementindex)) * atomcount * qty)
 
-                            If elementpos = 1 Then
+                            If atomcount = 1 Then
                                 'update entire input combined formula string
-                                segformula = segformula & ElementData.AtomicSymbol(tofrom)
+                                segformula = segformula & ElementData.AtomicSymbol(elementindex)
                             Else
                                 'update entire input combined formula string
-                                segformula = segformula & ElementData.AtomicSymbol(tofrom) & elementpos
+                                segformula = segformula & ElementData.AtomicSymbol(elementindex) & atomcount
                             End If
 
                             recognized = True
 
                             'update maximum allowable significant digits
-                            izo3 = InStr(1, ElementData.AtomicMass(tofrom), delimpos, CompareMethod.Text)
-                            If izo3 > 0 Then
-                                izo1 = Len(ElementData.AtomicMass(tofrom)) - izo3
-                                If izo1 < reallygropress Then
-                                    reallygropress = izo1
+                            seppos = InStr(1, ElementData.AtomicMass(elementindex), separator, CompareMethod.Text)
+                            If seppos > 0 Then
+                                decimals = Len(ElementData.AtomicMass(elementindex)) - seppos
+                                If decimals < minDecimals Then
+                                    minDecimals = decimals
                                 End If
                             End If
 
@@ -377,12 +376,12 @@ Partial Public Class MolecularWeightForm
 
                             Exit For
                         End If
-                    Next tofrom
+                    Next elementindex
                 End If
 
-                ' For segments H2O and SO4, bigstr is 6. At the second character of SO4, startpos
+                ' For segments H2O and SO4, totallength is 6. At the second character of SO4, startpos
                 ' is 3, which gives 5 / 6 × 100 = 83.
-                progress = CInt(((startpos + comissipos) / bigstr) * 100)
+                progress = CInt(((startpos + comissipos) / totallength) * 100)
                 StatusProgress.Value = progress
             Next comissipos
         Else
@@ -390,17 +389,17 @@ Partial Public Class MolecularWeightForm
 
             'Greedy pattern matching.
             'This uses the maximum size element that it possibly can not the smaller.
-            For comissipos = 1 To theelength
+            For comissipos = 1 To segmentlength
                 'comissipos is the start position of the current  element in the string
                 recognized = False
                 ' This branch uses exact matching, so characters whose case differs from the
                 ' stored symbol are never recognised.
-                For tofrom = 1 To 109
+                For elementindex = 1 To 109
                     'Start scanning for 2 character atomic symbols
-                    If Len(ElementData.AtomicSymbol(tofrom)) = 2 And Mid(estr, comissipos, 2) = ElementData.AtomicSymbol(tofrom) Then
+                    If Len(ElementData.AtomicSymbol(elementindex)) = 2 And Mid(estr, comissipos, 2) = ElementData.AtomicSymbol(elementindex) Then
                         'Now scan for a number just after the found atomic symbol
                         tempv = ""
-                        For abstdpos = comissipos + 2 To theelength
+                        For abstdpos = comissipos + 2 To segmentlength
                             If IsNumeric(Mid(estr, abstdpos, 1)) = True Then
                                 tempv = tempv & Mid(estr, abstdpos, 1)
                             Else
@@ -410,28 +409,28 @@ Partial Public Class MolecularWeightForm
                         'Assume the exponent is 1 for no numbers found.
                         If tempv = "" Then tempv = "1"
 
-                        elementpos = CInt(tempv)
+                        atomcount = CInt(tempv)
 
                         'Count the exponent times of this element from start
-                        totalMass = totalMass + (CDbl(ElementData.AtomicMass(tofrom)) * elementpos * qty)
+                        totalMass = totalMass + (CDbl(ElementData.AtomicMass(elementindex)) * atomcount * qty)
 
-                        If elementpos = 1 Then
+                        If atomcount = 1 Then
                             'update entire input combined formula string
-                            segformula = segformula & ElementData.AtomicSymbol(tofrom)
+                            segformula = segformula & ElementData.AtomicSymbol(elementindex)
                         Else
                             'update entire input combined formula string
-                            segformula = segformula & ElementData.AtomicSymbol(tofrom) & elementpos
+                            segformula = segformula & ElementData.AtomicSymbol(elementindex) & atomcount
                         End If
 
                         'take note of one species found
                         recognized = True
 
                         'update maximum allowable significant digits
-                        izo3 = InStr(1, ElementData.AtomicMass(tofrom), delimpos, CompareMethod.Text)
-                        If izo3 > 0 Then
-                            izo1 = Len(ElementData.AtomicMass(tofrom)) - izo3
-                            If izo1 < reallygropress Then
-                                reallygropress = izo1
+                        seppos = InStr(1, ElementData.AtomicMass(elementindex), separator, CompareMethod.Text)
+                        If seppos > 0 Then
+                            decimals = Len(ElementData.AtomicMass(elementindex)) - seppos
+                            If decimals < minDecimals Then
+                                minDecimals = decimals
                             End If
                         End If
 
@@ -440,7 +439,7 @@ Partial Public Class MolecularWeightForm
 
                         Exit For
                     End If
-                Next tofrom
+                Next elementindex
 
                 'If no big matches take only one character left as the element name.
                 'If double letter element can not be found take the single follow element
@@ -449,11 +448,11 @@ Partial Public Class MolecularWeightForm
                 If recognized = False Then
                     'Then recognize the small element which is either one character or a two letter element missing
                     'Scan only one letter in the bigger elements list
-                    For tofrom = 1 To 109
-                        If Len(ElementData.AtomicSymbol(tofrom)) = 1 And Mid(estr, comissipos, 1) = ElementData.AtomicSymbol(tofrom) Then
+                    For elementindex = 1 To 109
+                        If Len(ElementData.AtomicSymbol(elementindex)) = 1 And Mid(estr, comissipos, 1) = ElementData.AtomicSymbol(elementindex) Then
                             'Now scan for a number just after the found  element
                             tempv = ""
-                            For abstdpos = comissipos + 1 To theelength
+                            For abstdpos = comissipos + 1 To segmentlength
                                 If IsNumeric(Mid(estr, abstdpos, 1)) = True Then
                                     tempv = tempv & Mid(estr, abstdpos, 1)
                                 Else
@@ -463,28 +462,28 @@ Partial Public Class MolecularWeightForm
                             'Assume the exponent is 1 for no numbers found.
                             If tempv = "" Then tempv = "1"
 
-                            elementpos = CInt(tempv)
+                            atomcount = CInt(tempv)
 
                             'Count the exponent times of this element from start
-                            totalMass = totalMass + (CDbl(ElementData.AtomicMass(tofrom)) * elementpos * qty)
+                            totalMass = totalMass + (CDbl(ElementData.AtomicMass(elementindex)) * atomcount * qty)
 
-                            If elementpos = 1 Then
+                            If atomcount = 1 Then
                                 'update entire input combined formula string
-                                segformula = segformula & ElementData.AtomicSymbol(tofrom)
+                                segformula = segformula & ElementData.AtomicSymbol(elementindex)
                             Else
                                 'update entire input combined formula string
-                                segformula = segformula & ElementData.AtomicSymbol(tofrom) & elementpos
+                                segformula = segformula & ElementData.AtomicSymbol(elementindex) & atomcount
                             End If
 
 
                             recognized = True
 
                             'update maximum allowable significant digits
-                            izo3 = InStr(1, ElementData.AtomicMass(tofrom), delimpos, CompareMethod.Text)
-                            If izo3 > 0 Then
-                                izo1 = Len(ElementData.AtomicMass(tofrom)) - izo3
-                                If izo1 < reallygropress Then
-                                    reallygropress = izo1
+                            seppos = InStr(1, ElementData.AtomicMass(elementindex), separator, CompareMethod.Text)
+                            If seppos > 0 Then
+                                decimals = Len(ElementData.AtomicMass(elementindex)) - seppos
+                                If decimals < minDecimals Then
+                                    minDecimals = decimals
                                 End If
                             End If
 
@@ -493,11 +492,11 @@ Partial Public Class MolecularWeightForm
 
                             Exit For
                         End If
-                    Next tofrom
+                    Next elementindex
                 End If
 
 
-                progress = CInt(((startpos + comissipos) / bigstr) * 100)
+                progress = CInt(((startpos + comissipos) / totallength) * 100)
                 StatusProgress.Value = progress
             Next comissipos
         End If
@@ -509,7 +508,6 @@ Partial Public Class MolecularWeightForm
         Else
             formulaText = formulaText & segformula
         End If
-        Return vh
 
     End Function
 
@@ -521,7 +519,7 @@ Partial Public Class MolecularWeightForm
     Private Function CalculateFormula()
         'this is the main subroutine for reading the formula
         Dim izocount As Integer
-        Dim bigstrlen, izo1, tempv, asoftwaredevelopmentproject As Integer
+        Dim bigstrlen, izo1, tempv, offset As Integer
         Dim izopos() As String
         Dim izoqty() As Integer
         ' izostart(d) is the last segment before the bracket open at depth d, so a closing
@@ -535,7 +533,7 @@ Partial Public Class MolecularWeightForm
         totalMass = 0
         ' Rounding later uses the smallest precision found, so the start value must be larger than
         ' any real one.
-        reallygropress = 50
+        minDecimals = 50
         Dim posbeg, seepos As String
 
         ' For Ca(OH)2 this stores "Ca" with multiplier 1 and "OH" with multiplier 2.
@@ -628,8 +626,8 @@ Partial Public Class MolecularWeightForm
         For izo1 = 1 To izocount
             ' Each segment's start offset is passed in so the progress keeps rising across
             ' segments.
-            ParseSegment(izopos(izo1), izoqty(izo1), asoftwaredevelopmentproject, bigstrlen)
-            asoftwaredevelopmentproject = asoftwaredevelopmentproject + Len(izopos(izo1))
+            ParseSegment(izopos(izo1), izoqty(izo1), offset, bigstrlen)
+            offset = offset + Len(izopos(izo1))
         Next izo1
 
         ' A formula whose characters all went unrecognised ends here with no mass shown.
@@ -640,7 +638,7 @@ Partial Public Class MolecularWeightForm
             If SignificantDigitsItem.Checked = True Then
                 ' The result is rounded to the decimal places of the least precise mass string
                 ' used. If the coarsest had two decimals, the total is shown to two places.
-                MassOutput.Text = CStr(Math.Round(totalMass, reallygropress))
+                MassOutput.Text = CStr(Math.Round(totalMass, minDecimals))
                 ' The unrounded mass is stored in both branches.
                 RegistrationModule.LastMolarMass = totalMass
             Else
