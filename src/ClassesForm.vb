@@ -15,58 +15,58 @@ Imports System.Drawing.Graphics
 Public Class ClassesForm
 	Inherits System.Windows.Forms.Form
 
-    Private grafxx_attr As ImageAttributes
-    Private bmp_output As Bitmap
-    Private agraphics As Graphics
+    Private colorKeyAttributes As ImageAttributes
+    Private displayBitmap As Bitmap
+    Private displayGraphics As Graphics
     Private backBuffer As Graphics
-    Private abitmapcontrols As Bitmap
-    Private abitmapbg As Bitmap
-    Private abitmapmain As Bitmap
-    Private destRect_graphics As Rectangle
+    Private backgroundBitmap As Bitmap
+    Private bufferBitmap As Bitmap
+    Private chartBitmap As Bitmap
+    Private drawRect As Rectangle
 
     Public Sub New()
         InitializeComponent()
     End Sub
 
     Public Function LoadImages() As Object
-        grafxx_attr = New ImageAttributes
+        colorKeyAttributes = New ImageAttributes
         ' White pixels of the chart become transparent, letting the controls layer underneath
         ' show.
-        grafxx_attr.SetColorKey(White, White)
+        colorKeyAttributes.SetColorKey(White, White)
         ' Borrowed from the main form; the other chart screen draws into them too, so they are not
         ' disposed here.
-        bmp_output = StartupModule._mainForm.objDisplayBitmap
-        abitmapbg = StartupModule._mainForm.objScreenBackBitmap
-        abitmapcontrols = StartupModule._mainForm.objStaticBackground
-        abitmapmain = New Bitmap(GetExecutingAssembly.GetManifestResourceStream(GetExecutingAssembly.GetName().Name + ".z1_OrganicClasses.PNG"))
+        displayBitmap = StartupModule._mainForm.objDisplayBitmap
+        bufferBitmap = StartupModule._mainForm.objScreenBackBitmap
+        backgroundBitmap = StartupModule._mainForm.objStaticBackground
+        chartBitmap = New Bitmap(GetExecutingAssembly.GetManifestResourceStream(GetExecutingAssembly.GetName().Name + ".z1_OrganicClasses.PNG"))
     End Function
     ''' <summary>
     ''' Always draws at offset 0 and returns the main form's shared output bitmap.
     ''' </summary>
     Public Function RenderClassesImage() As Image
-        backBuffer = Graphics.FromImage(abitmapbg)
-        agraphics = Graphics.FromImage(bmp_output)
+        backBuffer = Graphics.FromImage(bufferBitmap)
+        displayGraphics = Graphics.FromImage(displayBitmap)
         ' Drawing the controls first keeps them beneath the chart.
-        backBuffer.DrawImage(abitmapcontrols, 0, 0)
-        With destRect_graphics
+        backBuffer.DrawImage(backgroundBitmap, 0, 0)
+        With drawRect
             .X = 0
             .Y = 0
-            .Width = abitmapmain.Width
-            .Height = abitmapmain.Height
-            backBuffer.DrawImage(abitmapmain, destRect_graphics, 0, 0, .Width, .Height, System.Drawing.GraphicsUnit.Pixel, grafxx_attr)
+            .Width = chartBitmap.Width
+            .Height = chartBitmap.Height
+            backBuffer.DrawImage(chartBitmap, drawRect, 0, 0, .Width, .Height, System.Drawing.GraphicsUnit.Pixel, colorKeyAttributes)
         End With
-        agraphics.DrawImage(abitmapbg, 0, 0)
+        displayGraphics.DrawImage(bufferBitmap, 0, 0)
         backBuffer.Dispose()
-        agraphics.Dispose()
-        Return bmp_output
+        displayGraphics.Dispose()
+        Return displayBitmap
     End Function
     Public Function ReleaseResources() As Object
-        grafxx_attr.Dispose()
-        grafxx_attr = Nothing
+        colorKeyAttributes.Dispose()
+        colorKeyAttributes = Nothing
         ' Disposes only the chart this form loaded itself.
-        abitmapmain.Dispose()
-        destRect_graphics = New Rectangle
-        agraphics = Nothing
+        chartBitmap.Dispose()
+        drawRect = New Rectangle
+        displayGraphics = Nothing
         backBuffer = Nothing
         GC.Collect()
     End Function

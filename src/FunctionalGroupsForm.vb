@@ -15,59 +15,59 @@ Imports System.Drawing.Graphics
 Public Class FunctionalGroupsForm
     Inherits System.Windows.Forms.Form
 
-    Private grafxx_attr As ImageAttributes
-    Private bmp_output As Bitmap
-    Private agraphics As Graphics
+    Private colorKeyAttributes As ImageAttributes
+    Private displayBitmap As Bitmap
+    Private displayGraphics As Graphics
     Private backBuffer As Graphics
-    Private abitmapcontrols As Bitmap
-    Private abitmapbg As Bitmap
-    Private abitmapmain As Bitmap
-    Private destRect_graphics As Rectangle
+    Private backgroundBitmap As Bitmap
+    Private bufferBitmap As Bitmap
+    Private chartBitmap As Bitmap
+    Private drawRect As Rectangle
 
     Public Sub New()
         InitializeComponent()
     End Sub
 
     Public Function LoadImages() As Object
-        grafxx_attr = New ImageAttributes
+        colorKeyAttributes = New ImageAttributes
         ' Pure white pixels of the chart are keyed out, so the controls layer shows through them.
-        grafxx_attr.SetColorKey(White, White)
+        colorKeyAttributes.SetColorKey(White, White)
         ' These three bitmaps come from the main form and are shared with the classes screen; only
-        ' abitmapmain belongs to this form.
-        bmp_output = StartupModule._mainForm.objDisplayBitmap
-        abitmapbg = StartupModule._mainForm.objScreenBackBitmap
-        abitmapcontrols = StartupModule._mainForm.objStaticBackground
-        abitmapmain = New Bitmap(GetExecutingAssembly.GetManifestResourceStream(GetExecutingAssembly.GetName().Name + ".z2_OrganicFunctionalGroups.PNG"))
+        ' chartBitmap belongs to this form.
+        displayBitmap = StartupModule._mainForm.objDisplayBitmap
+        bufferBitmap = StartupModule._mainForm.objScreenBackBitmap
+        backgroundBitmap = StartupModule._mainForm.objStaticBackground
+        chartBitmap = New Bitmap(GetExecutingAssembly.GetManifestResourceStream(GetExecutingAssembly.GetName().Name + ".z2_OrganicFunctionalGroups.PNG"))
     End Function
     ''' <summary>
     ''' i is the scroll offset in pixels. With i = 30 the chart is drawn 30 pixels higher, so its
     ''' row 30 sits at the top. Every call returns the same shared output bitmap.
     ''' </summary>
     Public Function RenderPage(ByVal i As Integer) As Image
-        backBuffer = Graphics.FromImage(abitmapbg)
-        agraphics = Graphics.FromImage(bmp_output)
+        backBuffer = Graphics.FromImage(bufferBitmap)
+        displayGraphics = Graphics.FromImage(displayBitmap)
         ' The controls layer goes down first so the chart is drawn over it.
-        backBuffer.DrawImage(abitmapcontrols, 0, 0)
-        With destRect_graphics
+        backBuffer.DrawImage(backgroundBitmap, 0, 0)
+        With drawRect
             .X = 0
             .Y = -1 * i
-            .Width = abitmapmain.Width
-            .Height = abitmapmain.Height
-            backBuffer.DrawImage(abitmapmain, destRect_graphics, 0, 0, .Width, .Height, System.Drawing.GraphicsUnit.Pixel, grafxx_attr)
+            .Width = chartBitmap.Width
+            .Height = chartBitmap.Height
+            backBuffer.DrawImage(chartBitmap, drawRect, 0, 0, .Width, .Height, System.Drawing.GraphicsUnit.Pixel, colorKeyAttributes)
         End With
-        agraphics.DrawImage(abitmapbg, 0, 0)
+        displayGraphics.DrawImage(bufferBitmap, 0, 0)
         backBuffer.Dispose()
-        agraphics.Dispose()
-        Return bmp_output
+        displayGraphics.Dispose()
+        Return displayBitmap
     End Function
     Public Function ReleaseResources() As Object
-        grafxx_attr.Dispose()
-        grafxx_attr = Nothing
+        colorKeyAttributes.Dispose()
+        colorKeyAttributes = Nothing
         ' Only the chart loaded in LoadImages is disposed; the shared bitmaps stay alive for the
         ' main form.
-        abitmapmain.Dispose()
-        destRect_graphics = New Rectangle
-        agraphics = Nothing
+        chartBitmap.Dispose()
+        drawRect = New Rectangle
+        displayGraphics = Nothing
         backBuffer = Nothing
         GC.Collect()
     End Function

@@ -260,7 +260,7 @@ Public Class OrganicChartTests
         Try
             Assert.False(main.Visible)
             Assert.Same(main.objDisplayBitmap, f.MainPicture.Image)
-            Assert.Equal(f.MainPicture.Size, CType(GetField(f, "abitmapmain"), Bitmap).Size)
+            Assert.Equal(f.MainPicture.Size, CType(GetField(f, "chartBitmap"), Bitmap).Size)
             f.Close()
             Assert.True(main.Visible)
         Finally
@@ -276,12 +276,12 @@ Public Class OrganicChartTests
         Dim f As ChemRef.FunctionalGroupsForm = Application.OpenForms(Application.OpenForms.Count - 1)
         Try
             Assert.False(main.Visible)
-            Assert.Equal(0, CType(GetField(f, "destRect_graphics"), Rectangle).Y)
+            Assert.Equal(0, CType(GetField(f, "drawRect"), Rectangle).Y)
             ' The scroll bar's last value brings the chart's bottom edge to the picture's.
-            Dim chart As Bitmap = GetField(f, "abitmapmain")
+            Dim chart As Bitmap = GetField(f, "chartBitmap")
             Dim bar As VScrollBar = f.PageScrollBar
             bar.Value = bar.Maximum - bar.LargeChange + 1
-            Assert.Equal(f.MainPicture.Height - chart.Height, CType(GetField(f, "destRect_graphics"), Rectangle).Y)
+            Assert.Equal(f.MainPicture.Height - chart.Height, CType(GetField(f, "drawRect"), Rectangle).Y)
             Assert.Same(main.objDisplayBitmap, f.MainPicture.Image)
             f.Close()
             Assert.True(main.Visible)
