@@ -24,14 +24,14 @@ Public Class TrendForm
     Dim fr As New SolidBrush(Color.LightGreen)
     Dim fr2 As New SolidBrush(Color.Blue)
     Dim fsR As New Font("Arial Narrow", 11, FontStyle.Regular)
-    Dim fScale(109) As Double
-    Dim fY(109) As Double
+    Dim fValue(109) As Double
+    Dim fNumber(109) As Double
     Dim lX(109) As Integer
     Dim lY(109) As Integer
     Dim lNum As Integer
     Dim strName As String
+    Dim strValue As String
     Dim strNumber As String
-    Dim stryValue As String
     Dim bDraw As Boolean
     Dim iActive As Integer
 
@@ -95,8 +95,8 @@ Public Class TrendForm
                 g1.FillEllipse(fr, lX(iPoint) - 2, lY(iPoint) - 2, 4, 4)
 
                 If LabelsMenuItem.Checked = True Then
-                    ' fY holds the atomic number, which indexes AtomicSymbol.
-                    g1.DrawString(ElementData.AtomicSymbol(CInt(fY(iPoint))), fsR, fr2, lX(iPoint) + 5, lY(iPoint) - 7)
+                    ' fNumber holds the atomic number, which indexes AtomicSymbol.
+                    g1.DrawString(ElementData.AtomicSymbol(CInt(fNumber(iPoint))), fsR, fr2, lX(iPoint) + 5, lY(iPoint) - 7)
                 End If
 
                 ' The first point has no predecessor. Later points join the previous one in
@@ -206,16 +206,16 @@ Public Class TrendForm
                 ' ValueLabel the property value.
                 If e.X >= lX(ii) - 3 And e.X <= lX(ii) + 3 Then
                     If e.Y >= lY(ii) - 3 And e.Y <= lY(ii) + 3 Then
-                        strName = ElementData.AtomicName(CInt(fY(ii)))
-                        stryValue = CStr(fY(ii))
-                        strNumber = CStr(fScale(ii))
+                        strName = ElementData.AtomicName(CInt(fNumber(ii)))
+                        strNumber = CStr(fNumber(ii))
+                        strValue = CStr(fValue(ii))
                         Exit For
                     End If
                 End If
             Next
             NameLabel.Text = strName
-            NumberLabel.Text = stryValue
-            ValueLabel.Text = strNumber
+            NumberLabel.Text = strNumber
+            ValueLabel.Text = strValue
         End If
 
         ' This area matches the pressed Plot image drawn at (186, 201). The action runs on
@@ -261,8 +261,8 @@ Public Class TrendForm
 
         ' Index 0 is never plotted. Points use indexes 1 to ib1.
         For ib = 0 To 109
-            fScale(ib) = 0
-            fY(ib) = 0
+            fValue(ib) = 0
+            fNumber(ib) = 0
             lY(ib) = 0
             lX(ib) = 0
         Next
@@ -285,7 +285,7 @@ Public Class TrendForm
 
         ' The loop runs from the start to the end atomic number. If start is above end it runs
         ' zero times and the no-data message follows. Entries of "?" are skipped, so ib1 counts
-        ' only stored points and fY holds their atomic numbers.
+        ' only stored points and fNumber holds their atomic numbers.
         For ib = CInt(StartComboBox.Text) To CInt(EndComboBox.Text)
             If strInfo(ib) <> "?" Then
                 Dim YC As String
@@ -297,8 +297,8 @@ Public Class TrendForm
                 ' The stored text uses "." as the decimal point. It is swapped for the locale
                 ' separator so CDbl parses it under the current culture.
                 strInfo(ib) = Replace(strInfo(ib), ".", YC)
-                fScale(ib1) = CDbl(strInfo(ib))
-                fY(ib1) = ib
+                fValue(ib1) = CDbl(strInfo(ib))
+                fNumber(ib1) = ib
 
                 dLast = ib
                 bField = False
@@ -313,14 +313,14 @@ Public Class TrendForm
         Dim fS As Double
         Dim fL As Double
 
-        ' Seeding from fScale(1) holds because reaching this line means at least one point was
+        ' Seeding from fValue(1) holds because reaching this line means at least one point was
         ' stored.
-        fS = fScale(1)
-        fL = fScale(1)
+        fS = fValue(1)
+        fL = fValue(1)
 
         For ib = 1 To ib1
-            If fScale(ib) < fS Then fS = fScale(ib)
-            If fScale(ib) > fL Then fL = fScale(ib)
+            If fValue(ib) < fS Then fS = fValue(ib)
+            If fValue(ib) > fL Then fL = fValue(ib)
         Next
 
         For ib = 1 To ib1
@@ -329,7 +329,7 @@ Public Class TrendForm
             Else
                 ' X maps the atomic-number span onto pixels 10 to 230. For a range of 1 to 11,
                 ' element 6 lands at 0.5 * 220 + 10 = 120. A single point sits at 120.
-                lX(ib) = CInt(((fY(ib) - dFirst) / (dLast - dFirst)) * 220) + 10
+                lX(ib) = CInt(((fNumber(ib) - dFirst) / (dLast - dFirst)) * 220) + 10
             End If
 
             If fL = fS Then
@@ -338,7 +338,7 @@ Public Class TrendForm
                 ' Y maps the value span onto pixels 190 (minimum) to 10 (maximum), inverted
                 ' because screen Y grows downward. With minimum 0 and maximum 4, a value of 1
                 ' gives 200 - 45 - 10 = 145. Equal values all sit at 80.
-                lY(ib) = CInt(200 - ((fScale(ib) - fS) / (fL - fS)) * 180) - 10
+                lY(ib) = CInt(200 - ((fValue(ib) - fS) / (fL - fS)) * 180) - 10
 
             End If
         Next
@@ -351,8 +351,8 @@ Public Class TrendForm
     Private Sub ClearGraph()
         Dim ib As Integer
         For ib = 0 To 109
-            fScale(ib) = 0
-            fY(ib) = 0
+            fValue(ib) = 0
+            fNumber(ib) = 0
             lY(ib) = 0
             lX(ib) = 0
         Next
