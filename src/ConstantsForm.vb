@@ -237,48 +237,48 @@ Public Class ConstantsForm
 
     Private Sub SpecificComboBox_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles SpecificComboBox.SelectedIndexChanged
 
-        Dim SPC As Integer
         Dim TypeNo As Integer
+        Dim SpecificNo As Integer
         Dim SymbolImage As Integer
         Dim UnitImage As Integer
 
-        SPC = TypeComboBox.SelectedIndex
-        TypeNo = SpecificComboBox.SelectedIndex
+        TypeNo = TypeComboBox.SelectedIndex
+        SpecificNo = SpecificComboBox.SelectedIndex
 
         ' Symbol and unit pictures are indexed across all categories. Symbols run 0-9 general,
         ' 10-28 atomic, 29-34 physical chemistry. Units run 0-9 general, 10-24 atomic and 26-31
         ' physical chemistry, with 32 shared by the dimensionless ratios.
-        If SPC = 0 And TypeNo >= 0 And TypeNo <= 9 Then
-            SymbolImage = TypeNo
-            UnitImage = TypeNo
+        If TypeNo = 0 And SpecificNo >= 0 And SpecificNo <= 9 Then
+            SymbolImage = SpecificNo
+            UnitImage = SpecificNo
         End If
 
-        If SPC = 1 And TypeNo >= 0 And TypeNo <= 14 Then
-            SymbolImage = TypeNo + 10
-            UnitImage = TypeNo + 10
+        If TypeNo = 1 And SpecificNo >= 0 And SpecificNo <= 14 Then
+            SymbolImage = SpecificNo + 10
+            UnitImage = SpecificNo + 10
         End If
 
-        If SPC = 1 And TypeNo = 15 Then
-            SymbolImage = TypeNo + 10
+        If TypeNo = 1 And SpecificNo = 15 Then
+            SymbolImage = SpecificNo + 10
             UnitImage = 32
         End If
 
         ' The electron-proton ratio carries a power of ten, so it gets its own unit picture. For
-        ' example TypeNo 16 gives symbol 26 and unit 25.
-        If SPC = 1 And TypeNo = 16 Then
-            SymbolImage = TypeNo + 10
-            UnitImage = TypeNo + 9
+        ' example SpecificNo 16 gives symbol 26 and unit 25.
+        If TypeNo = 1 And SpecificNo = 16 Then
+            SymbolImage = SpecificNo + 10
+            UnitImage = SpecificNo + 9
         End If
 
-        If SPC = 1 And TypeNo >= 17 And TypeNo <= 18 Then
-            SymbolImage = TypeNo + 10
+        If TypeNo = 1 And SpecificNo >= 17 And SpecificNo <= 18 Then
+            SymbolImage = SpecificNo + 10
             UnitImage = 32
         End If
 
-        ' For example Avogadro (TypeNo 0) gives symbol 29 and unit 26.
-        If SPC = 2 And TypeNo >= 0 And TypeNo <= 5 Then
-            SymbolImage = TypeNo + 29
-            UnitImage = TypeNo + 26
+        ' For example Avogadro (SpecificNo 0) gives symbol 29 and unit 26.
+        If TypeNo = 2 And SpecificNo >= 0 And SpecificNo <= 5 Then
+            SymbolImage = SpecificNo + 29
+            UnitImage = SpecificNo + 26
         End If
 
         'If value is already calculated then change values accordingly
@@ -286,7 +286,7 @@ Public Class ConstantsForm
             ' Only the first "." becomes the locale separator, so "6.6260755(40)" keeps its
             ' bracketed uncertainty. This runs only after Load has filled the array. During Load
             ' the label keeps its designer text "299792458", which equals Constants(0, 0).
-            ValueLabel.Text = Replace(Constants(SPC, TypeNo), ".", RegistrationModule.GetLocaleSeparator(), 1)
+            ValueLabel.Text = Replace(Constants(TypeNo, SpecificNo), ".", RegistrationModule.GetLocaleSeparator(), 1)
         End If
 
         'Change images in pictureboxes
