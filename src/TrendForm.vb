@@ -16,9 +16,9 @@ Public Class TrendForm
     Dim b As Bitmap
     Dim b2 As Bitmap
     Dim b3 As Bitmap
-    Dim bFM As Bitmap
-    Dim bFCP As Bitmap
-    Dim bFCC As Bitmap
+    Dim bPlotPress As Bitmap
+    Dim bClearPress As Bitmap
+    Dim bPlotBack As Bitmap
     Dim Z As Rectangle
     Dim frpen As New Pen(Color.Black)
     Dim fr As New SolidBrush(Color.LightGreen)
@@ -42,12 +42,12 @@ Public Class TrendForm
         b = StartupModule._mainForm.objDisplayBitmap
         b2 = StartupModule._mainForm.objScreenBackBitmap
         b3 = StartupModule._mainForm.objStaticBackground
-        bFM = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name & ".z4_Plot_Press.PNG"))
-        bFCP = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name & ".z4_Clear_Press.PNG"))
-        bFCC = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name & ".z4_PlotBack.PNG"))
+        bPlotPress = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name & ".z4_Plot_Press.PNG"))
+        bClearPress = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name & ".z4_Clear_Press.PNG"))
+        bPlotBack = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name & ".z4_PlotBack.PNG"))
     End Function
 
-    Public Function RenderPlot(ByVal bFnM As Boolean, ByVal bFnCl As Boolean) As System.Drawing.Image
+    Public Function RenderPlot(ByVal bPlotPressed As Boolean, ByVal bClearPressed As Boolean) As System.Drawing.Image
         ' Layers go background, panel, pressed buttons, frames, then points. b2 is then copied
         ' onto b, which is what is returned.
         g1 = Graphics.FromImage(b2)
@@ -55,27 +55,27 @@ Public Class TrendForm
         g1.DrawImage(b3, 0, 0)
         Z.X = 0
         Z.Y = 182
-        Z.Width = bFCC.Width
-        Z.Height = bFCC.Height
+        Z.Width = bPlotBack.Width
+        Z.Height = bPlotBack.Height
         ' The color key makes white pixels transparent, so only the non-white parts of each
         ' overlay are drawn.
-        g1.DrawImage(bFCC, Z, 0, 0, Z.Width, Z.Height, GraphicsUnit.Pixel, ia)
+        g1.DrawImage(bPlotBack, Z, 0, 0, Z.Width, Z.Height, GraphicsUnit.Pixel, ia)
 
      
-        If bFnM = True Then
+        If bPlotPressed = True Then
             Z.X = 186
             Z.Y = 201
-            Z.Width = bFM.Width
-            Z.Height = bFM.Height
-            g1.DrawImage(bFM, Z, 0, 0, Z.Width, Z.Height, GraphicsUnit.Pixel, ia)
+            Z.Width = bPlotPress.Width
+            Z.Height = bPlotPress.Height
+            g1.DrawImage(bPlotPress, Z, 0, 0, Z.Width, Z.Height, GraphicsUnit.Pixel, ia)
         End If
 
-        If bFnCl = True Then
+        If bClearPressed = True Then
             Z.X = 186
             Z.Y = 223
-            Z.Width = bFCP.Width
-            Z.Height = bFCP.Height
-            g1.DrawImage(bFCP, Z, 0, 0, Z.Width, Z.Height, GraphicsUnit.Pixel, ia)
+            Z.Width = bClearPress.Width
+            Z.Height = bClearPress.Height
+            g1.DrawImage(bClearPress, Z, 0, 0, Z.Width, Z.Height, GraphicsUnit.Pixel, ia)
         End If
 
         g1.DrawRectangle(frpen, 1, 1, 237, 198)
@@ -89,7 +89,7 @@ Public Class TrendForm
         Dim iPoint As Integer
 
         'draw scale
-        If bDraw = True And bFnCl = False And bFnM = False Then
+        If bDraw = True And bClearPressed = False And bPlotPressed = False Then
             For iPoint = 1 To lNum
                 g1.DrawEllipse(frpen, lX(iPoint) - 3, lY(iPoint) - 3, 6, 6)
                 g1.FillEllipse(fr, lX(iPoint) - 2, lY(iPoint) - 2, 4, 4)
@@ -122,9 +122,9 @@ Public Class TrendForm
         ia = Nothing
         ' Only the bitmaps LoadImages created are disposed here. b, b2 and b3 come from
         ' StartupModule._mainForm and are left alone. RenderPlot cannot run after this.
-        bFM.Dispose()
-        bFCP.Dispose()
-        bFCC.Dispose()
+        bPlotPress.Dispose()
+        bClearPress.Dispose()
+        bPlotBack.Dispose()
         Z = New Rectangle
         g = Nothing
         g1 = Nothing
