@@ -306,8 +306,7 @@ Public Class TrendForm
             End If
         Next
         If bField = True Then
-            ' 48 shows the exclamation icon.
-            MsgBox("No valid data exists for selected atomic number range", 48, "Error")
+            MsgBox("No valid data exists for selected atomic number range", MsgBoxStyle.Exclamation, "Error")
             Exit Sub
         End If
         Dim fS As Double
