@@ -3,8 +3,8 @@ Option Explicit On
 Public Class ConstantsForm
 
     Private ImgAttr As Imaging.ImageAttributes
-    Private RactAttr As Graphics
-    Private RbuffAttr As Graphics
+    Private ActGraphics As Graphics
+    Private BuffGraphics As Graphics
 
     Private BmpAct As Bitmap
     Private BmpBuff As Bitmap
@@ -51,33 +51,33 @@ Public Class ConstantsForm
 
     Public Function ComposeImage() As System.Drawing.Image
 
-        RbuffAttr = Graphics.FromImage(BmpBuff)
-        RactAttr = Graphics.FromImage(BmpAct)
+        BuffGraphics = Graphics.FromImage(BmpBuff)
+        ActGraphics = Graphics.FromImage(BmpAct)
 
         'draws background
-        RbuffAttr.DrawImage(BmpBack, 0, 0)
+        BuffGraphics.DrawImage(BmpBack, 0, 0)
 
         'draws constant image
         RCopy.X = 0
         RCopy.Y = 0
         RCopy.Width = BmpConstantBack.Width
         RCopy.Height = BmpConstantBack.Height
-        RbuffAttr.DrawImage(BmpConstantBack, RCopy, 0, 0, RCopy.Width, RCopy.Height, GraphicsUnit.Pixel, ImgAttr)
+        BuffGraphics.DrawImage(BmpConstantBack, RCopy, 0, 0, RCopy.Width, RCopy.Height, GraphicsUnit.Pixel, ImgAttr)
 
         'draw border/shades
-        RbuffAttr.DrawRectangle(pn, 94, 124, 113, 90)
+        BuffGraphics.DrawRectangle(pn, 94, 124, 113, 90)
         ' Inset by one pixel so the fill leaves the border drawn above intact.
-        RbuffAttr.FillRectangle(sb, 95, 125, 112, 89)
+        BuffGraphics.FillRectangle(sb, 95, 125, 112, 89)
         ' These lines split the box into three rows, matching SymbolsPictureBox at y 130,
         ' ValueLabel at y 162 and UnitsPictureBox at y 189.
-        RbuffAttr.DrawLine(pn, 94, 154, 207, 154)
-        RbuffAttr.DrawLine(pn, 94, 184, 207, 184)
-        RbuffAttr.DrawLine(pn, 94, 126, 94, 214)
+        BuffGraphics.DrawLine(pn, 94, 154, 207, 154)
+        BuffGraphics.DrawLine(pn, 94, 184, 207, 184)
+        BuffGraphics.DrawLine(pn, 94, 126, 94, 214)
 
         'draws constants image on main image
-        RactAttr.DrawImage(BmpBuff, 0, 0)
-        RbuffAttr.Dispose()
-        RactAttr.Dispose()
+        ActGraphics.DrawImage(BmpBuff, 0, 0)
+        BuffGraphics.Dispose()
+        ActGraphics.Dispose()
 
         ' Returns the main form's bitmap itself, so MainPictureBox shows the same object the main
         ' form holds.
@@ -91,8 +91,8 @@ Public Class ConstantsForm
         ' Only this bitmap was created here, so only it is disposed.
         BmpConstantBack.Dispose()
         RCopy = New System.Drawing.Rectangle
-        RactAttr = Nothing
-        RbuffAttr = Nothing
+        ActGraphics = Nothing
+        BuffGraphics = Nothing
         sb.Dispose()
         ' Pen and brush are created once with the form, so ComposeImage cannot run again after
         ' this.
