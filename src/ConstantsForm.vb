@@ -3,8 +3,8 @@ Option Explicit On
 Public Class ConstantsForm
 
     Private ImgAttr As Imaging.ImageAttributes
-    Private RactAttr As Graphics
-    Private RbuffAttr As Graphics
+    Private ActGraphics As Graphics
+    Private BuffGraphics As Graphics
 
     Private BmpAct As Bitmap
     Private BmpBuff As Bitmap
@@ -51,33 +51,33 @@ Public Class ConstantsForm
 
     Public Function ComposeImage() As System.Drawing.Image
 
-        RbuffAttr = Graphics.FromImage(BmpBuff)
-        RactAttr = Graphics.FromImage(BmpAct)
+        BuffGraphics = Graphics.FromImage(BmpBuff)
+        ActGraphics = Graphics.FromImage(BmpAct)
 
         'draws background
-        RbuffAttr.DrawImage(BmpBack, 0, 0)
+        BuffGraphics.DrawImage(BmpBack, 0, 0)
 
         'draws constant image
         RCopy.X = 0
         RCopy.Y = 0
         RCopy.Width = BmpConstantBack.Width
         RCopy.Height = BmpConstantBack.Height
-        RbuffAttr.DrawImage(BmpConstantBack, RCopy, 0, 0, RCopy.Width, RCopy.Height, GraphicsUnit.Pixel, ImgAttr)
+        BuffGraphics.DrawImage(BmpConstantBack, RCopy, 0, 0, RCopy.Width, RCopy.Height, GraphicsUnit.Pixel, ImgAttr)
 
         'draw border/shades
-        RbuffAttr.DrawRectangle(pn, 94, 124, 113, 90)
+        BuffGraphics.DrawRectangle(pn, 94, 124, 113, 90)
         ' Inset by one pixel so the fill leaves the border drawn above intact.
-        RbuffAttr.FillRectangle(sb, 95, 125, 112, 89)
+        BuffGraphics.FillRectangle(sb, 95, 125, 112, 89)
         ' These lines split the box into three rows, matching SymbolsPictureBox at y 130,
         ' ValueLabel at y 162 and UnitsPictureBox at y 189.
-        RbuffAttr.DrawLine(pn, 94, 154, 207, 154)
-        RbuffAttr.DrawLine(pn, 94, 184, 207, 184)
-        RbuffAttr.DrawLine(pn, 94, 126, 94, 214)
+        BuffGraphics.DrawLine(pn, 94, 154, 207, 154)
+        BuffGraphics.DrawLine(pn, 94, 184, 207, 184)
+        BuffGraphics.DrawLine(pn, 94, 126, 94, 214)
 
         'draws constants image on main image
-        RactAttr.DrawImage(BmpBuff, 0, 0)
-        RbuffAttr.Dispose()
-        RactAttr.Dispose()
+        ActGraphics.DrawImage(BmpBuff, 0, 0)
+        BuffGraphics.Dispose()
+        ActGraphics.Dispose()
 
         ' Returns the main form's bitmap itself, so MainPictureBox shows the same object the main
         ' form holds.
@@ -91,8 +91,8 @@ Public Class ConstantsForm
         ' Only this bitmap was created here, so only it is disposed.
         BmpConstantBack.Dispose()
         RCopy = New System.Drawing.Rectangle
-        RactAttr = Nothing
-        RbuffAttr = Nothing
+        ActGraphics = Nothing
+        BuffGraphics = Nothing
         sb.Dispose()
         ' Pen and brush are created once with the form, so ComposeImage cannot run again after
         ' this.
@@ -237,48 +237,48 @@ Public Class ConstantsForm
 
     Private Sub SpecificComboBox_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles SpecificComboBox.SelectedIndexChanged
 
-        Dim SPC As Integer
         Dim TypeNo As Integer
+        Dim SpecificNo As Integer
         Dim SymbolImage As Integer
         Dim UnitImage As Integer
 
-        SPC = TypeComboBox.SelectedIndex
-        TypeNo = SpecificComboBox.SelectedIndex
+        TypeNo = TypeComboBox.SelectedIndex
+        SpecificNo = SpecificComboBox.SelectedIndex
 
         ' Symbol and unit pictures are indexed across all categories. Symbols run 0-9 general,
         ' 10-28 atomic, 29-34 physical chemistry. Units run 0-9 general, 10-24 atomic and 26-31
         ' physical chemistry, with 32 shared by the dimensionless ratios.
-        If SPC = 0 And TypeNo >= 0 And TypeNo <= 9 Then
-            SymbolImage = TypeNo
-            UnitImage = TypeNo
+        If TypeNo = 0 And SpecificNo >= 0 And SpecificNo <= 9 Then
+            SymbolImage = SpecificNo
+            UnitImage = SpecificNo
         End If
 
-        If SPC = 1 And TypeNo >= 0 And TypeNo <= 14 Then
-            SymbolImage = TypeNo + 10
-            UnitImage = TypeNo + 10
+        If TypeNo = 1 And SpecificNo >= 0 And SpecificNo <= 14 Then
+            SymbolImage = SpecificNo + 10
+            UnitImage = SpecificNo + 10
         End If
 
-        If SPC = 1 And TypeNo = 15 Then
-            SymbolImage = TypeNo + 10
+        If TypeNo = 1 And SpecificNo = 15 Then
+            SymbolImage = SpecificNo + 10
             UnitImage = 32
         End If
 
         ' The electron-proton ratio carries a power of ten, so it gets its own unit picture. For
-        ' example TypeNo 16 gives symbol 26 and unit 25.
-        If SPC = 1 And TypeNo = 16 Then
-            SymbolImage = TypeNo + 10
-            UnitImage = TypeNo + 9
+        ' example SpecificNo 16 gives symbol 26 and unit 25.
+        If TypeNo = 1 And SpecificNo = 16 Then
+            SymbolImage = SpecificNo + 10
+            UnitImage = SpecificNo + 9
         End If
 
-        If SPC = 1 And TypeNo >= 17 And TypeNo <= 18 Then
-            SymbolImage = TypeNo + 10
+        If TypeNo = 1 And SpecificNo >= 17 And SpecificNo <= 18 Then
+            SymbolImage = SpecificNo + 10
             UnitImage = 32
         End If
 
-        ' For example Avogadro (TypeNo 0) gives symbol 29 and unit 26.
-        If SPC = 2 And TypeNo >= 0 And TypeNo <= 5 Then
-            SymbolImage = TypeNo + 29
-            UnitImage = TypeNo + 26
+        ' For example Avogadro (SpecificNo 0) gives symbol 29 and unit 26.
+        If TypeNo = 2 And SpecificNo >= 0 And SpecificNo <= 5 Then
+            SymbolImage = SpecificNo + 29
+            UnitImage = SpecificNo + 26
         End If
 
         'If value is already calculated then change values accordingly
@@ -286,7 +286,7 @@ Public Class ConstantsForm
             ' Only the first "." becomes the locale separator, so "6.6260755(40)" keeps its
             ' bracketed uncertainty. This runs only after Load has filled the array. During Load
             ' the label keeps its designer text "299792458", which equals Constants(0, 0).
-            ValueLabel.Text = Replace(Constants(SPC, TypeNo), ".", RegistrationModule.GetLocaleSeparator(), 1)
+            ValueLabel.Text = Replace(Constants(TypeNo, SpecificNo), ".", RegistrationModule.GetLocaleSeparator(), 1)
         End If
 
         'Change images in pictureboxes

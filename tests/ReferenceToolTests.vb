@@ -149,8 +149,8 @@ Public Class TrendTests
             Assert.False(GetField(f, "bDraw"))
             Mouse(f.PlotBox, "OnMouseUp", 210, 210)
             Assert.True(GetField(f, "bDraw"))
-            Assert.Equal(New Double() {1, 3, 4, 5, 6, 7, 8, 9, 11}, Points(Of Double)(f, "fY"))
-            Assert.Equal(New Double() {25, 145, 105, 85, 70, 65, 60, 50, 180}, Points(Of Double)(f, "fScale"))
+            Assert.Equal(New Double() {1, 3, 4, 5, 6, 7, 8, 9, 11}, Points(Of Double)(f, "fNumber"))
+            Assert.Equal(New Double() {25, 145, 105, 85, 70, 65, 60, 50, 180}, Points(Of Double)(f, "fValue"))
             Assert.Equal(New Integer() {10, 54, 76, 98, 120, 142, 164, 186, 230}, Points(Of Integer)(f, "lX"))
             Assert.Equal(New Integer() {190, 51, 97, 120, 138, 144, 149, 161, 10}, Points(Of Integer)(f, "lY"))
             Assert.Same(main.objDisplayBitmap, f.PlotBox.Image)
@@ -260,7 +260,7 @@ Public Class OrganicChartTests
         Try
             Assert.False(main.Visible)
             Assert.Same(main.objDisplayBitmap, f.MainPicture.Image)
-            Assert.Equal(f.MainPicture.Size, CType(GetField(f, "abitmapmain"), Bitmap).Size)
+            Assert.Equal(f.MainPicture.Size, CType(GetField(f, "chartBitmap"), Bitmap).Size)
             f.Close()
             Assert.True(main.Visible)
         Finally
@@ -276,12 +276,12 @@ Public Class OrganicChartTests
         Dim f As ChemRef.FunctionalGroupsForm = Application.OpenForms(Application.OpenForms.Count - 1)
         Try
             Assert.False(main.Visible)
-            Assert.Equal(0, CType(GetField(f, "destRect_graphics"), Rectangle).Y)
+            Assert.Equal(0, CType(GetField(f, "drawRect"), Rectangle).Y)
             ' The scroll bar's last value brings the chart's bottom edge to the picture's.
-            Dim chart As Bitmap = GetField(f, "abitmapmain")
+            Dim chart As Bitmap = GetField(f, "chartBitmap")
             Dim bar As VScrollBar = f.PageScrollBar
             bar.Value = bar.Maximum - bar.LargeChange + 1
-            Assert.Equal(f.MainPicture.Height - chart.Height, CType(GetField(f, "destRect_graphics"), Rectangle).Y)
+            Assert.Equal(f.MainPicture.Height - chart.Height, CType(GetField(f, "drawRect"), Rectangle).Y)
             Assert.Same(main.objDisplayBitmap, f.MainPicture.Image)
             f.Close()
             Assert.True(main.Visible)
