@@ -307,7 +307,7 @@ Partial Public Class Main
         Loaded = True
     End Sub
 
-    Private Sub PictureBox2_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picMain.MouseDown
+    Private Sub picMain_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picMain.MouseDown
 
         Dim x As Integer
 
