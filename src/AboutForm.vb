@@ -54,7 +54,7 @@ Public Class AboutForm
     ''' <summary>
     ''' The atom positions must be set here before the timer's first tick draws them.
     ''' </summary>
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub AboutForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
 
         'First of all, we have to create a new picture that we can draw on.
         PictureImage = New System.Drawing.Bitmap(60, 60)
@@ -85,7 +85,7 @@ Public Class AboutForm
 
     End Sub
 
-    Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OkButton.Click
+    Private Sub OkButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OkButton.Click
         Me.Close()
     End Sub
 
@@ -93,7 +93,7 @@ Public Class AboutForm
     ''' The form has no border style, so the outline is drawn here. The width and height are reduced
     ''' by 1 because DrawRectangle covers one pixel more than its size.
     ''' </summary>
-    Private Sub Form1_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
+    Private Sub AboutForm_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
         'This procedure only draws the outline of the form, nothing else, so it is a bit simple
 
         'Set the drawing color to black and draw a 'rectangle', but it will essentially be a square
@@ -104,7 +104,7 @@ Public Class AboutForm
 
     End Sub
 
-    Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RefreshTimer.Tick
+    Private Sub RefreshTimer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RefreshTimer.Tick
 
         'We will change the orientation of the methane molecule (by rotating it in time).
 
@@ -345,7 +345,7 @@ Public Class AboutForm
 
 #End Region
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RegisterButton.Click
+    Private Sub RegisterButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RegisterButton.Click
         ' With no registry text, the button returns without any message.
         If (RegistrationModule.CleanRegistryText() = "") Then Exit Sub
         ' An already registered copy only gets the information box and is never checked again.
