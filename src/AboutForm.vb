@@ -360,8 +360,8 @@ Public Class AboutForm
         ' Plain string equality, so the entry must match the computed code character for
         ' character.
         If (RegistrationTextBox.Text = RegistrationModule.ComputeRegistrationCode()) Then
-            ' The licence line is comma-separated in this order: code, the three parsed values,
-            ' then the parsed text.
+            ' The licence line is comma-separated in this order: code, UseSignificantDigits,
+            ' CaseInsensitive, ShowTrendLabels, then ImagePath.
             RegistrationModule.WriteLicenseFile(RegistrationModule.ComputeRegistrationCode() + "," + RegistrationModule.UseSignificantDigits.ToString + "," + RegistrationModule.CaseInsensitive.ToString + "," + RegistrationModule.ShowTrendLabels.ToString + "," + RegistrationModule.ImagePath)
             MsgBox(MessageLookup.GetMessage(13), MsgBoxStyle.Information, MessageLookup.GetMessage(14))
             ' After a successful write the form closes, the shared forms are released, and the
