@@ -21,9 +21,9 @@ Public Class AboutForm
     End Structure
 
     'The positions of all 5 nuclei (=the atoms)
-    Private cnucH1 As Vector3D 'position of the first H (hydrogen)
-    Private cnucH2 As Vector3D 'position of the second H
     Private cnucC As Vector3D 'position of the C (carbon)
+    Private cnucH2 As Vector3D 'position of the second H
+    Private cnucH1 As Vector3D 'position of the first H (hydrogen)
     Private cnucH3 As Vector3D 'position of the third H
     Private cnucH4 As Vector3D 'position of the fourth H
     ''' <summary>
@@ -66,12 +66,12 @@ Public Class AboutForm
 
         'Next, we give the positions of all 5 atoms. The positions are only numbers and imply no 
         'measurements.
-        cnucH1.X = 0 : cnucH1.Y = 0 : cnucH1.Z = 0
+        cnucC.X = 0 : cnucC.Y = 0 : cnucC.Z = 0
         cnucH2.X = -20 : cnucH2.Y = 0 : cnucH2.Z = 0
-        ' Each of the other four points lies 20 units from the first. For C, sqrt(6.66666² +
+        ' Each of the other four points lies 20 units from the first. For H1, sqrt(6.66666² +
         ' 18.85618²) ≈ sqrt(44.4 + 355.6) = 20. All bonds start at the first atom, and rotations
         ' about the origin keep these lengths, so the drawing never stretches.
-        cnucC.X = 6.66666 : cnucC.Y = -18.85618 : cnucC.Z = 0
+        cnucH1.X = 6.66666 : cnucH1.Y = -18.85618 : cnucH1.Z = 0
         cnucH3.X = 6.66666 : cnucH3.Y = 9.4281 : cnucH3.Z = 16.32994
         cnucH4.X = 6.66666 : cnucH4.Y = 9.4281 : cnucH4.Z = -16.32994
 
@@ -189,7 +189,7 @@ Public Class AboutForm
         TempGraphics.Clear(Color.White)
 
         'Draw the new positions taking the rotation into account
-        TempNuc2 = YRotation(cnucH1, iangle) 'calculate the new positions
+        TempNuc2 = YRotation(cnucC, iangle) 'calculate the new positions
         TempNuc1 = TempNuc2
         ' Screen x comes from Y and screen y from X, so the picture shows the Y-X plane with Z as
         ' depth. With the 8x8 circle, the first atom's centre lands at (30, 32) in the 60x60
@@ -207,8 +207,8 @@ Public Class AboutForm
         TempGraphics.DrawLine(PaintPen, CInt(TempNuc1.Y + offsetx + 4), CInt(TempNuc1.X + offsety + 4), CInt(TempNuc2.Y + offsetx + 4), CInt(TempNuc2.X + offsety + 4))
         TempGraphics.FillEllipse(PaintBrush2, CInt(TempNuc2.Y + offsetx), CInt(TempNuc2.X + offsety), 8, 8)
 
-        TempNuc2 = YRotation(cnucC, iangle)
-        cnucC = TempNuc2
+        TempNuc2 = YRotation(cnucH1, iangle)
+        cnucH1 = TempNuc2
         TempGraphics.DrawLine(PaintPen, CInt(TempNuc1.Y + offsetx + 4), CInt(TempNuc1.X + offsety + 4), CInt(TempNuc2.Y + offsetx + 4), CInt(TempNuc2.X + offsety + 4))
         TempGraphics.FillEllipse(PaintBrush2, CInt(TempNuc2.Y + offsetx), CInt(TempNuc2.X + offsety), 8, 8)
 
@@ -256,7 +256,7 @@ Public Class AboutForm
         TempGraphics.Clear(Color.White)
 
         'Draw the new positions taking the rotation into account
-        TempNuc2 = XRotation(cnucH1, iangle) 'calculate the new positions
+        TempNuc2 = XRotation(cnucC, iangle) 'calculate the new positions
         TempNuc1 = TempNuc2
         TempGraphics.FillEllipse(PaintBrush1, CInt(TempNuc2.Y + offsetx), CInt(TempNuc2.X + offsety), 8, 8) 'draw the circle
 
@@ -266,8 +266,8 @@ Public Class AboutForm
         TempGraphics.DrawLine(PaintPen, CInt(TempNuc1.Y + offsetx + 4), CInt(TempNuc1.X + offsety + 4), CInt(TempNuc2.Y + offsetx + 4), CInt(TempNuc2.X + offsety + 4))
         TempGraphics.FillEllipse(PaintBrush2, CInt(TempNuc2.Y + offsetx), CInt(TempNuc2.X + offsety), 8, 8)
 
-        TempNuc2 = XRotation(cnucC, iangle)
-        cnucC = TempNuc2
+        TempNuc2 = XRotation(cnucH1, iangle)
+        cnucH1 = TempNuc2
         TempGraphics.DrawLine(PaintPen, CInt(TempNuc1.Y + offsetx + 4), CInt(TempNuc1.X + offsety + 4), CInt(TempNuc2.Y + offsetx + 4), CInt(TempNuc2.X + offsety + 4))
         TempGraphics.FillEllipse(PaintBrush2, CInt(TempNuc2.Y + offsetx), CInt(TempNuc2.X + offsety), 8, 8)
 
@@ -308,7 +308,7 @@ Public Class AboutForm
         TempGraphics.Clear(Color.White)
 
         'Draw the new positions taking the z axis rotation into account
-        TempNuc2 = ZRotation(cnucH1, iangle) 'calculate the new positions
+        TempNuc2 = ZRotation(cnucC, iangle) 'calculate the new positions
         TempNuc1 = TempNuc2
         TempGraphics.FillEllipse(PaintBrush1, CInt(TempNuc2.Y + offsetx), CInt(TempNuc2.X + offsety), 8, 8) 'draw the circle
 
@@ -318,8 +318,8 @@ Public Class AboutForm
         TempGraphics.DrawLine(PaintPen, CInt(TempNuc1.Y + offsetx + 4), CInt(TempNuc1.X + offsety + 4), CInt(TempNuc2.Y + offsetx + 4), CInt(TempNuc2.X + offsety + 4))
         TempGraphics.FillEllipse(PaintBrush2, CInt(TempNuc2.Y + offsetx), CInt(TempNuc2.X + offsety), 8, 8)
 
-        TempNuc2 = ZRotation(cnucC, iangle)
-        cnucC = TempNuc2
+        TempNuc2 = ZRotation(cnucH1, iangle)
+        cnucH1 = TempNuc2
         TempGraphics.DrawLine(PaintPen, CInt(TempNuc1.Y + offsetx + 4), CInt(TempNuc1.X + offsety + 4), CInt(TempNuc2.Y + offsetx + 4), CInt(TempNuc2.X + offsety + 4))
         TempGraphics.FillEllipse(PaintBrush2, CInt(TempNuc2.Y + offsetx), CInt(TempNuc2.X + offsety), 8, 8)
 
