@@ -22,7 +22,7 @@ Partial Public Class About
     Friend WithEvents Label2 As System.Windows.Forms.Label
     Friend WithEvents Label3 As System.Windows.Forms.Label
     Friend WithEvents lblCool As System.Windows.Forms.Label
-    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents btnRegister As System.Windows.Forms.Button
     Friend WithEvents txtCool As System.Windows.Forms.TextBox
 
     'NOTE: The following procedure is required by the Windows Form Designer
@@ -38,7 +38,7 @@ Partial Public Class About
         Me.Label3 = New System.Windows.Forms.Label
         Me.lblCool = New System.Windows.Forms.Label
         Me.txtCool = New System.Windows.Forms.TextBox
-        Me.Button1 = New System.Windows.Forms.Button
+        Me.btnRegister = New System.Windows.Forms.Button
         '
         'btnOK
         '
@@ -93,18 +93,18 @@ Partial Public Class About
         Me.txtCool.Size = New System.Drawing.Size(95, 21)
         Me.txtCool.Text = ""
         '
-        'Button1
+        'btnRegister
         '
-        Me.Button1.Font = New System.Drawing.Font("SimSun", 8.25!, System.Drawing.FontStyle.Regular)
-        Me.Button1.Location = New System.Drawing.Point(107, 138)
-        Me.Button1.Size = New System.Drawing.Size(55, 21)
-        Me.Button1.Text = "REGISTER"
+        Me.btnRegister.Font = New System.Drawing.Font("SimSun", 8.25!, System.Drawing.FontStyle.Regular)
+        Me.btnRegister.Location = New System.Drawing.Point(107, 138)
+        Me.btnRegister.Size = New System.Drawing.Size(55, 21)
+        Me.btnRegister.Text = "REGISTER"
         '
         'About
         '
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
         Me.ClientSize = New System.Drawing.Size(220, 168)
-        Me.Controls.Add(Me.Button1)
+        Me.Controls.Add(Me.btnRegister)
         Me.Controls.Add(Me.txtCool)
         Me.Controls.Add(Me.lblCool)
         Me.Controls.Add(Me.Label3)

@@ -318,7 +318,7 @@ Partial Public Class About
         Public z As Double
     End Structure
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+    Private Sub btnRegister_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRegister.Click
         ' With no stored short user name, the click does nothing and shows no message.
         If RegistrationModule.CleanRegistryText = "" Then
             Exit Sub

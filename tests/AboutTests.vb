@@ -34,7 +34,7 @@ Public Class AboutTests
                                                       End Sub
                                guard.Start()
                                about.txtCool.Text = "12345"
-                               about.Button1.PerformClick()
+                               about.btnRegister.PerformClick()
                                guard.Dispose()
                                about.btnOK.PerformClick()
                            End Sub
