@@ -21,7 +21,7 @@ Partial Public Class About
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents Label2 As System.Windows.Forms.Label
     Friend WithEvents Label3 As System.Windows.Forms.Label
-    Friend WithEvents lblCool As System.Windows.Forms.Label
+    Friend WithEvents lblRegisteredTo As System.Windows.Forms.Label
     Friend WithEvents btnRegister As System.Windows.Forms.Button
     Friend WithEvents txtCool As System.Windows.Forms.TextBox
 
@@ -36,7 +36,7 @@ Partial Public Class About
         Me.Label1 = New System.Windows.Forms.Label
         Me.Label2 = New System.Windows.Forms.Label
         Me.Label3 = New System.Windows.Forms.Label
-        Me.lblCool = New System.Windows.Forms.Label
+        Me.lblRegisteredTo = New System.Windows.Forms.Label
         Me.txtCool = New System.Windows.Forms.TextBox
         Me.btnRegister = New System.Windows.Forms.Button
         '
@@ -80,11 +80,11 @@ Partial Public Class About
         Me.Label3.Text = "ChemRef Advanced 3.4"
         Me.Label3.TextAlign = System.Drawing.ContentAlignment.TopCenter
         '
-        'lblCool
+        'lblRegisteredTo
         '
-        Me.lblCool.Location = New System.Drawing.Point(8, 64)
-        Me.lblCool.Size = New System.Drawing.Size(208, 16)
-        Me.lblCool.Text = "Registered to : "
+        Me.lblRegisteredTo.Location = New System.Drawing.Point(8, 64)
+        Me.lblRegisteredTo.Size = New System.Drawing.Size(208, 16)
+        Me.lblRegisteredTo.Text = "Registered to : "
         '
         'txtCool
         '
@@ -106,7 +106,7 @@ Partial Public Class About
         Me.ClientSize = New System.Drawing.Size(220, 168)
         Me.Controls.Add(Me.btnRegister)
         Me.Controls.Add(Me.txtCool)
-        Me.Controls.Add(Me.lblCool)
+        Me.Controls.Add(Me.lblRegisteredTo)
         Me.Controls.Add(Me.Label3)
         Me.Controls.Add(Me.Label2)
         Me.Controls.Add(Me.Label1)

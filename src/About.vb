@@ -73,8 +73,8 @@ Partial Public Class About
         P5.z = -16.32994
 
         If RegistrationModule.StatusCode = 17 = True Then
-            lblCool.Text = "Registered to : " & RegistrationModule.CleanRegistryText()
-        Else : lblCool.Text = "Unregistered!"
+            lblRegisteredTo.Text = "Registered to : " & RegistrationModule.CleanRegistryText()
+        Else : lblRegisteredTo.Text = "Unregistered!"
         End If
     End Sub
 

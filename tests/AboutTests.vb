@@ -13,7 +13,7 @@ Public Class AboutTests
                                about = Application.OpenForms.OfType(Of ChemRef.About)().FirstOrDefault()
                                If about Is Nothing OrElse about.picMethane.Image Is Nothing Then Return
                                t.Stop()
-                               label = about.lblCool.Text
+                               label = about.lblRegisteredTo.Text
                                Dim first As New Bitmap(about.picMethane.Image)
                                Dim until As Date = Now.AddMilliseconds(600)
                                While Now < until
