@@ -13,6 +13,4 @@ Partial Public Class SplashForm
     Private Sub SplashForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.WindowState = FormWindowState.Maximized
     End Sub
-
-    Dim intStep As Integer
 End Class
