@@ -221,18 +221,18 @@ Module RegistrationModule
     Public Function GetLocaleSeparator() As String
         Dim sres As String
 
-        Dim temp, temp_0 As String
+        Dim temp, decimalSeparator As String
         temp = "@@@@@@@@@@"
 
         GetLocaleInfo(0, LOCALE_SDECIMAL, temp, 10)
         Dim i As Integer
         i = 1
         While Mid$(temp, i, 1) <> "@" And i <= Len(temp)
-            temp_0 = temp_0 & Mid$(temp, i, 1)
+            decimalSeparator = decimalSeparator & Mid$(temp, i, 1)
             i = i + 1
         End While
 
-        Return temp_0.Substring(0, 1)
+        Return decimalSeparator.Substring(0, 1)
 
 
     End Function
