@@ -289,8 +289,7 @@ Module RegistrationModule
     End Function
     Public Function LoadIcon(ByVal iconName As String) As Icon
         Dim a As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
-        Dim i As New System.Drawing.Icon(a.GetManifestResourceStream(a.GetName.Name & "." & iconName & ".ico"))
-        Return i
+        Return New System.Drawing.Icon(a.GetManifestResourceStream(a.GetName.Name & "." & iconName & ".ico"))
     End Function
     Public Function AngleBetweenVectors(ByVal x1 As Double, ByVal y1 As Double, ByVal z1 As Double, ByVal x2 As Double, ByVal y2 As Double, ByVal z2 As Double) As Double
         Dim r1 As Double
