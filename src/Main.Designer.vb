@@ -4,7 +4,7 @@ Partial Public Class Main
     Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
         MyBase.Dispose(disposing)
     End Sub
-    Friend WithEvents MenuItem1 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuReference As System.Windows.Forms.MenuItem
     Friend WithEvents MainMenu1 As System.Windows.Forms.MainMenu
     Friend WithEvents MenuItem3 As System.Windows.Forms.MenuItem
     Friend WithEvents mnuPhysConst As System.Windows.Forms.MenuItem
@@ -12,20 +12,20 @@ Partial Public Class Main
     Friend WithEvents mnuOrganicGroups As System.Windows.Forms.MenuItem
     Friend WithEvents lstNames As System.Windows.Forms.ListBox
     Friend WithEvents lstSymbols As System.Windows.Forms.ListBox
-    Friend WithEvents MenuItem9 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuHelp As System.Windows.Forms.MenuItem
     Friend WithEvents mnuHelpHelp As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem11 As System.Windows.Forms.MenuItem
     Friend WithEvents mnuHelpAbout As System.Windows.Forms.MenuItem
     Friend WithEvents InputPanel1 As Microsoft.WindowsCE.Forms.InputPanel
     Friend WithEvents picMain As System.Windows.Forms.PictureBox
     Friend WithEvents OpenFileDialog1 As System.Windows.Forms.OpenFileDialog
-    Friend WithEvents MenuItem5 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuTools As System.Windows.Forms.MenuItem
     Friend WithEvents mnuMolCalculator As System.Windows.Forms.MenuItem
     Friend WithEvents mnuUnit As System.Windows.Forms.MenuItem
     Friend WithEvents mnuMolMassConv As System.Windows.Forms.MenuItem
     Friend WithEvents mnuSolution As System.Windows.Forms.MenuItem
     Friend WithEvents mnuTrending As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem2 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuOptions As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem4 As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem10 As System.Windows.Forms.MenuItem
     Friend WithEvents mnuDefault1 As System.Windows.Forms.MenuItem
@@ -42,13 +42,13 @@ Partial Public Class Main
     'Do not modify it using the code editor.
     Private Sub InitializeComponent()
         Me.MainMenu1 = New System.Windows.Forms.MainMenu
-        Me.MenuItem1 = New System.Windows.Forms.MenuItem
+        Me.mnuReference = New System.Windows.Forms.MenuItem
         Me.mnuCrystal = New System.Windows.Forms.MenuItem
         Me.MenuItem3 = New System.Windows.Forms.MenuItem
         Me.mnuOrganicClasses = New System.Windows.Forms.MenuItem
         Me.mnuOrganicGroups = New System.Windows.Forms.MenuItem
         Me.mnuPhysConst = New System.Windows.Forms.MenuItem
-        Me.MenuItem5 = New System.Windows.Forms.MenuItem
+        Me.mnuTools = New System.Windows.Forms.MenuItem
         Me.mnuMolCalculator = New System.Windows.Forms.MenuItem
         Me.mnuMolAnalyse = New System.Windows.Forms.MenuItem
         Me.MenuItem7 = New System.Windows.Forms.MenuItem
@@ -57,14 +57,14 @@ Partial Public Class Main
         Me.mnuMolMassConv = New System.Windows.Forms.MenuItem
         Me.mnuSolution = New System.Windows.Forms.MenuItem
         Me.mnuTrending = New System.Windows.Forms.MenuItem
-        Me.MenuItem2 = New System.Windows.Forms.MenuItem
+        Me.mnuOptions = New System.Windows.Forms.MenuItem
         Me.MenuItem4 = New System.Windows.Forms.MenuItem
         Me.mnuDefault1 = New System.Windows.Forms.MenuItem
         Me.mnuDefault2 = New System.Windows.Forms.MenuItem
         Me.mnuDefault3 = New System.Windows.Forms.MenuItem
         Me.MenuItem10 = New System.Windows.Forms.MenuItem
         Me.mnuBackGround = New System.Windows.Forms.MenuItem
-        Me.MenuItem9 = New System.Windows.Forms.MenuItem
+        Me.mnuHelp = New System.Windows.Forms.MenuItem
         Me.mnuHelpHelp = New System.Windows.Forms.MenuItem
         Me.MenuItem11 = New System.Windows.Forms.MenuItem
         Me.mnuHelpAbout = New System.Windows.Forms.MenuItem
@@ -76,19 +76,19 @@ Partial Public Class Main
         '
         'MainMenu1
         '
-        Me.MainMenu1.MenuItems.Add(Me.MenuItem1)
-        Me.MainMenu1.MenuItems.Add(Me.MenuItem5)
-        Me.MainMenu1.MenuItems.Add(Me.MenuItem2)
-        Me.MainMenu1.MenuItems.Add(Me.MenuItem9)
+        Me.MainMenu1.MenuItems.Add(Me.mnuReference)
+        Me.MainMenu1.MenuItems.Add(Me.mnuTools)
+        Me.MainMenu1.MenuItems.Add(Me.mnuOptions)
+        Me.MainMenu1.MenuItems.Add(Me.mnuHelp)
         '
-        'MenuItem1
+        'mnuReference
         '
-        Me.MenuItem1.MenuItems.Add(Me.mnuCrystal)
-        Me.MenuItem1.MenuItems.Add(Me.MenuItem3)
-        Me.MenuItem1.MenuItems.Add(Me.mnuOrganicClasses)
-        Me.MenuItem1.MenuItems.Add(Me.mnuOrganicGroups)
-        Me.MenuItem1.MenuItems.Add(Me.mnuPhysConst)
-        Me.MenuItem1.Text = "Reference"
+        Me.mnuReference.MenuItems.Add(Me.mnuCrystal)
+        Me.mnuReference.MenuItems.Add(Me.MenuItem3)
+        Me.mnuReference.MenuItems.Add(Me.mnuOrganicClasses)
+        Me.mnuReference.MenuItems.Add(Me.mnuOrganicGroups)
+        Me.mnuReference.MenuItems.Add(Me.mnuPhysConst)
+        Me.mnuReference.Text = "Reference"
         '
         'mnuCrystal
         '
@@ -110,17 +110,17 @@ Partial Public Class Main
         '
         Me.mnuPhysConst.Text = "Physical Constants"
         '
-        'MenuItem5
+        'mnuTools
         '
-        Me.MenuItem5.MenuItems.Add(Me.mnuMolCalculator)
-        Me.MenuItem5.MenuItems.Add(Me.mnuMolAnalyse)
-        Me.MenuItem5.MenuItems.Add(Me.MenuItem7)
-        Me.MenuItem5.MenuItems.Add(Me.mnuUnit)
-        Me.MenuItem5.MenuItems.Add(Me.MenuItem6)
-        Me.MenuItem5.MenuItems.Add(Me.mnuMolMassConv)
-        Me.MenuItem5.MenuItems.Add(Me.mnuSolution)
-        Me.MenuItem5.MenuItems.Add(Me.mnuTrending)
-        Me.MenuItem5.Text = "Tools"
+        Me.mnuTools.MenuItems.Add(Me.mnuMolCalculator)
+        Me.mnuTools.MenuItems.Add(Me.mnuMolAnalyse)
+        Me.mnuTools.MenuItems.Add(Me.MenuItem7)
+        Me.mnuTools.MenuItems.Add(Me.mnuUnit)
+        Me.mnuTools.MenuItems.Add(Me.MenuItem6)
+        Me.mnuTools.MenuItems.Add(Me.mnuMolMassConv)
+        Me.mnuTools.MenuItems.Add(Me.mnuSolution)
+        Me.mnuTools.MenuItems.Add(Me.mnuTrending)
+        Me.mnuTools.Text = "Tools"
         '
         'mnuMolCalculator
         '
@@ -154,10 +154,10 @@ Partial Public Class Main
         '
         Me.mnuTrending.Text = "Periodic Trend Analysis"
         '
-        'MenuItem2
+        'mnuOptions
         '
-        Me.MenuItem2.MenuItems.Add(Me.MenuItem4)
-        Me.MenuItem2.Text = "Options"
+        Me.mnuOptions.MenuItems.Add(Me.MenuItem4)
+        Me.mnuOptions.Text = "Options"
         '
         'MenuItem4
         '
@@ -188,12 +188,12 @@ Partial Public Class Main
         '
         Me.mnuBackGround.Text = "Load Background ..."
         '
-        'MenuItem9
+        'mnuHelp
         '
-        Me.MenuItem9.MenuItems.Add(Me.mnuHelpHelp)
-        Me.MenuItem9.MenuItems.Add(Me.MenuItem11)
-        Me.MenuItem9.MenuItems.Add(Me.mnuHelpAbout)
-        Me.MenuItem9.Text = "Help"
+        Me.mnuHelp.MenuItems.Add(Me.mnuHelpHelp)
+        Me.mnuHelp.MenuItems.Add(Me.MenuItem11)
+        Me.mnuHelp.MenuItems.Add(Me.mnuHelpAbout)
+        Me.mnuHelp.Text = "Help"
         '
         'mnuHelpHelp
         '
