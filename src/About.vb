@@ -73,8 +73,8 @@ Partial Public Class About
         P5.z = -16.32994
 
         If RegistrationModule.StatusCode = 17 = True Then
-            lblCool.Text = "Registered to : " & RegistrationModule.CleanRegistryText()
-        Else : lblCool.Text = "Unregistered!"
+            lblRegisteredTo.Text = "Registered to : " & RegistrationModule.CleanRegistryText()
+        Else : lblRegisteredTo.Text = "Unregistered!"
         End If
     End Sub
 
@@ -318,7 +318,7 @@ Partial Public Class About
         Public z As Double
     End Structure
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+    Private Sub btnRegister_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRegister.Click
         ' With no stored short user name, the click does nothing and shows no message.
         If RegistrationModule.CleanRegistryText = "" Then
             Exit Sub

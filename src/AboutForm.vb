@@ -21,9 +21,9 @@ Public Class AboutForm
     End Structure
 
     'The positions of all 5 nuclei (=the atoms)
-    Private cnucH1 As Vector3D 'position of the first H (hydrogen)
-    Private cnucH2 As Vector3D 'position of the second H
     Private cnucC As Vector3D 'position of the C (carbon)
+    Private cnucH2 As Vector3D 'position of the second H
+    Private cnucH1 As Vector3D 'position of the first H (hydrogen)
     Private cnucH3 As Vector3D 'position of the third H
     Private cnucH4 As Vector3D 'position of the fourth H
     ''' <summary>
@@ -54,7 +54,7 @@ Public Class AboutForm
     ''' <summary>
     ''' The atom positions must be set here before the timer's first tick draws them.
     ''' </summary>
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub AboutForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
 
         'First of all, we have to create a new picture that we can draw on.
         PictureImage = New System.Drawing.Bitmap(60, 60)
@@ -66,12 +66,12 @@ Public Class AboutForm
 
         'Next, we give the positions of all 5 atoms. The positions are only numbers and imply no 
         'measurements.
-        cnucH1.X = 0 : cnucH1.Y = 0 : cnucH1.Z = 0
+        cnucC.X = 0 : cnucC.Y = 0 : cnucC.Z = 0
         cnucH2.X = -20 : cnucH2.Y = 0 : cnucH2.Z = 0
-        ' Each of the other four points lies 20 units from the first. For C, sqrt(6.66666² +
+        ' Each of the other four points lies 20 units from the first. For H1, sqrt(6.66666² +
         ' 18.85618²) ≈ sqrt(44.4 + 355.6) = 20. All bonds start at the first atom, and rotations
         ' about the origin keep these lengths, so the drawing never stretches.
-        cnucC.X = 6.66666 : cnucC.Y = -18.85618 : cnucC.Z = 0
+        cnucH1.X = 6.66666 : cnucH1.Y = -18.85618 : cnucH1.Z = 0
         cnucH3.X = 6.66666 : cnucH3.Y = 9.4281 : cnucH3.Z = 16.32994
         cnucH4.X = 6.66666 : cnucH4.Y = 9.4281 : cnucH4.Z = -16.32994
 
@@ -85,7 +85,7 @@ Public Class AboutForm
 
     End Sub
 
-    Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OkButton.Click
+    Private Sub OkButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OkButton.Click
         Me.Close()
     End Sub
 
@@ -93,7 +93,7 @@ Public Class AboutForm
     ''' The form has no border style, so the outline is drawn here. The width and height are reduced
     ''' by 1 because DrawRectangle covers one pixel more than its size.
     ''' </summary>
-    Private Sub Form1_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
+    Private Sub AboutForm_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
         'This procedure only draws the outline of the form, nothing else, so it is a bit simple
 
         'Set the drawing color to black and draw a 'rectangle', but it will essentially be a square
@@ -104,7 +104,7 @@ Public Class AboutForm
 
     End Sub
 
-    Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RefreshTimer.Tick
+    Private Sub RefreshTimer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RefreshTimer.Tick
 
         'We will change the orientation of the methane molecule (by rotating it in time).
 
@@ -189,7 +189,7 @@ Public Class AboutForm
         TempGraphics.Clear(Color.White)
 
         'Draw the new positions taking the rotation into account
-        TempNuc2 = YRotation(cnucH1, iangle) 'calculate the new positions
+        TempNuc2 = YRotation(cnucC, iangle) 'calculate the new positions
         TempNuc1 = TempNuc2
         ' Screen x comes from Y and screen y from X, so the picture shows the Y-X plane with Z as
         ' depth. With the 8x8 circle, the first atom's centre lands at (30, 32) in the 60x60
@@ -207,8 +207,8 @@ Public Class AboutForm
         TempGraphics.DrawLine(PaintPen, CInt(TempNuc1.Y + offsetx + 4), CInt(TempNuc1.X + offsety + 4), CInt(TempNuc2.Y + offsetx + 4), CInt(TempNuc2.X + offsety + 4))
         TempGraphics.FillEllipse(PaintBrush2, CInt(TempNuc2.Y + offsetx), CInt(TempNuc2.X + offsety), 8, 8)
 
-        TempNuc2 = YRotation(cnucC, iangle)
-        cnucC = TempNuc2
+        TempNuc2 = YRotation(cnucH1, iangle)
+        cnucH1 = TempNuc2
         TempGraphics.DrawLine(PaintPen, CInt(TempNuc1.Y + offsetx + 4), CInt(TempNuc1.X + offsety + 4), CInt(TempNuc2.Y + offsetx + 4), CInt(TempNuc2.X + offsety + 4))
         TempGraphics.FillEllipse(PaintBrush2, CInt(TempNuc2.Y + offsetx), CInt(TempNuc2.X + offsety), 8, 8)
 
@@ -256,7 +256,7 @@ Public Class AboutForm
         TempGraphics.Clear(Color.White)
 
         'Draw the new positions taking the rotation into account
-        TempNuc2 = XRotation(cnucH1, iangle) 'calculate the new positions
+        TempNuc2 = XRotation(cnucC, iangle) 'calculate the new positions
         TempNuc1 = TempNuc2
         TempGraphics.FillEllipse(PaintBrush1, CInt(TempNuc2.Y + offsetx), CInt(TempNuc2.X + offsety), 8, 8) 'draw the circle
 
@@ -266,8 +266,8 @@ Public Class AboutForm
         TempGraphics.DrawLine(PaintPen, CInt(TempNuc1.Y + offsetx + 4), CInt(TempNuc1.X + offsety + 4), CInt(TempNuc2.Y + offsetx + 4), CInt(TempNuc2.X + offsety + 4))
         TempGraphics.FillEllipse(PaintBrush2, CInt(TempNuc2.Y + offsetx), CInt(TempNuc2.X + offsety), 8, 8)
 
-        TempNuc2 = XRotation(cnucC, iangle)
-        cnucC = TempNuc2
+        TempNuc2 = XRotation(cnucH1, iangle)
+        cnucH1 = TempNuc2
         TempGraphics.DrawLine(PaintPen, CInt(TempNuc1.Y + offsetx + 4), CInt(TempNuc1.X + offsety + 4), CInt(TempNuc2.Y + offsetx + 4), CInt(TempNuc2.X + offsety + 4))
         TempGraphics.FillEllipse(PaintBrush2, CInt(TempNuc2.Y + offsetx), CInt(TempNuc2.X + offsety), 8, 8)
 
@@ -308,7 +308,7 @@ Public Class AboutForm
         TempGraphics.Clear(Color.White)
 
         'Draw the new positions taking the z axis rotation into account
-        TempNuc2 = ZRotation(cnucH1, iangle) 'calculate the new positions
+        TempNuc2 = ZRotation(cnucC, iangle) 'calculate the new positions
         TempNuc1 = TempNuc2
         TempGraphics.FillEllipse(PaintBrush1, CInt(TempNuc2.Y + offsetx), CInt(TempNuc2.X + offsety), 8, 8) 'draw the circle
 
@@ -318,8 +318,8 @@ Public Class AboutForm
         TempGraphics.DrawLine(PaintPen, CInt(TempNuc1.Y + offsetx + 4), CInt(TempNuc1.X + offsety + 4), CInt(TempNuc2.Y + offsetx + 4), CInt(TempNuc2.X + offsety + 4))
         TempGraphics.FillEllipse(PaintBrush2, CInt(TempNuc2.Y + offsetx), CInt(TempNuc2.X + offsety), 8, 8)
 
-        TempNuc2 = ZRotation(cnucC, iangle)
-        cnucC = TempNuc2
+        TempNuc2 = ZRotation(cnucH1, iangle)
+        cnucH1 = TempNuc2
         TempGraphics.DrawLine(PaintPen, CInt(TempNuc1.Y + offsetx + 4), CInt(TempNuc1.X + offsety + 4), CInt(TempNuc2.Y + offsetx + 4), CInt(TempNuc2.X + offsety + 4))
         TempGraphics.FillEllipse(PaintBrush2, CInt(TempNuc2.Y + offsetx), CInt(TempNuc2.X + offsety), 8, 8)
 
@@ -345,7 +345,7 @@ Public Class AboutForm
 
 #End Region
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RegisterButton.Click
+    Private Sub RegisterButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RegisterButton.Click
         ' With no registry text, the button returns without any message.
         If (RegistrationModule.CleanRegistryText() = "") Then Exit Sub
         ' An already registered copy only gets the information box and is never checked again.
@@ -360,8 +360,8 @@ Public Class AboutForm
         ' Plain string equality, so the entry must match the computed code character for
         ' character.
         If (RegistrationTextBox.Text = RegistrationModule.ComputeRegistrationCode()) Then
-            ' The licence line is comma-separated in this order: code, the three parsed values,
-            ' then the parsed text.
+            ' The licence line is comma-separated in this order: code, UseSignificantDigits,
+            ' CaseInsensitive, ShowTrendLabels, then ImagePath.
             RegistrationModule.WriteLicenseFile(RegistrationModule.ComputeRegistrationCode() + "," + RegistrationModule.UseSignificantDigits.ToString + "," + RegistrationModule.CaseInsensitive.ToString + "," + RegistrationModule.ShowTrendLabels.ToString + "," + RegistrationModule.ImagePath)
             MsgBox(MessageLookup.GetMessage(13), MsgBoxStyle.Information, MessageLookup.GetMessage(14))
             ' After a successful write the form closes, the shared forms are released, and the
