@@ -92,7 +92,7 @@ Partial Public Class About
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
         ' Each tick turns the molecule a fixed 8 degrees about x, then by a random amount about y.
         CurrentAngle = 8
-        DoNextx()
+        DoNextX()
         Randomize()
         ' Rnd() is in [0,1), so Rnd() * 7 + 1 is in [1,8), and CInt rounds that to a whole angle
         ' from 1 to 8 degrees.
@@ -150,7 +150,7 @@ Partial Public Class About
 
     'Rotates the molecule about the x-axis, draws it on the back bitmap
     'and copies the back bitmap to the front
-    Private Function DoNextx() As Object
+    Private Function DoNextX() As Object
         Dim Temp As Pointdata
         Dim NewP1, NewP2, NewP3, NewP4, NewP5 As Pointdata
         Dim CenterX As Double
@@ -210,7 +210,7 @@ Partial Public Class About
     End Function
 
     ''' <summary>
-    ''' This is called after DoNextx in the same tick, so the frame it draws is the one left
+    ''' This is called after DoNextX in the same tick, so the frame it draws is the one left
     ''' showing.
     ''' </summary>
     Private Function DoNextY() As Object

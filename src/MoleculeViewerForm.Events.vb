@@ -500,7 +500,7 @@ Partial Public Class MoleculeViewerForm
 		If ee.Button Is CloseToolButton Then Close()
 
 
-		'Set Trans Modes
+		' Labels Button
 		If ee.Button Is LabelsToolButton Then
 			ClearSelection()
 
@@ -517,7 +517,7 @@ Partial Public Class MoleculeViewerForm
 		End If
 
 
-		' Show Axis
+		' Translate Button
 		If ee.Button Is TranslateToolButton Then
 			ClearSelection()
 			If RotateTimer.Enabled Then RotateTimer.Enabled = False

@@ -15,7 +15,7 @@ Partial Public Class MoleculeViewerForm
 		Dim cell(8) As Atom 'Coordinates of atoms in unit cell
 		Dim a As Double = 65 'Side length
         
-		Dim bcc_cell(13) As Atom
+		Dim FCC_cell(13) As Atom
 		Dim FCC_a As Double = 65
 		Dim hcp_cell(16) As Atom
 		Dim hcp_a As Double = 65
@@ -164,76 +164,76 @@ Partial Public Class MoleculeViewerForm
 		Next
 		
 		'------------------------
-		'Bcc CREATE
+		'Fcc CREATE
 		'------------------------
 		
-		bcc_cell(0).X = -(t45 * FCC_a)
-		bcc_cell(0).Y = -(t45 * FCC_a)
-		bcc_cell(0).Z = -(t45 * FCC_a)
+		FCC_cell(0).X = -(t45 * FCC_a)
+		FCC_cell(0).Y = -(t45 * FCC_a)
+		FCC_cell(0).Z = -(t45 * FCC_a)
 		
-		bcc_cell(1).X = -(t45 * FCC_a)
-		bcc_cell(1).Y = t45 * FCC_a
-		bcc_cell(1).Z = -(t45 * FCC_a)
+		FCC_cell(1).X = -(t45 * FCC_a)
+		FCC_cell(1).Y = t45 * FCC_a
+		FCC_cell(1).Z = -(t45 * FCC_a)
 		
-		bcc_cell(2).X = t45 * FCC_a
-		bcc_cell(2).Y = -(t45 * FCC_a)
-		bcc_cell(2).Z = -(t45 * FCC_a)
+		FCC_cell(2).X = t45 * FCC_a
+		FCC_cell(2).Y = -(t45 * FCC_a)
+		FCC_cell(2).Z = -(t45 * FCC_a)
 		
-		bcc_cell(3).X = t45 * FCC_a
-		bcc_cell(3).Y = t45 * FCC_a
-		bcc_cell(3).Z = -(t45 * FCC_a)
+		FCC_cell(3).X = t45 * FCC_a
+		FCC_cell(3).Y = t45 * FCC_a
+		FCC_cell(3).Z = -(t45 * FCC_a)
 		
-		bcc_cell(4).X = -(t45 * FCC_a)
-		bcc_cell(4).Y = -(t45 * FCC_a)
-		bcc_cell(4).Z = t45 * FCC_a
+		FCC_cell(4).X = -(t45 * FCC_a)
+		FCC_cell(4).Y = -(t45 * FCC_a)
+		FCC_cell(4).Z = t45 * FCC_a
 		
-		bcc_cell(5).X = -(t45 * FCC_a)
-		bcc_cell(5).Y = t45 * FCC_a
-		bcc_cell(5).Z = t45 * FCC_a
+		FCC_cell(5).X = -(t45 * FCC_a)
+		FCC_cell(5).Y = t45 * FCC_a
+		FCC_cell(5).Z = t45 * FCC_a
 		
-		bcc_cell(6).X = t45 * FCC_a
-		bcc_cell(6).Y = -(t45 * FCC_a)
-		bcc_cell(6).Z = t45 * FCC_a
+		FCC_cell(6).X = t45 * FCC_a
+		FCC_cell(6).Y = -(t45 * FCC_a)
+		FCC_cell(6).Z = t45 * FCC_a
 		
-		bcc_cell(7).X = t45 * FCC_a
-		bcc_cell(7).Y = t45 * FCC_a
-		bcc_cell(7).Z = t45 * FCC_a
+		FCC_cell(7).X = t45 * FCC_a
+		FCC_cell(7).Y = t45 * FCC_a
+		FCC_cell(7).Z = t45 * FCC_a
 		
 		' Atoms 8 to 13 lie on the axes at the same +/-46.0 as the corner coordinates (t45 * 65;
 		' edge about 91.9), so each one marks the centre of a cube face.
-		bcc_cell(8).X = 0
-		bcc_cell(8).Y = t45 * FCC_a
-		bcc_cell(8).Z = 0
+		FCC_cell(8).X = 0
+		FCC_cell(8).Y = t45 * FCC_a
+		FCC_cell(8).Z = 0
 		
-		bcc_cell(9).X = t45 * FCC_a
-		bcc_cell(9).Y = 0
-		bcc_cell(9).Z = 0
+		FCC_cell(9).X = t45 * FCC_a
+		FCC_cell(9).Y = 0
+		FCC_cell(9).Z = 0
 		
-		bcc_cell(10).X = 0
-		bcc_cell(10).Y = 0
-		bcc_cell(10).Z = t45 * FCC_a
+		FCC_cell(10).X = 0
+		FCC_cell(10).Y = 0
+		FCC_cell(10).Z = t45 * FCC_a
 		
-		bcc_cell(11).X = 0
-		bcc_cell(11).Y = -(t45 * FCC_a)
-		bcc_cell(11).Z = 0
+		FCC_cell(11).X = 0
+		FCC_cell(11).Y = -(t45 * FCC_a)
+		FCC_cell(11).Z = 0
 		
-		bcc_cell(12).X = -(t45 * FCC_a)
-		bcc_cell(12).Y = 0
-		bcc_cell(12).Z = 0
+		FCC_cell(12).X = -(t45 * FCC_a)
+		FCC_cell(12).Y = 0
+		FCC_cell(12).Z = 0
 		
-		bcc_cell(13).X = 0
-		bcc_cell(13).Y = 0
-		bcc_cell(13).Z = -(t45 * FCC_a)
+		FCC_cell(13).X = 0
+		FCC_cell(13).Y = 0
+		FCC_cell(13).Z = -(t45 * FCC_a)
 		
 		For i = 0 To 13
-			bcc_cell(i) = RotateX(bcc_cell(i), 20)
-			bcc_cell(i) = RotateY(bcc_cell(i), 20)
-			bcc_cell(i) = RotateZReverse(bcc_cell(i), 10)
+			FCC_cell(i) = RotateX(FCC_cell(i), 20)
+			FCC_cell(i) = RotateY(FCC_cell(i), 20)
+			FCC_cell(i) = RotateZReverse(FCC_cell(i), 10)
 		Next
 		' Same MidZ reset as for the simple cubic cell.
 		For i = 0 To 13
-			bcc_cell(i).MidZ = bcc_cell(i).Z
-			bcc_cell(i).IsLoaded = True
+			FCC_cell(i).MidZ = FCC_cell(i).Z
+			FCC_cell(i).IsLoaded = True
 		Next
 		
 
@@ -287,7 +287,7 @@ Partial Public Class MoleculeViewerForm
 		Next
 		
 		' The "BCC" case copies cell, which holds eight corners and a centre atom at index 4. The
-		' "FCC" case copies bcc_cell, which holds eight corners plus six face centres. Any other
+		' "FCC" case copies FCC_cell, which holds eight corners plus six face centres. Any other
 		' string leaves _atoms and _lastAtomIndex as they were.
 		Select Case latticeType
 			Case "BCC"
@@ -304,7 +304,7 @@ Partial Public Class MoleculeViewerForm
 				ReDim _atoms(_lastAtomIndex)
 				_atomRadius = 0.5 * FCC_a
 				For i = 0 To _lastAtomIndex
-					_atoms(i) = bcc_cell(i)
+					_atoms(i) = FCC_cell(i)
 				Next 
 			Case "HCP"
 				_lastAtomIndex = 16

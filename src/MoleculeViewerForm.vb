@@ -8,26 +8,15 @@ Partial Public Class MoleculeViewerForm
     ''' moves its handlers to that object, and setting it to Nothing detaches them.
     ''' </summary>
     Friend WithEvents MainMenuBar As System.Windows.Forms.MainMenu
-    Friend WithEvents MenuItem13 As System.Windows.Forms.MenuItem
-    Friend WithEvents Ax5MenuItem As System.Windows.Forms.MenuItem
-    Friend WithEvents Ax6MenuItem As System.Windows.Forms.MenuItem
     Friend WithEvents Ax2EMenuItem As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem11 As System.Windows.Forms.MenuItem
     Friend WithEvents Ax3EMenuItem As System.Windows.Forms.MenuItem
     Friend WithEvents Ax4EMenuItem As System.Windows.Forms.MenuItem
-    Friend WithEvents Ax5EMenuItem As System.Windows.Forms.MenuItem
     Friend WithEvents PropeneMenuItem As System.Windows.Forms.MenuItem
-    Friend WithEvents Ax2E2MenuItem As System.Windows.Forms.MenuItem
     Friend WithEvents Ax3MenuItem As System.Windows.Forms.MenuItem
     Friend WithEvents AlkanesMenuItem As System.Windows.Forms.MenuItem
     Friend WithEvents CaffeineMenuItem As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem8 As System.Windows.Forms.MenuItem
-    Friend WithEvents Ax4MenuItem As System.Windows.Forms.MenuItem
-    Friend WithEvents ButanoneMenuItem As System.Windows.Forms.MenuItem
     Friend WithEvents AcetoneMenuItem As System.Windows.Forms.MenuItem
-    Friend WithEvents Ax2MenuItem As System.Windows.Forms.MenuItem
     Friend WithEvents HelpRootMenuItem As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem16 As System.Windows.Forms.MenuItem
     Friend WithEvents EtheneMenuItem As System.Windows.Forms.MenuItem
     Friend WithEvents EthyneMenuItem As System.Windows.Forms.MenuItem
     Friend WithEvents BenzoicAcidMenuItem As System.Windows.Forms.MenuItem
@@ -36,8 +25,6 @@ Partial Public Class MoleculeViewerForm
     Friend WithEvents Ax3E2MenuItem As System.Windows.Forms.MenuItem
     Friend WithEvents FormicAcidMenuItem As System.Windows.Forms.MenuItem
     Friend WithEvents AboutMenuItem As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem15 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem10 As System.Windows.Forms.MenuItem
     Friend WithEvents FourthMenuItem As System.Windows.Forms.MenuItem
     Friend WithEvents BenzaldehydeMenuItem As System.Windows.Forms.MenuItem
     Friend WithEvents RotateTimer As System.Windows.Forms.Timer
@@ -52,10 +39,8 @@ Partial Public Class MoleculeViewerForm
     Friend WithEvents FormaldehydeMenuItem As System.Windows.Forms.MenuItem
     Friend WithEvents FccMenuItem As System.Windows.Forms.MenuItem
     Friend WithEvents MethanolMenuItem As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem14 As System.Windows.Forms.MenuItem
     Friend WithEvents BccMenuItem As System.Windows.Forms.MenuItem
     Friend WithEvents HcpMenuItem As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem9 As System.Windows.Forms.MenuItem
     Friend WithEvents ScMenuItem As System.Windows.Forms.MenuItem
     Friend WithEvents RotationTrackBar As System.Windows.Forms.TrackBar
     Friend WithEvents MethaneMenuItem As System.Windows.Forms.MenuItem
@@ -66,11 +51,9 @@ Partial Public Class MoleculeViewerForm
     Friend WithEvents PropaneMenuItem As System.Windows.Forms.MenuItem
     Friend WithEvents OpenFileDialog As System.Windows.Forms.OpenFileDialog
     Friend WithEvents SeparatorToolButton As System.Windows.Forms.ToolBarButton
-    Friend WithEvents MenuItem12 As System.Windows.Forms.MenuItem
     Friend WithEvents EthaneMenuItem As System.Windows.Forms.MenuItem
     Friend WithEvents LabelsToolButton As System.Windows.Forms.ToolBarButton
     Friend WithEvents PentaneMenuItem As System.Windows.Forms.MenuItem
-    Friend WithEvents Ax4E2MenuItem As System.Windows.Forms.MenuItem
     Friend WithEvents CrystalStructuresMenuItem As System.Windows.Forms.MenuItem
 
 #End Region
